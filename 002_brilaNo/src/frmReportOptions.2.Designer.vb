@@ -1,0 +1,4 @@
+Partial Class frmReportOptions
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class frmReportOptions
+  Inherits System.Windows.Forms.Form
+
+End Class

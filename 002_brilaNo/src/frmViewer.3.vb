@@ -1,0 +1,152 @@
+Partial Public Class frmViewer
+    Inherits System.Windows.Forms.Form
+
+    Public Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hwnd As Long, ByVal lpdwProcessId As Long) As Long
+    Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
+    Private Declare Function GetWindowLong Lib "user32.dll" Alias "GetWindowLongA" (ByVal hwnd As Integer, ByVal nIndex As Integer) As Integer
+    Private Declare Function GetWindow Lib "user32.dll" (ByVal hwnd As Integer, ByVal wCmd As Integer) As Integer
+    Private Declare Function GetWindowThreadProcessId Lib "user32.dll" (ByVal hwnd As Integer, ByRef pid As Integer) As Integer
+
+    ''' <summary>
+    ''' Walks the Z-order from the process's main window and sets fname to the first title that
+    ''' passes the filters, leaving it empty if none does. Ends when GetWindow returns 0 past the
+    ''' last window.
+    ''' </summary>
+    Private Sub findOutlookWindow(ByVal myProcess As System.Diagnostics.Process, ByVal docFile As Boolean, ByVal up As Boolean)
+        fname = ""
+        Dim currentHwnd As Integer = myProcess.MainWindowHandle.ToInt32()
+        Dim currentWindowProcessId As Integer
+        Dim currentStyles As Integer
+        Dim mask As Integer
+        Dim txt As String
+        Dim starttext As String
+        Dim count As Integer
+        Dim duplicateName As Boolean
+        While currentHwnd > 0
+            ' GW_HWNDNEXT (2) steps down the Z-order and GW_HWNDPREV (3) steps up.
+            If up Then
+                currentHwnd = GetWindow(currentHwnd, 2)
+            Else
+                currentHwnd = GetWindow(currentHwnd, 3)
+            End If
+            ' Only visible, enabled, non-child windows are considered, so only top-level windows
+            ' are candidates.
+            currentStyles = GetWindowLong(currentHwnd, GWL_STYLE)
+            mask = (currentStyles And WS_VISIBLE)
+            If mask = WS_VISIBLE Then
+                mask = (currentStyles And WS_DISABLED)
+                If mask <> WS_DISABLED Then
+                    mask = (currentStyles And WS_CHILD)
+                    If mask <> WS_CHILD Then
+                        GetWindowThreadProcessId(currentHwnd, currentWindowProcessId)
+                        ' Windows owned by other processes are skipped.
+                        If currentWindowProcessId = myProcess.Id Then
+                            ' The buffer holds 128 characters, so longer titles come back cut
+                            ' short.
+                            starttext = Space(SWP_HIDEWINDOW)
+                            count = SendMessage(currentHwnd, WM_GETTEXT, SWP_HIDEWINDOW, starttext)
+                            ' count is the number of characters copied, so the Substring drops the
+                            ' space padding.
+                            txt = starttext.Substring(0, count)
+                            If Not Me.tbcConsole Is Nothing Then
+                                duplicateName = False
+                                For Each tp As TabPage In Me.tbcConsole.TabPages
+                                    If tp.Text = txt Then
+                                        duplicateName = True
+                                        Exit For
+                                    End If
+                                Next
+                            End If
+                            ' Document mode wants a title without "OUTLOOK" in any case; mail mode
+                            ' wants one with it. Empty titles and titles already shown as tabs are
+                            ' rejected either way.
+                            If docFile Then
+                                If Not duplicateName And (txt.Trim <> "") And txt.ToUpper.IndexOf("OUTLOOK") < 0 Then
+                                    fname = txt
+                                    Exit While
+                                End If
+                            Else
+                                If Not duplicateName And (txt.Trim <> "") And txt.ToUpper.IndexOf("OUTLOOK") > -1 Then
+                                    fname = txt
+                                    Exit While
+                                End If
+                            End If
+
+                        End If
+                    End If
+                End If
+            End If
+        End While
+
+    End Sub
+
+    Private Sub identifyProcess(ByVal docFile As Boolean)
+
+        Dim myProcess As New System.Diagnostics.Process
+        Dim found As Boolean
+        ' Polls up to 21 times, 100 ms apart (about 2.1 s), until the first process with this name
+        ' shows a matching main title.
+        For ct As Integer = 0 To 20
+            Dim myPrecessArray() As System.Diagnostics.Process
+            Dim myI As Integer = ct
+            System.Threading.Thread.Sleep(100)
+            myPrecessArray = System.Diagnostics.Process.GetProcessesByName(OutlookAppName)
+            If myPrecessArray.Length > 0 Then
+                myProcess = myPrecessArray(0)
+                If docFile Then
+                    If (myProcess.MainWindowTitle <> "") And myProcess.MainWindowTitle.ToUpper.IndexOf("OUTLOOK") < 0 Then
+                        Exit For
+                    End If
+                Else
+                    If (myProcess.MainWindowTitle <> "") And myProcess.MainWindowTitle.ToUpper.IndexOf("OUTLOOK") > -1 Then
+                        Exit For
+                    End If
+                End If
+            End If
+        Next
+
+        For ct As Integer = 0 To 20
+
+            System.Threading.Thread.Sleep(100)
+            fname = myProcess.MainWindowTitle
+            If docFile And fname.ToUpper.IndexOf("OUTLOOK") > -1 Then
+                fname = ""
+            End If
+            If Not docFile And fname.ToUpper.IndexOf("OUTLOOK") < 0 Then
+                fname = ""
+            End If
+
+            found = False
+            If Not Me.tbcConsole Is Nothing Then
+                For Each tp As TabPage In Me.tbcConsole.TabPages
+                    If tp.Text = fname Then
+                        found = True
+                        Exit For
+                    End If
+                Next
+            End If
+
+            ' A main title that is empty or already a tab falls back to scanning the Z-order in
+            ' both directions.
+            If found Or fname = "" Then
+                findOutlookWindow(myProcess, docFile, True)
+            End If
+            If fname = "" Then
+                findOutlookWindow(myProcess, docFile, False)
+            End If
+            If fname <> "" Then
+                Exit For
+            End If
+        Next
+    End Sub
+
+    Public Sub moveConsole()
+        ' The sign flips on every call, so calls alternate left and right and each pair returns
+        ' the window to where it started.
+        horisontalStep = horisontalStep * -1
+        Me.Location = New Point(Me.Location.X + horisontalStep, Me.Location.Y)
+        Me.Focus()
+
+    End Sub
+
+End Class
