@@ -18,7 +18,7 @@ Public Class BuilderReport
         ' the message box.
         Me.WriteItems(Draft, doc.SelectSingleNode("//body"), DefaultNoteFont)
         Try
-            If OutputType = DraftOutputType.word Then
+            If OutputType = DraftOutputType.Doc Then
                 HtPath = System.IO.Path.GetTempFileName
                 doc.Save(HtPath)
                 ' Word opens the saved HTML and converts it when saving as a .doc file.

@@ -216,7 +216,7 @@ Public Class ReportBuilderPanel
         ItemList.Items.Insert(Position, lstItem)
 
         lstItem.Text = DraftItem.KMItem.Name
-        ' Indent is the heading level minus 1, so Heading1 sits flush and Heading3 is indented
+        ' Indent is the heading level minus 1, so H1 sits flush and H3 is indented
         ' twice.
         lstItem.IndentCount = DraftItem.headinglevel - 1
         lstItem.SubItems.Add(DraftItem.HeadingLevel.ToString)
@@ -228,7 +228,7 @@ Public Class ReportBuilderPanel
 
         LoadOutlineItems()
 
-        rbDragItemChildren.Checked = (CurrentDraft.DragBehavior = DraftDragBehavior.DragAllChildItems)
+        rbDragItemChildren.Checked = (CurrentDraft.DragBehavior = DraftDragBehavior.ItemAndChildren)
 
         rbDragItemOnly.Checked = (Not rbDragItemChildren.Checked)
 
@@ -240,9 +240,9 @@ Public Class ReportBuilderPanel
 
         ' Setting these boxes raises chkInclude_CheckedChanged. Because that handler reads both
         ' boxes, the value written back ends up equal to the loaded one.
-        chkAllNotes.Checked = ((IncludeAction And DraftIncludeAction.IncludeAllNotes) = DraftIncludeAction.IncludeAllNotes)
+        chkAllNotes.Checked = ((IncludeAction And DraftIncludeAction.Notes) = DraftIncludeAction.Notes)
 
-        chkAllReferenceFiles.Checked = ((IncludeAction And DraftIncludeAction.IncludeAllFiles) = DraftIncludeAction.IncludeAllFiles)
+        chkAllReferenceFiles.Checked = ((IncludeAction And DraftIncludeAction.Files) = DraftIncludeAction.Files)
 
         chkOverrideStyle.Checked = CurrentDraft.StyleOverride
 
@@ -478,7 +478,7 @@ Public Class ReportBuilderPanel
         Select Case CurrentDraft.OutputType
             Case DraftOutputType.Html
                 FileTypeText = "Html document|*.html"
-            Case DraftOutputType.MSWord
+            Case DraftOutputType.Doc
                 FileTypeText = "MSWord document|*.doc"
         End Select
         SaveFileDialog1.Filter = FileTypeText
@@ -540,7 +540,7 @@ Public Class ReportBuilderPanel
         ' Saving an empty document through a new Word instance tests that the target can be
         ' written before generation starts. A COMException aborts the generation. Any other
         ' exception only shows its message and generation continues.
-        If CurrentDraft.OutputType = DraftOutputType.MSWord Then
+        If CurrentDraft.OutputType = DraftOutputType.Doc Then
 
             'test to see if the filename is in use 
             Try
@@ -752,7 +752,7 @@ Public Class ReportBuilderPanel
     End Sub
 
     Private Sub IncHeadingLevel(ByVal Item As KMDraftItem, ByVal increment As Int16)
-        ' Levels run from 1 to 6, so Heading6 + 1 or Heading1 - 1 leaves the item unchanged. The
+        ' Levels run from 1 to 6, so H6 + 1 or H1 - 1 leaves the item unchanged. The
         ' caller still marks the tree modified.
         Dim i As Short = Item.HeadingLevel + increment
         If i <= 0 OrElse i > 6 Then Return 'illegal level, heading levels begin at #1 and go thru 6
@@ -827,7 +827,7 @@ Public Class ReportBuilderPanel
                         'allowed to be dropped into the report; all top level items in a 
                         'knowledge map and their child items are allowed: the base object
 
-                        AddDraftItem(rpt, DraftItemHeadingLevel.Heading1, ctr)
+                        AddDraftItem(rpt, DraftItemHeadingLevel.H1, ctr)
 
                     End If
                 Next
@@ -846,8 +846,8 @@ Public Class ReportBuilderPanel
     ''' <summary>
     ''' Position is ByRef. It is incremented before each insert and decremented again when the item
     ''' is skipped, so on return it indexes the last row added. For example, dropping an entity
-    ''' after row 2 gives the entity at row 3 (Heading1), its attribute at row 4 and its sub-entity
-    ''' at row 5 (both Heading2).
+    ''' after row 2 gives the entity at row 3 (H1), its attribute at row 4 and its sub-entity
+    ''' at row 5 (both H2).
     ''' </summary>
     Private Sub AddDraftItem(ByVal item As Object, ByVal Level As DraftItemHeadingLevel, ByRef Position As Integer)
         'add the item specified and all its children to the report:
@@ -882,14 +882,14 @@ Public Class ReportBuilderPanel
 
             AppendDraftItemToList(NewDraftItem, Position)
 
-            ' Children go one level deeper, but never past Heading6. Deeper descendants stay at
-            ' Heading6.
-            Dim NewLevel As DraftItemHeadingLevel = IIf(Level < DraftItemHeadingLevel.Heading6, Level + 1, Level)
+            ' Children go one level deeper, but never past H6. Deeper descendants stay at
+            ' H6.
+            Dim NewLevel As DraftItemHeadingLevel = IIf(Level < DraftItemHeadingLevel.H6, Level + 1, Level)
 
             ' Recursion only happens for entities, and only when the draft's drag behavior is set
             ' to include children. Attributes are added before sub-entities.
             If DraftItem.GetType Is GetType(KMEntity) Then
-                If CurrentDraft.DragBehavior = DraftDragBehavior.DragAllChildItems Then
+                If CurrentDraft.DragBehavior = DraftDragBehavior.ItemAndChildren Then
 
                     'all item types can have attributes: 
                     If AttributesValid() Then

@@ -307,6 +307,12 @@ Public MustInherit Class KMBaseObject
         End If
     End Sub
 
+    ' Appends an empty entry at the end (index Length) for the caller to fill in.
+    Public Function AppendReferenceFile() As KMReferenceFile
+        AppendReferenceFile("")
+        Return Me.pr_ReferenceFiles(Me.pr_ReferenceFiles.Length)
+    End Function
+
     Public Sub RemoveReferenceFile(ByVal RefFile As KMReferenceFile)
         RefFile.Release()
         Me.ReferenceFileList.Delete(RefFile)

@@ -156,7 +156,7 @@ Public Class KMEntAttribute
         ' and references from the cloned node and may add elements to it.
         Return New KMEntAttribute(Nothing, DirectCast(pr_SourceNode.CloneNode(True), XmlElement), Owner)
     End Function
-    Public Function Delete() As KMBaseObject
+    Public Function Delete() As KMBaseObject Implements KMSystemDef.Delete
         ' The list step still needs a parent entity, even when the node is already detached.
         If pr_SourceNode.ParentNode IsNot Nothing Then pr_SourceNode.ParentNode.RemoveChild(pr_SourceNode)
         Return DirectCast(pr_ParentEntity, KMEntity).AttributeList.Delete(Me)
@@ -398,7 +398,7 @@ End Class
                 ' Expressions loaded without an id get a new one: "D" followed by a 36-character
                 ' Guid string of hyphen-separated hex groups.
                 If d.GUID = "" Then
-                    g = Guid.NewGuid
+                    g = System.Guid.NewGuid
                     Dim sGUID As String = "D" + g.ToString
                     d.GUID = sGUID
                 End If

@@ -99,7 +99,7 @@ Public Class KMEntity
         Return New KMEntity(Nothing, CType(pr_SourceNode.CloneNode(True), XmlElement), Owner)
     End Function
 
-    Public Function Delete() As KMBaseObject
+    Public Function Delete() As KMBaseObject Implements KMSystemDef.Delete
         ' The root cannot be deleted. The XML node is removed before the list entry, so the
         ' document and the list agree afterwards.
         If pr_ParentEntity Is Nothing Then Throw New MoveRootException

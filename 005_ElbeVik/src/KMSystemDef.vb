@@ -1,5 +1,6 @@
 ''' <summary>
-''' Implementers must supply all five properties, each readable and writable.
+''' Implementers must supply all five properties, each readable and writable, and Delete, which
+''' removes the item from its parent and returns it.
 ''' </summary>
 Public Interface KMSystemDef
 
@@ -8,6 +9,7 @@ Public Interface KMSystemDef
     Property sDataDictionary() As String
     Property Name() As String
     Property SysDef() As Boolean
+    Function Delete() As KMBaseObject
 
 
 End Interface

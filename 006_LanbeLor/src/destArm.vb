@@ -15,6 +15,8 @@ Public Class destArm
     ' With no resolver, loading fetches no external DTDs or entities.
     xmlDoc.XmlResolver = Nothing
     xmlDoc.Load(xmlFilePath)
+    doc = xmlDoc
+    root = doc.DocumentElement
   End Sub
 
   Public Property rootNode() As XmlNode
@@ -47,9 +49,9 @@ Public Class destArm
     doc.InsertAfter(newNode, refNode)
   End Sub
 
-  Public Sub findNodes(ByVal nodeName As String)
-    doc.GetElementsByTagName(nodeName)
-  End Sub
+  Public Function findNodes(ByVal nodeName As String) As XmlNodeList
+    Return doc.GetElementsByTagName(nodeName)
+  End Function
 
   ''' <summary>
   ''' A document holds only one root element, so appending a second element throws

@@ -30,6 +30,7 @@ Public Class dxfDrawing
     Public Sub New()
         Me.DataSetName = "dxfDataset"
         Me.addTables()
+        Me.fillArrayLists()
     End Sub
 
     ''' <summary>
@@ -201,6 +202,12 @@ Public Class dxfDrawing
 
         Try
             rowIndex = Me.getNewRowPosition("Tables", "2", blockName)
+            If rowIndex = 0 Then Return False
+            Dim blkRefRow As DataRow = Tables("Tables").NewRow
+            blkRefRow("GroupCode") = "331"
+            blkRefRow("GroupValue") = handle
+            Tables("Tables").Rows.InsertAt(blkRefRow, rowIndex)
+            Return True
 
         Catch ex As Exception
             Return False

@@ -12,7 +12,7 @@ Public Class dxfInsertEntity
     Public Sub New(ByVal guid As String, ByVal blockname As String, ByVal handle As String, ByVal x As Double, ByVal y As Double, ByVal z As Double)
         pr_UID = guid
         pr_TableOwnerName = "Entities"
-        Me.createGroupData(Me.pr_UID, handle, x, y, z)
+        Me.createGroupData(blockname, handle, x, y, z)
     End Sub
 
     ''' <summary>
