@@ -2444,7 +2444,7 @@ namespace AxMeltaTo
 		{
 			if(ocx == null)
 				throw new AxHost.InvalidActiveXStateException("get_ToolButtonVisible",AxHost.ActiveXInvokeKind.MethodInvoke);
-			bool result = ocx.get_ToolButtonVisible( sName) ;
+			bool result = ocx[ sName] ;
 			return result ;
 		}
 
@@ -2453,7 +2453,7 @@ namespace AxMeltaTo
 		{
 			if(ocx == null)
 				throw new AxHost.InvalidActiveXStateException("set_ToolButtonVisible",AxHost.ActiveXInvokeKind.MethodInvoke);
-			ocx.set_ToolButtonVisible( sName,param0) ;
+			ocx[ sName] = param0 ;
 		}
 
 		/// <summary>

@@ -4,6 +4,9 @@ using global::System.Runtime.InteropServices;
 
 namespace MeltaTo
 {
+    // These nine enums are declared again, with Guids and other members, in interop.MeltaTo.dll.cs;
+    // that copy is the one built.
+#if UNGUIDED_ENUM_REPEATS
     /// <summary>
     /// Enumeration SEDragDropBehaviorTypes
     /// </summary>
@@ -138,6 +141,7 @@ namespace MeltaTo
         eOneAndHalf,
         eDouble
     }
+#endif
 
     /// <summary>
     /// The GUID must match the interface the control registers; without it the runtime cannot cast

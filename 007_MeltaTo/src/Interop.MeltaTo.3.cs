@@ -11,7 +11,10 @@ namespace MeltaTo
   [System.Runtime.InteropServices.ComImportAttribute()]
   [System.Runtime.InteropServices.GuidAttribute("F476DF04-F34F-4D3C-9896-86920846858F")]
   [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(4304)))]
-  public interface _SpellEditor
+  // The properties and the ToolButtonVisible indexer come from SpellEditor___v4, which holds all
+  // members of this interface; the methods below restate v4's and hide them (CS0108 off for that).
+#pragma warning disable CS0108
+  public interface _SpellEditor : SpellEditor___v4
   {
     
     [System.Runtime.InteropServices.DispIdAttribute(1610809446)]

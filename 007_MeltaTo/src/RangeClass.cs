@@ -101,7 +101,7 @@ namespace MeltaTo
         /// </summary>
         [DispId(0x60030039)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
-        public virtual extern void GetPoint([In()] [Out()] [Optional()] ref int X, [In()] [Out()] [Optional()] ref int Y, [In()] rePosFlags flags = rePosFlags.repNotVirtual | rePosFlags.repBottom);
+        public virtual extern void GetPoint([In()] [Out()] [Optional()] ref int X, [In()] [Out()] [Optional()] ref int Y, [In()] rePosFlags flags = rePosFlags.rePosStart | rePosFlags.rePosBottom);
         
         [DispId(0x6003003a)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]

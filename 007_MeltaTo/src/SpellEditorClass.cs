@@ -9,7 +9,7 @@ namespace MeltaTo {
     [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(32)))]
     [System.Runtime.InteropServices.ClassInterfaceAttribute(((short)(0)))]
     [System.Runtime.InteropServices.Guid("AAF83940-A35C-11D4-A134-0050DABA79F3")]
-    public class SpellEditorClass : _SpellEditor, SpellEditor, __SpellEditor_Event, IRichEditOleCallback, IObjectSafety {
+    public partial class SpellEditorClass : _SpellEditor, SpellEditor, __SpellEditor_Event, IRichEditOleCallback, IObjectSafety {
         /// <summary>
         /// Every member here is an extern InternalCall with no managed body, so the runtime
         /// forwards each call to the COM object behind this coclass. Renaming a parameter or

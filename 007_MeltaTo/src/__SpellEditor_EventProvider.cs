@@ -1572,12 +1572,35 @@ namespace MeltaTo {
 
 
         /// <summary>
+        /// Finalization: unadvises every sink still connected and releases the connection point.
+        /// Nothing may escape a finalizer, so a failure of the control here is dropped.
+        /// </summary>
+        ~__SpellEditor_EventProvider()
+        {
+            try { Teardown(); } catch (Exception) { }
+        }
+
+        private void Teardown()
+        {
+            lock (this)
+            {
+                if (m_ConnectionPoint == null) return;
+                foreach (__SpellEditor_SinkHelper sink in m_aEventSinkHelpers)
+                    m_ConnectionPoint.Unadvise(sink.m_dwCookie);
+                Marshal.ReleaseComObject(m_ConnectionPoint);
+                m_ConnectionPoint = null;
+                m_aEventSinkHelpers = null;
+            }
+        }
+
+
+        /// <summary>
         /// Runs the same teardown as finalization. It then stops the garbage collector from running
         /// the finalizer again for this object.
         /// </summary>
         public void Dispose()
         {
-            Finalize();
+            Teardown();
             // Called after the teardown so that suppression happens only once the teardown has run
             // without throwing.
             GC.SuppressFinalize(this);

@@ -1,0 +1,25 @@
+// Stand-in for VBRUN.MousePointerConstants of the VB6 runtime type library (Interop.VBRUN), which no
+// registry serves. MeltaTo's MousePointer property is typed with it; values as in VB6.
+namespace VBRUN
+{
+    public enum MousePointerConstants
+    {
+        vbDefault = 0,
+        vbArrow = 1,
+        vbCrosshair = 2,
+        vbIbeam = 3,
+        vbIconPointer = 4,
+        vbSizePointer = 5,
+        vbSizeNESW = 6,
+        vbSizeNS = 7,
+        vbSizeNWSE = 8,
+        vbSizeWE = 9,
+        vbUpArrow = 10,
+        vbHourglass = 11,
+        vbNoDrop = 12,
+        vbArrowHourglass = 13,
+        vbArrowQuestion = 14,
+        vbSizeAll = 15,
+        vbCustom = 99
+    }
+}
