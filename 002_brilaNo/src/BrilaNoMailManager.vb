@@ -37,7 +37,7 @@ Public Class BrilaNoMailManager
             TextCust.CkMsg.Add("SaveWebBrowserWarning", CM)
         End If
 
-        DisplaySaveWebBrowserWarning = TextCust.CkMsg.Display("SaveWebBrowserWarning")
+        DisplaySaveWebBrowserWarning = TextCust.CkMsg.Display("SaveWebBrowserWarning", "")
 
         'cancel dialog if necessary
         If TextCust.CkMsg("SaveWebBrowserWarning").Suppress() Then
@@ -202,7 +202,7 @@ Public Class BrilaNoMailManager
                 ' The notes are written to the entry at index ReferenceFileList.length
                 ' straight after AppendReferenceFile, so nothing may be appended between the
                 ' two calls.
-                Case WebArchive.WebArchiveType.TextFile, WebArchive.WebArchiveType.ASCTextFile, WebArchive.WebArchiveType.HTMLFile, WebArchive.WebArchiveType.Complete
+                Case WebArchive.WebArchiveType.TextFile, WebArchive.WebArchiveType.Complete
                     'passing the subject to the reference file insertion routine, eliminates the need
                     'to pass the subject of the message when the outlook item is created
                     ' - the subject of the reference file is the subject of the original email message

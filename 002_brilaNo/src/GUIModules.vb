@@ -4,7 +4,7 @@ Imports C1.Win.C1FlexGrid
 Imports System.Reflection
 Imports Microsoft.Office.Interop
 Imports ElbeVik
-Imports episTree.frmPKMMain
+Imports brilaNo.frmPKMMain
 
 Module GUIModules
     ''' <summary>
@@ -35,9 +35,9 @@ Module GUIModules
     ''' </summary>
     Public Sub SetFormIcon(ByVal tForm As System.Windows.Forms.Form)
         Select Case frmPKMMain.AppType
-            Case ApplicationType.episTree
+            Case ApplicationType.brilaNo
                 tForm.Icon = My.Resources.episTree
-            Case ApplicationType.episTreeU
+            Case ApplicationType.evmeTra
                 tForm.Icon = My.Resources.episTreeU
         End Select
     End Sub
@@ -972,7 +972,7 @@ Module GUIModules
             s1 = s1.Replace("&amp;#9;", vbTab)
 
             ' Get XSLT data and modify XSLT data. Assume a special .xsl file created
-            Dim rm As New System.Resources.ResourceManager("episTree.pkmresources", asm)
+            Dim rm As New System.Resources.ResourceManager("brilaNo.pkmresources", asm)
 
             '  Get XSLT data and modify XSLT data. Assume a special .xsl file created
             '  with hard-wired values for XSLT variables. Then temporarily write this
@@ -2436,7 +2436,7 @@ Module GUIModules
             If p = 1 Then
                 Return ""
             End If
-            Return Left(CStr(desc), p - 1)
+            Return Strings.Left(CStr(desc), p - 1)
         End If
         Return CStr(desc)
     End Function
@@ -2895,10 +2895,10 @@ Module GUIModules
                         z3 = Mid$(z3, i2) ' finds position of the next "<"
                         i2 = z3.IndexOf("</xbody>")
 
-                        ' IndexOf is zero-based and "</xbody>" is 8 characters long, so Left$
+                        ' IndexOf is zero-based and "</xbody>" is 8 characters long, so Left
                         ' keeps the closing tag and nothing after it. Example: with the closing
                         ' tag at index 120, the first 128 characters are kept.
-                        z3 = Left$(z3, i2 + 8)
+                        z3 = Strings.Left(z3, i2 + 8)
                         xdoc.LoadXml(z3)
                         Return xdoc
                     Else

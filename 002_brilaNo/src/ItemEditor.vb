@@ -422,7 +422,7 @@ Public Class ItemEditor
     End Function
 
     Public Shared Function InsertEntity(ByVal ParentEntity As KMEntity, ByVal Name As String) As KMEntity
-        Return ParentEntity.AppendSubEntity(Name, frmPKMMain.GenerateGUID("E"), Nothing)
+        Return ParentEntity.AppendSubEntity(Name, frmPKMMain.GenerateGUID("E"))
     End Function
 
     Private Overloads Function InsertAttribute(ByVal ParentEntity As Object) As KMEntAttribute

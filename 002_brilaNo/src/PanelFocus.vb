@@ -7,7 +7,7 @@ Public Class PanelFocus
     ''' its parent.
     ''' </summary>
     Private Shared Sub Control_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim pc As Control = DirectCast(sender, Control)
+        Dim pc As Object = sender
         While pc IsNot Nothing
             Try
                 DirectCast(pc.pnlHeader, ToolStrip).Renderer = New ToolStripProfessionalRenderer(New CustomToolstripProfessionalColorTable(SystemColors.ActiveCaption, SystemColors.GradientActiveCaption, SystemColors.Window))
@@ -20,7 +20,7 @@ Public Class PanelFocus
     End Sub
 
     Private Shared Sub Control_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim pc As Control = DirectCast(sender, Control)
+        Dim pc As Object = sender
         While pc IsNot Nothing
             Try
                 DirectCast(pc.pnlHeader, ToolStrip).Renderer = New ToolStripProfessionalRenderer

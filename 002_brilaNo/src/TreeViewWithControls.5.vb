@@ -95,7 +95,7 @@ Partial Class TreeViewWithControls
                     mainForm.UpdateFormHeaders(KMGridType.NoGrid)
                 End If
                 mainForm.isGlobalsTree = False
-                If frmPKMMain.AppType = ApplicationType.episTreeDesign OrElse frmPKMMain.AppType = ApplicationType.episTreeDrawing Then
+                If frmPKMMain.AppType = ApplicationType.brilaNoDesign OrElse frmPKMMain.AppType = ApplicationType.brilaNoDrawing Then
                     mainForm.handleDxfSelect(CurrentNode)
                 End If
 

@@ -276,7 +276,7 @@ Public Class ValueView
         Dim eCtrl As Control = New ComboBox
         UomPanel.Controls.Add(eCtrl)
         With CType(eCtrl, ComboBox)
-            .Items.AddRange(ValueFormatLib.ValueFormatter.GetUoms(tAtt.ValueFormat, frmPKMMain))
+            .Items.AddRange(ValueFormatLib.ValueFormatter.GetUoms(tAtt.ValueFormat, frmPKMMain.pkmDoc))
             .DropDownStyle = ComboBoxStyle.DropDownList
             .Show()
             .Text = ValueFormatLib.ValueFormatReader.ExtractUOM(tAtt.ValueFormat)
@@ -343,8 +343,8 @@ Public Class ValueView
             ' one-item list.
             Dim tAtts() As String = sender.text.trimstart("=").split("|"c)
             If tAtts.Length < 2 AndAlso _
-               (frmPKMMain.AppType = ApplicationType.episTree OrElse _
-                frmPKMMain.AppType = ApplicationType.episTreeU) Then
+               (frmPKMMain.AppType = ApplicationType.brilaNo OrElse _
+                frmPKMMain.AppType = ApplicationType.evmeTra) Then
                 ' Only a real change is pushed on the undo stack and recalculated.
                 If sender.text <> sender.tag.value Then
                     frmPKMMain.saveInUndoStack()
@@ -382,7 +382,7 @@ Public Class ValueView
         ' Recalculation runs only for these application types. The steps run in this order: domain
         ' values, propagation, globals, locals, the rules panel, and the 3D display for
         ' episTreeDesign.
-        If frmPKMMain.AppType > 1 AndAlso frmPKMMain.AppType <> ApplicationType.episTreeU Then
+        If frmPKMMain.AppType > 1 AndAlso frmPKMMain.AppType <> ApplicationType.evmeTra Then
             ' An attribute named "EmbededAttribute" is first recalculated within its parent
             ' object.
             If tAttr.Name.Equals("EmbededAttribute") Then
@@ -399,7 +399,7 @@ Public Class ValueView
                 frmPKMMain.frmGlobal.UpdateGlobalVariablesValues()
             End If
             frmPKMMain.TreeViewDataView.ReloadRulesPanel(tAttr)
-            If frmPKMMain.AppType = ApplicationType.episTreeDesign Then
+            If frmPKMMain.AppType = ApplicationType.brilaNoDesign Then
                 CObj(frmPKMMain.MainForm).handleUpdate3DDisplay(tAttr)
             End If
         End If
@@ -439,7 +439,7 @@ Public Class ValueView
         newselectionstart = sender.SelectionStart
         KeyInt = AscW(keychar)
         If keychar = "?" Then
-            If frmPKMMain.AppType = ApplicationType.episTree OrElse frmPKMMain.AppType = ApplicationType.episTreeU Then
+            If frmPKMMain.AppType = ApplicationType.brilaNo OrElse frmPKMMain.AppType = ApplicationType.evmeTra Then
                 promptforVar = False
             Else
                 promptforVar = True

@@ -273,7 +273,7 @@ Public Class WebArchive
     End Sub
 
     Private Sub SaveLoadedPageTextFile()
-        Dim SavePath As String = _SavePath & "\" & EpisTreeMailManager.CleanMsgFileName(_FileName) & FileExt
+        Dim SavePath As String = _SavePath & "\" & BrilaNoMailManager.CleanMsgFileName(_FileName) & FileExt
         WriteDocumentText(GetDocumentText(doc), SavePath)
 
         rVal = SavePath
@@ -327,9 +327,9 @@ Public Class WebArchive
             If Not TryDirectory(_SavePath) Then Exit Sub
 
             ' The subject becomes the file name, so it is read before FillMessageProperties runs.
-            _FileName = EpisTreeMailManager.CleanMsgFileName(GetMessageProperty(doc.documentElement.innerText, "Subject :"))
+            _FileName = BrilaNoMailManager.CleanMsgFileName(GetMessageProperty(doc.documentElement.innerText, "Subject :"))
             If _FileName = "" Then
-                _FileName = EpisTreeMailManager.CleanMsgFileName(GetMessageProperty(doc.documentElement.innerText, "Subject:"))
+                _FileName = BrilaNoMailManager.CleanMsgFileName(GetMessageProperty(doc.documentElement.innerText, "Subject:"))
             End If
 
 

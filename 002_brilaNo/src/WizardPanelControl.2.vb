@@ -56,7 +56,7 @@ Partial Public Class WizardPanelControl
     Public Sub EnableApplicationType()
 
         Select Case frmPKMMain.AppType
-            Case ApplicationType.episTreeU
+            Case ApplicationType.evmeTra
                 lnkAddAtt.Visible = False
                 lblAttributeStep.Visible = False
                 PictureBox1.Image = My.Resources.episTreeU_h30
@@ -71,7 +71,7 @@ Partial Public Class WizardPanelControl
     ''' </summary>
     Private Function MaxPhase() As ModelPhase
         Select Case frmPKMMain.AppType
-            Case ApplicationType.episTreeU
+            Case ApplicationType.evmeTra
                 Return ModelPhase.RequestRefFileParent
             Case Else
                 Return ModelPhase.RequestAttParent

@@ -91,9 +91,9 @@ Partial Public Class WizardPanelControl
 
                     If wState = TutorState.QuickStart Then
                         Select Case frmPKMMain.AppType
-                            Case ApplicationType.episTree, ApplicationType.episTreeU
+                            Case ApplicationType.brilaNo, ApplicationType.evmeTra
                                 TextCust.LoadControlText("WizardPanel.lnkRefNotesOK.Text1", lnkRefNotesOK.Text)
-                            Case ApplicationType.episTreeWbs, ApplicationType.episTreePro
+                            Case ApplicationType.brilaNoWbs, ApplicationType.brilaNoPro
                                 ' do nothing
                         End Select
                     Else
@@ -116,7 +116,7 @@ Partial Public Class WizardPanelControl
                     ClearMessages(tMsg)
                 Case ModelPhase.RequestAttType
                     Select Case frmPKMMain.AppType
-                        Case ApplicationType.episTree
+                        Case ApplicationType.brilaNo
                             ' The calculation type is never offered for plain episTree, and for
                             ' other editions only in model-builder mode.
                             rbTypeCalculation.Visible = False
@@ -186,7 +186,7 @@ Partial Public Class WizardPanelControl
             ' so the statement order below is the order of the summary text and links.
             lblQsCompleted.SelectedText = TextCust.GetMessageText("WizardPanel.SetPhase.26a")
             Select Case frmPKMMain.AppType
-                Case ApplicationType.episTreeU
+                Case ApplicationType.evmeTra
                     ' add explanation
                     lblQsCompleted.SelectedText = TextCust.GetMessageText("WizardPanel.SetPhase.26b")
                 Case Else

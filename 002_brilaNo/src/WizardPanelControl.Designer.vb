@@ -152,7 +152,7 @@ Partial Class WizardPanelControl
         '
         'PictureBox1
         '
-        Me.PictureBox1.Image = My.Resources.Resources.brilaNo_111x30
+        Me.PictureBox1.Image = My.Resources.Resources.episTree_111x30
         Me.PictureBox1.InitialImage = CType(resources.GetObject("PictureBox1.InitialImage"), System.Drawing.Image)
         Me.PictureBox1.Location = New System.Drawing.Point(6, 4)
         Me.PictureBox1.Name = "PictureBox1"

@@ -8,41 +8,6 @@ Imports RichTextBoxLinks
 Partial Public Class WizardPanelControl
     Inherits System.Windows.Forms.UserControl
 
-    ''' <summary>
-    ''' Members start at 1, so a TutorState field left at its default of 0 matches none of them.
-    ''' wState is such a field until it is first assigned.
-    ''' </summary>
-    Private Enum TutorState
-        InBrowser = 1
-        OpenView = 2
-        BuildEntities = 3
-        SeqQs = 4
-    End Enum
-
-    ''' <summary>
-    ''' Values rise in the order the guided model-building steps run, from Entity = 1 to Completed =
-    ''' 6. Keep that order if members are added.
-    ''' </summary>
-    Private Enum ModelPhase
-        Entity = 1
-        Comment = 2
-        NewAtt = 3
-        ValuedAtt = 4
-        ReferenceFile = 5
-        Completed = 6
-    End Enum
-
-    ''' <summary>
-    ''' Members start at 1, so tAttType holds 0, which matches no member, until a value type is
-    ''' stored.
-    ''' </summary>
-    Private Enum AttValueType
-        Text = 1
-        Number = 2
-        List = 3
-        Calculation = 4
-    End Enum
-
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -1,7 +1,7 @@
 Imports C1.Win.C1FlexGrid
 Imports System.Xml
 Imports ElbeVik
-Imports episTree.frmPKMMain
+Imports brilaNo.frmPKMMain
 Partial Public Class frmAlertMgr
 
 	Private tMainForm As frmPKMMain

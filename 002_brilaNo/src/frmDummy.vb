@@ -16,7 +16,7 @@ Public Class frmDummy
         'Add any initialization after the InitializeComponent() call
         Select Case frmPKMMain.AppType
             ' The image set here replaces the designer default.
-            Case brilaNo.ApplicationType.episTreeU
+            Case brilaNo.ApplicationType.evmeTra
                 Me.PictureBox2.Image = My.Resources.episTreeU_Splash
             Case Else
                 Me.PictureBox2.Image = My.Resources.episTree_Splash

@@ -24,14 +24,28 @@ Public Class frmFloat : Inherits System.Windows.Forms.Form
     Private g As System.Drawing.Graphics = Me.CreateGraphics()
     Private DockingRectangle As New System.Drawing.Rectangle
 
-    Public Sub New(ByVal MainForm As frmPKMMain, ByVal KMGT As KMGridType, ByVal Loc As Point, ByVal sz As Size)
+    ''' <summary>
+    ''' Opens the search float on tab TabIndex of frmSearch.tctrlSearch.
+    ''' </summary>
+    Public Sub New(ByVal MainForm As frmPKMMain, ByVal KMGT As KMGridType, ByVal TabIndex As Integer)
+        Me.New(MainForm, KMGT)
+        SearchTabIndex = TabIndex
+        frmPKMMain.formSearch.tctrlSearch.SelectedIndex = SearchTabIndex
+    End Sub
+
+    ''' <summary>
+    ''' Without Loc and sz the float keeps the designer's place and size.
+    ''' </summary>
+    Public Sub New(ByVal MainForm As frmPKMMain, ByVal KMGT As KMGridType, Optional ByVal Loc As Point = Nothing, Optional ByVal sz As Size = Nothing)
         MyBase.New()
 
         Me.InitializeComponent()
         GUIModules.SetFormIcon(Me)
         tMainForm = MainForm
-        Me.Location = Loc
-        Me.Size = sz
+        If Not sz.IsEmpty Then
+            Me.Location = Loc
+            Me.Size = sz
+        End If
 
 
         ' The Load event is raised only when a form is first shown. While the main form restores
@@ -197,7 +211,7 @@ Public Class frmFloat : Inherits System.Windows.Forms.Form
                 Me.Text = "episTree Viewer"
                 ' For other app types nothing is loaded into FloatingPanel, so tmrDock_Tick closes
                 ' this float on its first tick.
-                If frmPKMMain.AppType = ApplicationType.episTreeDesign OrElse frmPKMMain.AppType = ApplicationType.episTreeDrawing Then
+                If frmPKMMain.AppType = ApplicationType.brilaNoDesign OrElse frmPKMMain.AppType = ApplicationType.brilaNoDrawing Then
                     ' DxfViewer is reached through Object, so its members are bound at run time
                     ' and a renamed member fails only when this line runs.
                     CObj(tMainForm).DxfViewer.ControlBox = False
@@ -353,7 +367,7 @@ Public Class frmFloat : Inherits System.Windows.Forms.Form
             Case KMGridType.NoGrid_DXFView
                 Me.Text = "episTree Design"
 
-                If frmPKMMain.AppType = ApplicationType.episTreeDesign OrElse frmPKMMain.AppType = ApplicationType.episTreeDrawing Then
+                If frmPKMMain.AppType = ApplicationType.brilaNoDesign OrElse frmPKMMain.AppType = ApplicationType.brilaNoDrawing Then
 
                     CObj(tMainForm).handleDxfLoadForm()
 

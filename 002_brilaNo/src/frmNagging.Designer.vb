@@ -29,7 +29,7 @@ Partial Class frmNagging
         '
         'PictureBox2
         '
-        Me.PictureBox2.Image = My.Resources.brilaNo_Splash
+        Me.PictureBox2.Image = My.Resources.episTree_Splash
         Me.PictureBox2.Location = New System.Drawing.Point(0, -1)
         Me.PictureBox2.Margin = New System.Windows.Forms.Padding(4)
         Me.PictureBox2.Name = "PictureBox2"

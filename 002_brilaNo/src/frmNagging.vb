@@ -13,8 +13,8 @@ Public Class frmNagging
         ' This must follow InitializeComponent, which creates PictureBox2 and sets the default
         ' splash.
         Select Case frmPKMMain.AppType
-            Case ApplicationType.evmeTra : PictureBox2.Image = My.Resources.evmeTra_Splash
-            Case Else : PictureBox2.Image = My.Resources.brilaNo_Splash
+            Case ApplicationType.evmeTra : PictureBox2.Image = My.Resources.episTreeU_Splash
+            Case Else : PictureBox2.Image = My.Resources.episTree_Splash
         End Select
 
         ' Add any initialization after the InitializeComponent() call.

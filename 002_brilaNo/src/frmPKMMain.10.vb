@@ -268,7 +268,7 @@ Partial Public Class frmPKMMain
     End Sub
 
     Private Sub splHorizontal_SplitterMoving(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles splHorizontal.SplitterMoving
-        If AppType = ApplicationType.episTreeDesign Or AppType = ApplicationType.episTreeDrawing Then
+        If AppType = ApplicationType.brilaNoDesign Or AppType = ApplicationType.brilaNoDrawing Then
             If CObj(Me).DxfViewer Is Nothing Then Exit Sub
             ' DxfViewer is reached through CObj, so the member is resolved at run time. It is only
             ' flagged once the splitter passes half of pnlMain's height.
@@ -284,7 +284,7 @@ Partial Public Class frmPKMMain
         ' This flag is set for the whole handler and cleared at the end, so the
         ' Splitter2/Splitter4 handlers leave the ratios alone while positions are reapplied here.
         bigHorisontalSplitterMoved = True
-        If AppType = ApplicationType.episTreeDesign Or AppType = ApplicationType.episTreeDrawing Then
+        If AppType = ApplicationType.brilaNoDesign Or AppType = ApplicationType.brilaNoDrawing Then
             If Not CObj(Me).DxfViewer Is Nothing Then
                 CObj(Me).DxfViewer.isMainSplitterMoving = False
                 CObj(Me).DxfViewer.invalidate()
@@ -492,7 +492,7 @@ Partial Public Class frmPKMMain
                 .TopMost = True
                 Select Case AppType
                     ' These application types get the smaller search window.
-                    Case ApplicationType.episTree, ApplicationType.episTreeU, ApplicationType.episTreeDrawing
+                    Case ApplicationType.brilaNo, ApplicationType.evmeTra, ApplicationType.brilaNoDrawing
                         .Width = 540
                         .Height = 150
                     Case Else

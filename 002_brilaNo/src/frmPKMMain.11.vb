@@ -118,7 +118,7 @@ Partial Public Class frmPKMMain
                 End If
                 ' The call is late bound through CObj and resolved at run time, so it is made only
                 ' for the Design and Drawing application types.
-                If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then CObj(Me).handleDxfCboIndexChange()
+                If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then CObj(Me).handleDxfCboIndexChange()
 
             Case " Doc View"
                 If lastLayoutSelection = cboLayout.SelectedItem Then Exit Sub
@@ -154,7 +154,7 @@ Partial Public Class frmPKMMain
                         End If
                     End If
                 End If
-                If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then CObj(Me).handleDxfCboIndexChange()
+                If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then CObj(Me).handleDxfCboIndexChange()
                 setLayoutView(" Doc View", "", "frmViewer", "", "", "frmRefFile", "")
                 formReportOpts = Nothing
                 CheckView(MMDocView)
@@ -202,7 +202,7 @@ Partial Public Class frmPKMMain
                 End If
 
                 setLayoutView(" Drawing View", "", "frmDxfView", "", "frmComments", "frmRefFile", "")
-                If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then
+                If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then
                     If CObj(Me).DxfViewer IsNot Nothing Then
                         ' Camera data saved with the current model is restored before zooming the
                         ' view to all.
@@ -257,14 +257,14 @@ Partial Public Class frmPKMMain
                 End If
                 setLayoutView(" Rule View", "frmDerivation", "frmComments", "frmRefFile", "", "", "")
                 formReportOpts = Nothing
-                If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then CObj(Me).handleDxfCboIndexChange()
+                If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then CObj(Me).handleDxfCboIndexChange()
                 CheckView(MMRuleView)
             Case Else
                 ' Unlisted layouts always run and always record the selection, with no repeat
                 ' guard.
                 lastLayoutSelection = CStr(cboLayout.SelectedItem)
                 CheckView(Nothing)
-                If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then CObj(Me).handleDxfCboIndexChange()
+                If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then CObj(Me).handleDxfCboIndexChange()
         End Select
         reselectTreeNode()
         If CurrentTreeDV IsNot Nothing Then
@@ -304,7 +304,7 @@ Partial Public Class frmPKMMain
             ' as "aexplore" rather than the executable name.
             If processName = "AOLExplorer" Then processName = "aexplore"
             If Process.GetProcessesByName(processName).Length = 0 Then  ' Start the browser if not active
-                Call ShellExecute(Me.Handle.ToInt32, "open", pathToDefaultBrowser.ToString, "", "", SW_NORMAL)
+                Call ShellExecute(Me.Handle.ToInt32, "open", pathToDefaultBrowser.ToString, "", "", SW_SHOWNORMAL)
             End If
             ' Wait for the window to pop up
             Dim sleepTime As Short = 100
@@ -331,7 +331,7 @@ Partial Public Class frmPKMMain
                         End If
                     End If
                     If ViewBrowser Then
-                        Call ShowWindow(ViewBrowser, SW_NORMAL)
+                        Call ShowWindow(ViewBrowser, SW_SHOWNORMAL)
                         ' display the browser to the right of the app
                         SetWindowPos(ViewBrowser, HWND_TOP, Me.Right + 1, Me.Top, 3 * Me.Width / 2 - 3, Me.Height, SWP_SHOWWINDOW)
                     End If
@@ -560,13 +560,13 @@ Partial Public Class frmPKMMain
             ' Only episTree and episTreeU have an example path; for the other types newModelPath
             ' stays Nothing when OpenPKM is called.
             Select Case AppType
-                Case ApplicationType.episTree
+                Case ApplicationType.brilaNo
                     newModelPath = System.AppDomain.CurrentDomain.BaseDirectory & "Examples\HR\HR Knowledge Tree.kmm"
-                Case ApplicationType.episTreeU
+                Case ApplicationType.evmeTra
                     newModelPath = System.AppDomain.CurrentDomain.BaseDirectory & "Examples\Global Warming\globalWarming.kmm"
-                Case ApplicationType.episTreePro
-                Case ApplicationType.episTreeDesign
-                Case ApplicationType.episTreeDrawing
+                Case ApplicationType.brilaNoPro
+                Case ApplicationType.brilaNoDesign
+                Case ApplicationType.brilaNoDrawing
             End Select
 
             OpenPKM(newModelPath)

@@ -34,13 +34,13 @@ Partial Public Class frmPKMMain
         Try
             ' Only the episTree and episTreeU editions assign a path here.
             Select Case AppType
-                Case ApplicationType.episTree
+                Case ApplicationType.brilaNo
                     fileToOpen = System.AppDomain.CurrentDomain.BaseDirectory & "Examples\Manage a Project\Sample Project.kmm"
-                Case ApplicationType.episTreeU
+                Case ApplicationType.evmeTra
                     fileToOpen = System.AppDomain.CurrentDomain.BaseDirectory & "Examples\Business Core Class\BusinessClass.kmm"
-                Case ApplicationType.episTreePro
-                Case ApplicationType.episTreeDesign
-                Case ApplicationType.episTreeDrawing
+                Case ApplicationType.brilaNoPro
+                Case ApplicationType.brilaNoDesign
+                Case ApplicationType.brilaNoDrawing
             End Select
             ' Any exception from opening ends in the handler below and is reported as a missing
             ' file, whatever the real cause. MarkSaved runs only if OpenPKM returns without
@@ -60,13 +60,13 @@ Partial Public Class frmPKMMain
         Dim fileToOpen As String
         Try
             Select Case AppType
-                Case ApplicationType.episTree
+                Case ApplicationType.brilaNo
                     fileToOpen = System.AppDomain.CurrentDomain.BaseDirectory & ""
-                Case ApplicationType.episTreeU
+                Case ApplicationType.evmeTra
                     fileToOpen = System.AppDomain.CurrentDomain.BaseDirectory & "Examples\JFK Assignment\JFK Assignment.kmm"
-                Case ApplicationType.episTreePro
-                Case ApplicationType.episTreeDesign
-                Case ApplicationType.episTreeDrawing
+                Case ApplicationType.brilaNoPro
+                Case ApplicationType.brilaNoDesign
+                Case ApplicationType.brilaNoDrawing
             End Select
             OpenPKM(fileToOpen)
 
@@ -83,13 +83,13 @@ Partial Public Class frmPKMMain
         Dim fileToOpen As String
         Try
             Select Case AppType
-                Case ApplicationType.episTree
+                Case ApplicationType.brilaNo
                     fileToOpen = System.AppDomain.CurrentDomain.BaseDirectory & ""
-                Case ApplicationType.episTreeU
+                Case ApplicationType.evmeTra
                     fileToOpen = ""
-                Case ApplicationType.episTreePro
-                Case ApplicationType.episTreeDesign
-                Case ApplicationType.episTreeDrawing
+                Case ApplicationType.brilaNoPro
+                Case ApplicationType.brilaNoDesign
+                Case ApplicationType.brilaNoDrawing
             End Select
             OpenPKM(fileToOpen)
 
@@ -396,7 +396,7 @@ Partial Public Class frmPKMMain
         deleteDataviewObject()
         ' Members are bound late through CObj(Me), so a missing timer member fails only at run
         ' time, in these two editions.
-        If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then
+        If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then
             Call CObj(Me).tmrGetNotesAndFilesSetup()
             Call CObj(Me).tmrGetNotesAndFiles.Start()
         End If

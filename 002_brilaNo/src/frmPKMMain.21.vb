@@ -334,7 +334,7 @@ Found2:
                                     ' Only the design and drawing applications keep a DXF order
                                     ' that follows the entity order. The call goes through CObj
                                     ' and is resolved at run time, which Option Strict Off allows.
-                                    If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then
+                                    If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then
                                         CObj(MainForm).handleDxfChangeOrder(TreeViewDataView.SelectedNode)
                                     End If
 
@@ -688,7 +688,7 @@ getOnOutOfIt3:
         Me.InsertItem(GetType(KMEntAttribute), False)
 
 
-        If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then
+        If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then
 
             ' Late bound through CObj. The setup runs before the timer is started, so the first
             ' tick finds it ready.

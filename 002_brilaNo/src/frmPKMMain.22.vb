@@ -16,7 +16,7 @@ Partial Public Class frmPKMMain
 
 #Region "Insert Item"
 
-    Friend Sub InsertEntity() Handles CMInsertEntity.Click, MMInsertEntity.Click
+    Friend Sub InsertEntity()
 
 
         ' The InputBox is shown between frmTopOff and frmTopOn, so keep this pair balanced around

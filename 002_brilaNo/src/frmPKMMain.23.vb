@@ -561,6 +561,28 @@ Partial Public Class frmPKMMain
 #End Region
 #End Region
 
+#Region "File>Bundle"
+
+    Private Sub BundleToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BundleToolStripMenuItem.Click
+        ' The bundle goes into a new folder under the folder the user picks; a model that was
+        ' never saved has no file to bundle yet.
+        If CurrentPKM Is Nothing OrElse CurrentPKM.URI Is Nothing Then
+            MsgBox("Save the model before bundling it.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
+        Try
+            Dim dlg As New FolderBrowserDialog
+            dlg.Description = "Select the folder for the bundle"
+            If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                BundlePkm(CurrentPKM, dlg.SelectedPath)
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+#End Region
+
 #Region "File>Unbundle"
 
     Private Sub UnbundleToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UnbundleToolStripMenuItem.Click

@@ -350,7 +350,7 @@ Partial Public Class frmPKMMain
             Dim nfn As String, s As String
 
             Do While True
-                Dim dialog2 As New BrilaNoInputBox
+                Dim dialog2 As New EpisTreeInputBox
                 Dim fileName As String = Path.GetFileName(doc)
                 nfn = dialog2.GetInput(doc + " is already in use or is read-only." + ControlChars.NewLine + _
                                       ControlChars.NewLine + _

@@ -238,7 +238,7 @@ Partial Public Class frmPKMMain
             ' below do not accumulate across opens.
             OpenFileDialog1.Filter = "episTree files (*.kmm)|*.kmm|episTree bundle files (*.kmb)|*.kmb"
             'issue 1811
-            If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then
+            If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then
                 OpenFileDialog1.Filter &= "|AutoCad dxf files (*.dxf)|*.dxf"
                 OpenFileDialog1.Filter &= "|Graphics files(*.jpg, *.gif, *.bmp, *.png, *.tif)|*.jpg;*.gif; *.bmp; *.png; *.tif"
             End If
@@ -282,7 +282,7 @@ Partial Public Class frmPKMMain
             ' Outside the design and drawing apps the filter never offers these types, but a typed
             ' name can still get here. It then falls through to OpenPKM, which rejects anything
             ' not ending in ".kmm".
-            If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then
+            If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then
                 'check first
                 If TabControl1.TabPages.Count = 1 AndAlso TabControl1.TabPages(0).Text = "KMM1" AndAlso CurrentPKM.PropertyList.Item(3).Value <> "Save" Then
                     If isNewPKM() Then
@@ -450,7 +450,7 @@ notDxfEtc:
             LoadPKMDocument(filePath, False)
 
             Try
-                If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then
+                If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then
                     If TabControl1.SelectedIndex = 0 AndAlso TabControl1.TabCount = 1 Then
                         ' Late-bound like OpenDxf, and any failure here is swallowed so the model
                         ' just loaded stays open.
@@ -479,7 +479,7 @@ notDxfEtc:
             End If
             frmTopOn()
         End If
-        If AppType > 1 AndAlso AppType <> ApplicationType.episTreeU Then 'layerb
+        If AppType > 1 AndAlso AppType <> ApplicationType.evmeTra Then 'layerb
             updateDomainAttributeValues(filePath)
         End If
 

@@ -301,17 +301,17 @@ Partial Public Class frmPKMMain
             Dim myAppName As String
             ' If AppType matches none of these cases, myAppName stays Nothing.
             Select Case AppType
-                Case Is = ApplicationType.episTree
+                Case Is = ApplicationType.brilaNo
                     myAppName = "epis001"
-                Case Is = ApplicationType.episTreeU
+                Case Is = ApplicationType.evmeTra
                     myAppName = "episU001"
-                Case Is = ApplicationType.episTreePro
+                Case Is = ApplicationType.brilaNoPro
                     myAppName = "episP001"
-                Case Is = ApplicationType.episTreeDesign
+                Case Is = ApplicationType.brilaNoDesign
                     myAppName = "episD001"
-                Case Is = ApplicationType.episTreeDrawing
+                Case Is = ApplicationType.brilaNoDrawing
                     myAppName = "episDR01"
-                Case Is = ApplicationType.episTreeWbs
+                Case Is = ApplicationType.brilaNoWbs
                     myAppName = "episW001"
             End Select
 
@@ -429,8 +429,8 @@ Partial Public Class frmPKMMain
                 End If
                 TabControl1.SelectedTab.Name = myFilename
                 TabControl1.SelectedTab.Text = myFilename
-                If AppType = ApplicationType.episTreeDesign _
-                    OrElse AppType = ApplicationType.episTreeDrawing Then
+                If AppType = ApplicationType.brilaNoDesign _
+                    OrElse AppType = ApplicationType.brilaNoDrawing Then
                     If CurrentPKM.dxfEntity.Data <> "" Then
                         CObj(Me).DxfViewer.Name = myFilename
                         CObj(Me).DxfViewer.Text = "Drawing Viewer - " & myFilename
@@ -496,17 +496,17 @@ Partial Public Class frmPKMMain
             End If
             Dim myAppName As String
             Select Case AppType
-                Case Is = ApplicationType.episTree
+                Case Is = ApplicationType.brilaNo
                     myAppName = "epis001"
-                Case Is = ApplicationType.episTreeU
+                Case Is = ApplicationType.evmeTra
                     myAppName = "episU001"
-                Case Is = ApplicationType.episTreePro
+                Case Is = ApplicationType.brilaNoPro
                     myAppName = "episP001"
-                Case Is = ApplicationType.episTreeDesign
+                Case Is = ApplicationType.brilaNoDesign
                     myAppName = "episD001"
-                Case Is = ApplicationType.episTreeDrawing
+                Case Is = ApplicationType.brilaNoDrawing
                     myAppName = "episDR01"
-                Case Is = ApplicationType.episTreeWbs
+                Case Is = ApplicationType.brilaNoWbs
                     myAppName = "episW001"
             End Select
             Dim frmnag As New frmNagging(myDaysLeft, myAppName, Me)

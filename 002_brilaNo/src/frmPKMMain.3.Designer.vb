@@ -383,21 +383,25 @@ Partial Public Class frmPKMMain
         'MMRFile1
         '
         Me.MMRFile1.Name = "MMRFile1"
+        Me.MMRFile1.Text = ""
         Me.MMRFile1.Size = New System.Drawing.Size(78, 22)
         '
         'MMRFile2
         '
         Me.MMRFile2.Name = "MMRFile2"
+        Me.MMRFile2.Text = ""
         Me.MMRFile2.Size = New System.Drawing.Size(78, 22)
         '
         'MMRFile3
         '
         Me.MMRFile3.Name = "MMRFile3"
+        Me.MMRFile3.Text = ""
         Me.MMRFile3.Size = New System.Drawing.Size(78, 22)
         '
         'MMRFile4
         '
         Me.MMRFile4.Name = "MMRFile4"
+        Me.MMRFile4.Text = ""
         Me.MMRFile4.Size = New System.Drawing.Size(78, 22)
         '
         'MenuItem5
@@ -2316,7 +2320,7 @@ Partial Public Class frmPKMMain
     Friend WithEvents tmrSave As System.Windows.Forms.Timer
     Private WithEvents pnlSBar As System.Windows.Forms.Panel
     Private WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
-    Private WithEvents StatusBar1 As System.Windows.Forms.StatusBar
+    Friend WithEvents StatusBar1 As System.Windows.Forms.StatusBar
     Private WithEvents Entity As System.Windows.Forms.StatusBarPanel
     Private WithEvents Attribute As System.Windows.Forms.StatusBarPanel
     Private WithEvents Derivation As System.Windows.Forms.StatusBarPanel
@@ -2324,24 +2328,24 @@ Partial Public Class frmPKMMain
     Private WithEvents Progress As System.Windows.Forms.StatusBarPanel
     Private WithEvents pnlMain As System.Windows.Forms.Panel
     Private WithEvents pnlRight As System.Windows.Forms.Panel
-    Private WithEvents pnlTopRightMid As System.Windows.Forms.Panel
+    Friend WithEvents pnlTopRightMid As System.Windows.Forms.Panel
     Private WithEvents Splitter4 As System.Windows.Forms.Splitter
-    Private WithEvents pnlTopRightLower As System.Windows.Forms.Panel
+    Friend WithEvents pnlTopRightLower As System.Windows.Forms.Panel
     Private WithEvents Splitter2 As System.Windows.Forms.Splitter
-    Private WithEvents pnlTopRightUpper As System.Windows.Forms.Panel
+    Friend WithEvents pnlTopRightUpper As System.Windows.Forms.Panel
     Private WithEvents splTopVertical As System.Windows.Forms.Splitter
     Private WithEvents pnlPKM As System.Windows.Forms.Panel
     Private WithEvents pnlPKMTV As System.Windows.Forms.Panel
-    Private WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
     Private WithEvents TabPage1 As System.Windows.Forms.TabPage
     Private WithEvents ValueView1 As brilaNo.ValueView
     Private WithEvents TabToolStrip As System.Windows.Forms.ToolStrip
-    Private WithEvents TreeToolStripLabel As System.Windows.Forms.ToolStripDropDownButton
-    Private WithEvents ViewAttributesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents ViewFixedItemsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents ViewLocalsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents ViewGlobalsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents ViewFixedValuesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TreeToolStripLabel As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ViewAttributesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewFixedItemsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewLocalsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewGlobalsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewFixedValuesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents ViewAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents HideAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
@@ -2352,15 +2356,15 @@ Partial Public Class frmPKMMain
     Private WithEvents TreeView1 As System.Windows.Forms.TreeView
     Private WithEvents splHorizontal As System.Windows.Forms.Splitter
     Private WithEvents pnlBottom As System.Windows.Forms.Panel
-    Private WithEvents pnlBottomMid As System.Windows.Forms.Panel
+    Friend WithEvents pnlBottomMid As System.Windows.Forms.Panel
     Private WithEvents Splitter1 As System.Windows.Forms.Splitter
-    Private WithEvents pnlBottomRight As System.Windows.Forms.Panel
+    Friend WithEvents pnlBottomRight As System.Windows.Forms.Panel
     Private WithEvents Splitter3 As System.Windows.Forms.Splitter
-    Private WithEvents pnlBottomLeft As System.Windows.Forms.Panel
+    Friend WithEvents pnlBottomLeft As System.Windows.Forms.Panel
     Private WithEvents pnlTaskPane As System.Windows.Forms.Panel
     Private WithEvents pnlTaskPaneHeader As System.Windows.Forms.Panel
     Private WithEvents tsTaskPane As System.Windows.Forms.ToolStrip
-    Private WithEvents cmdCloseTaskPane As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdCloseTaskPane As System.Windows.Forms.ToolStripButton
     Private WithEvents TaskPaneStripSplitButton As System.Windows.Forms.ToolStripDropDownButton
     Private WithEvents GettingStartedToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents ReportsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -2369,31 +2373,31 @@ Partial Public Class frmPKMMain
     Private WithEvents pnlBase As System.Windows.Forms.Panel
     Private WithEvents splTaskPane As System.Windows.Forms.Splitter
     Private WithEvents ToolBar1 As System.Windows.Forms.ToolStrip
-    Private WithEvents NewToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents OpenToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents SaveToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents SaveAllToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents NewToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents OpenToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveAllToolStripButton As System.Windows.Forms.ToolStripButton
     Private WithEvents toolStripSeparator As System.Windows.Forms.ToolStripSeparator
-    Private WithEvents CutToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents CopyToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents PasteToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents CutToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents CopyToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PasteToolStripButton As System.Windows.Forms.ToolStripButton
     Private WithEvents toolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
-    Private WithEvents UndoToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents UndoToolStripButton As System.Windows.Forms.ToolStripButton
     Private WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
-    Private WithEvents DeleteToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents UpToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents DownToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents LeftToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents RightToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents ExpandToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents CollapseToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents SearchToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents DeleteToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents UpToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents DownToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LeftToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents RightToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExpandToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents CollapseToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SearchToolStripButton As System.Windows.Forms.ToolStripButton
     Private WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
     Private WithEvents RefreshToolStripButton As System.Windows.Forms.ToolStripButton
     Private WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
     Private WithEvents HelpToolStripButton As System.Windows.Forms.ToolStripButton
-    Private WithEvents cmdClose As System.Windows.Forms.ToolStripButton
-    Private WithEvents cboLayout As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents cmdClose As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cboLayout As System.Windows.Forms.ToolStripComboBox
     Private WithEvents ToolStripContainer1 As System.Windows.Forms.ToolStripContainer
     Private WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents ImportSketchToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -63,35 +63,35 @@ Partial Public Class frmPKMMain
         ' tv is set to episTreeU for the basic editions (episTree, anything below it, and
         ' episTreeU) and to one past episTreeU for every other edition. The bitwise tests
         ' below turn this into a visibility flag.
-        If AppType <= ApplicationType.episTree OrElse AppType = ApplicationType.episTreeU Then
+        If AppType <= ApplicationType.brilaNo OrElse AppType = ApplicationType.evmeTra Then
 
-            tv = ApplicationType.episTreeU
+            tv = ApplicationType.evmeTra
         Else
-            tv = ApplicationType.episTreeU + 1 'i.e. none of the above
+            tv = ApplicationType.evmeTra + 1 'i.e. none of the above
         End If
 
         'View Menu
-        ViewAllToolStripMenuItem.Visible = tv And Not ApplicationType.episTreeU
-        MMShowAll.Visible = tv And Not ApplicationType.episTreeU
-        HideAllToolStripMenuItem.Visible = tv And Not ApplicationType.episTreeU
-        MMHideAll.Visible = tv And Not ApplicationType.episTreeU
+        ViewAllToolStripMenuItem.Visible = tv And Not ApplicationType.evmeTra
+        MMShowAll.Visible = tv And Not ApplicationType.evmeTra
+        HideAllToolStripMenuItem.Visible = tv And Not ApplicationType.evmeTra
+        MMHideAll.Visible = tv And Not ApplicationType.evmeTra
 
         ' Fixed values and attributes are hidden only for episTreeU, unlike the items above,
         ' which episTree also loses.
-        ViewFixedValuesToolStripMenuItem.Visible = AppType <> ApplicationType.episTreeU
-        MMTreeViewFixedValues.Visible = AppType <> ApplicationType.episTreeU
+        ViewFixedValuesToolStripMenuItem.Visible = AppType <> ApplicationType.evmeTra
+        MMTreeViewFixedValues.Visible = AppType <> ApplicationType.evmeTra
 
-        ViewAttributesToolStripMenuItem.Visible = AppType <> ApplicationType.episTreeU
-        MMTreeViewAttributes.Visible = AppType <> ApplicationType.episTreeU
+        ViewAttributesToolStripMenuItem.Visible = AppType <> ApplicationType.evmeTra
+        MMTreeViewAttributes.Visible = AppType <> ApplicationType.evmeTra
 
-        ViewGlobalsToolStripMenuItem.Visible = tv And Not ApplicationType.episTreeU
-        MMTreeViewGlobals.Visible = tv And Not ApplicationType.episTreeU
+        ViewGlobalsToolStripMenuItem.Visible = tv And Not ApplicationType.evmeTra
+        MMTreeViewGlobals.Visible = tv And Not ApplicationType.evmeTra
 
-        ViewLocalsToolStripMenuItem.Visible = tv And Not ApplicationType.episTreeU
-        MMTreeViewLocals.Visible = tv And Not ApplicationType.episTreeU
+        ViewLocalsToolStripMenuItem.Visible = tv And Not ApplicationType.evmeTra
+        MMTreeViewLocals.Visible = tv And Not ApplicationType.evmeTra
 
         Select Case AppType
-            Case ApplicationType.episTreeU
+            Case ApplicationType.evmeTra
                 MMImport.Visible = False
                 MenuItem44.Visible = False
                 MMInsertAttribute.Visible = False
@@ -131,7 +131,7 @@ Partial Public Class frmPKMMain
                 TreeToolStripLabel.ShowDropDownArrow = False
             ' episTree keeps Insert Attribute and the attribute summary report, which
             ' episTreeU loses. It is the only edition here that hides the drawing menu.
-            Case ApplicationType.episTree
+            Case ApplicationType.brilaNo
                 MMImport.Visible = False
                 MenuItem44.Visible = False
                 MMInsertDExpression.Visible = False
@@ -157,9 +157,9 @@ Partial Public Class frmPKMMain
                 MenuItem64.Visible = False
                 CMDefineGlobalVariable.Visible = False
                 DrawingToolStripMenuItem.Visible = False
-            Case ApplicationType.episTreePro
+            Case ApplicationType.brilaNoPro
                 MMexchInteractions.Visible = False
-            Case ApplicationType.episTreeDrawing
+            Case ApplicationType.brilaNoDrawing
                 MMexchInteractions.Visible = False
                 MMImport.Visible = False
                 MMinsertAlert.Visible = False
@@ -283,7 +283,7 @@ Partial Public Class frmPKMMain
         MyBase.Dispose(disposing)
     End Sub
 
-    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Dim sDatabase As String
 
 
@@ -291,7 +291,7 @@ Partial Public Class frmPKMMain
         ' below.
         inExit = True
 
-        If AppType = ApplicationType.episTreeDesign OrElse AppType = ApplicationType.episTreeDrawing Then
+        If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then
             ' DxfViewer is reached late-bound through CObj(Me) and is resolved at run time.
             If Not CObj(Me).DxfViewer Is Nothing Then
                 CObj(Me).DxfViewer.spriteList = Nothing
@@ -450,17 +450,17 @@ Partial Public Class frmPKMMain
             ' Each edition maps to its own licence database name. An edition not listed leaves
             ' sDatabase as Nothing.
             Select Case AppType
-                Case ApplicationType.episTree
+                Case ApplicationType.brilaNo
                     sDatabase = "epis001"
-                Case ApplicationType.episTreeU
+                Case ApplicationType.evmeTra
                     sDatabase = "episU001"
-                Case ApplicationType.episTreePro
+                Case ApplicationType.brilaNoPro
                     sDatabase = "episP001"
-                Case ApplicationType.episTreeDesign
+                Case ApplicationType.brilaNoDesign
                     sDatabase = "episD001"
-                Case ApplicationType.episTreeDrawing
+                Case ApplicationType.brilaNoDrawing
                     sDatabase = "episDR01"
-                Case ApplicationType.episTreeWbs
+                Case ApplicationType.brilaNoWbs
                     sDatabase = "episW001"
             End Select
 

@@ -22,7 +22,7 @@ Partial Public Class frmPKMMain
 
 #Region "Form Events"
 
-    Private Sub frmPKMMain_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmPKMMain_ResizeBegin(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeBegin
         ' Record the docked notes grid width before the drag so ResizeEnd can put it back if the
         ' resize squeezes it too far.
         oNoteGridWidth = NoteGridWidth()
@@ -35,14 +35,14 @@ Partial Public Class frmPKMMain
     Private Function NoteGridWidth() As Integer
         Dim iWidth As Integer
         iWidth = -1
-        If Not (frmComments Is Nothing) AndAlso frmComments.isDocked() Then
+        If Not (frmComments Is Nothing) AndAlso frmComments.isDocked Then
             iWidth = frmComments.flexGrid.Width
         End If
         Return iWidth
     End Function
 
-    Private Sub frmPKMMain_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
-        If Not (frmComments Is Nothing) AndAlso frmComments.isDocked() Then
+    Private Sub frmPKMMain_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
+        If Not (frmComments Is Nothing) AndAlso frmComments.isDocked Then
             ' Restores the width saved at ResizeBegin when less than 150 pixels are left beyond
             ' column 0. For example, a grid 300 wide with column 0 at 200 leaves 100, so the old
             ' width is put back.
@@ -62,7 +62,7 @@ Partial Public Class frmPKMMain
         End If
     End Sub
 
-    Private Sub frmPKMMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmPKMMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' The licence check runs on Shown, so the main window is already on screen when the trial
         ' dialog opens.
         VerifyLicensing()
@@ -121,24 +121,24 @@ Partial Public Class frmPKMMain
             If Not isLocal Then
                 Dim appPath As String = Application.StartupPath
                 Select Case AppType
-                    Case ApplicationType.episTree
+                    Case ApplicationType.brilaNo
                         sRecentFile1 = appPath + "\Examples\HR\HR Knowledge Tree.kmm"
                         sRecentFile2 = appPath + "\Examples\Manage a Project\Sample Project.kmm"
                         SetRecentFilesMenu()
                         Exit Sub
-                    Case ApplicationType.episTreeU
+                    Case ApplicationType.evmeTra
                         sRecentFile1 = appPath + "\Examples\Global Warming\globalWarming.kmm"
                         sRecentFile2 = appPath + "\Examples\Business Core Class\BusinessClass.kmm"
                         sRecentFile3 = appPath + "\Examples\JFK Assignment\JFK Assignment.kmm"
                         SetRecentFilesMenu()
                         Exit Sub
-                    Case ApplicationType.episTreePro
+                    Case ApplicationType.brilaNoPro
                         Exit Sub
-                    Case ApplicationType.episTreeDesign
+                    Case ApplicationType.brilaNoDesign
                         Exit Sub
-                    Case ApplicationType.episTreeDrawing
+                    Case ApplicationType.brilaNoDrawing
                         Exit Sub
-                    Case ApplicationType.episTreeWbs
+                    Case ApplicationType.brilaNoWbs
                         Exit Sub
                     Case Else
                         Exit Sub
@@ -202,17 +202,17 @@ Partial Public Class frmPKMMain
         Dim results As Boolean
 
         Select Case AppType
-            Case ApplicationType.episTree
+            Case ApplicationType.brilaNo
                 reg = "epis001"
-            Case ApplicationType.episTreeU
+            Case ApplicationType.evmeTra
                 reg = "episU001"
-            Case ApplicationType.episTreePro
+            Case ApplicationType.brilaNoPro
                 reg = "episP001"
-            Case ApplicationType.episTreeDesign
+            Case ApplicationType.brilaNoDesign
                 reg = "episD001"
-            Case ApplicationType.episTreeDrawing
+            Case ApplicationType.brilaNoDrawing
                 reg = "episDR01"
-            Case ApplicationType.episTreeWbs
+            Case ApplicationType.brilaNoWbs
                 reg = "episW001"
         End Select
 
@@ -349,7 +349,7 @@ Partial Public Class frmPKMMain
         ShowGettingStarted()
     End Sub
 
-    Private Sub frmPKMMain_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmPKMMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         inLoad = True
 
         ' A new document is created and the panels loaded only when the program was started with
@@ -380,7 +380,7 @@ Partial Public Class frmPKMMain
         tmrTips.Enabled = True
 
         Select Case AppType
-            Case ApplicationType.episTree
+            Case ApplicationType.brilaNo
                 Text = MessageTitle
                 MMExample1.Text = "HR Knowledge Tree"
                 MMExample1.Visible = True
@@ -394,7 +394,7 @@ Partial Public Class frmPKMMain
                 MMExample4.Visible = False
 
 
-            Case ApplicationType.episTreeU
+            Case ApplicationType.evmeTra
                 Text = "episTree U"
 
                 MMExample1.Text = "Global Warming"
@@ -409,15 +409,15 @@ Partial Public Class frmPKMMain
                 MMExample4.Text = ""
                 MMExample4.Visible = False
 
-            Case ApplicationType.episTreePro
+            Case ApplicationType.brilaNoPro
                 Text = "episTree Pro"
 
-            Case ApplicationType.episTreeDesign
+            Case ApplicationType.brilaNoDesign
                 Text = "episTree Design"
 
-            Case ApplicationType.episTreeDrawing
+            Case ApplicationType.brilaNoDrawing
                 Text = "episTree Drawing"
-            Case ApplicationType.episTreeWbs
+            Case ApplicationType.brilaNoWbs
                 Text = "episTree WBS"
         End Select
 
@@ -464,7 +464,7 @@ Partial Public Class frmPKMMain
         Me.cboLayout.Items.Add(New String(CType(" Doc View", Char())))
 
         'Drawing
-        If (AppType = ApplicationType.episTreeDrawing) Or (AppType = ApplicationType.episTreeDesign) Then
+        If (AppType = ApplicationType.brilaNoDrawing) Or (AppType = ApplicationType.brilaNoDesign) Then
             Me.cboLayout.Items.Add(New String(CType(" Drawing View", Char())))
         End If
 
@@ -473,7 +473,7 @@ Partial Public Class frmPKMMain
         Select Case AppType
             ' episTree and episTreeU get no Rule View. The order is Info, Doc, Drawing (only for
             ' Drawing and Design), Browser, Rule, Custom.
-            Case ApplicationType.episTree, ApplicationType.episTreeU
+            Case ApplicationType.brilaNo, ApplicationType.evmeTra
                 'will do something special for these if you want.
             Case Else
                 Me.cboLayout.Items.Add(New String(CType(" Rule View", Char())))
@@ -507,7 +507,11 @@ Partial Public Class frmPKMMain
 
         ' This step is skipped when the OS name contains "Vista".
         If (Not osInfo.OsName.ToString.Contains("Vista")) Then
-            Process.GetCurrentProcess().MinWorkingSet = CType(1, System.IntPtr)
+            ' As in OpenPKM, a system that refuses the working-set change is ignored.
+            Try
+                Process.GetCurrentProcess().MinWorkingSet = CType(1, System.IntPtr)
+            Catch ex As Exception
+            End Try
         End If
 
     End Sub

@@ -21,7 +21,6 @@ Partial Public Class frmPKMMain
 
 #Region "Global Variables"
 
-    Public Shared Property MainForm As frmPKMMain
 
 #End Region
 
@@ -46,7 +45,7 @@ Partial Public Class frmPKMMain
             ' every load build a new tree instead of reusing the existing one. An empty tab throws
             ' here, and the catch below reports it.
             Select Case TabControl1.SelectedTab.Controls(0).GetType.ToString
-                Case "episTree.PKMTreeView"
+                Case "brilaNo.PKMTreeView"
                     CurrentTree = CType(TabControl1.SelectedTab.Controls(0), PKMTreeView)
                     CurrentTree.Nodes.Clear()
                 Case Else

@@ -11,7 +11,7 @@ Partial Public Class frmPKMMain
     ''' </summary>
     Public Sub AddToDock(ByVal frm As Form, ByVal dockPanel As Panel)
 
-        If AppType = ApplicationType.episTreeDesign Or AppType = ApplicationType.episTreeDrawing Then
+        If AppType = ApplicationType.brilaNoDesign Or AppType = ApplicationType.brilaNoDrawing Then
             If DxfViewer IsNot Nothing Then
                 DxfViewer.isDocking = True
             End If
@@ -21,7 +21,7 @@ Partial Public Class frmPKMMain
         Dim frmF As frmFloat = frm
         frmF.tmrDock.Stop()
         AddingToDockFlag = True
-        If AppType = ApplicationType.episTreeDesign Or AppType = ApplicationType.episTreeDrawing Then
+        If AppType = ApplicationType.brilaNoDesign Or AppType = ApplicationType.brilaNoDrawing Then
             If DxfViewer IsNot Nothing Then
                 DxfViewer.isDocking = True
             End If
@@ -56,7 +56,7 @@ Partial Public Class frmPKMMain
         If CurrentPKM Is Nothing Then Exit Sub
         If CurrentTree Is Nothing Then Exit Sub
 
-        If sType = "episTree.frmSearch" Then
+        If sType = "brilaNo.frmSearch" Then
             Dim sForm As frmSearch = ctl
             sForm.isDocked = True
             sForm.btnFTCancel.Visible = False
@@ -80,7 +80,7 @@ Partial Public Class frmPKMMain
             ' not dispose the docked control.
             frm.Close()
 
-        ElseIf sType = "episTree.frmViewer" Then
+        ElseIf sType = "brilaNo.frmViewer" Then
             Dim vForm As frmViewer = ctl
             vForm.isDocked = True
             AddFileViewerFormToDock(frm, vForm, vForm.dummyPanel, dockPanel)
@@ -88,20 +88,20 @@ Partial Public Class frmPKMMain
             frm.TopLevel = False
             frm.Close()
 
-        ElseIf sType = "episTree.frmReportOptions" Then
+        ElseIf sType = "brilaNo.frmReportOptions" Then
             Dim rForm As frmReportOptions = ctl
             rForm.isDocked = True
             AddNonGridFormToDock(frm, rForm, rForm.tctlReportOptions, dockPanel)
             frm.Close()
 
-        ElseIf sType = "episTree.frmAlertMgr" Then
+        ElseIf sType = "brilaNo.frmAlertMgr" Then
             Dim aForm As frmAlertMgr = ctl
             aForm.isDocked = True
             AddNonGridFormToDock(frm, aForm, aForm.C1FlexGrid1, dockPanel)
             frm.Close()
 
         ElseIf sType.ToUpper = "KMDXFLIB.DXFVIEW" Then
-            If AppType = ApplicationType.episTreeDesign Or AppType = ApplicationType.episTreeDrawing Then
+            If AppType = ApplicationType.brilaNoDesign Or AppType = ApplicationType.brilaNoDrawing Then
                 Call Me.handleDxfAddTodock(ctl, frm, dockPanel)
             End If
         Else
@@ -158,7 +158,7 @@ Partial Public Class frmPKMMain
         If loadingPanels = False Then ResizePanels(pnlRight, True)
         If loadingPanels = False Then ResizePanels(pnlBottom, True)
 
-        If sType = "episTree.frmViewer" Then
+        If sType = "brilaNo.frmViewer" Then
             If formView.isDocked = True Then
                 If formView.tbcConsole IsNot Nothing Then
                     If formView.tbcConsole.TabCount > 0 Then 'test Is required, otherwise a System.NullReferenceException is thrown.
@@ -235,7 +235,7 @@ Partial Public Class frmPKMMain
         Dim sType As String = source.GetType().ToString
         Try
             Select Case sType
-                Case "episTree.pnlGrid"
+                Case "brilaNo.pnlGrid"
                     Select Case source.tKMGT
                         Case Is = KMGridType.KMAttGrid
                             Call setUserLayoutProperties(PropNum, "frmAtt")
@@ -250,13 +250,13 @@ Partial Public Class frmPKMMain
                         Case Is = KMGridType.KMLocalGrid
                             Call setUserLayoutProperties(PropNum, "frmLocal")
                     End Select
-                Case "episTree.frmSearch"
+                Case "brilaNo.frmSearch"
                     Call setUserLayoutProperties(PropNum, "frmSearch")
-                Case "episTree.frmViewer"
+                Case "brilaNo.frmViewer"
                     Call setUserLayoutProperties(PropNum, "frmViewer")
-                Case "episTree.frmReportOptions"
+                Case "brilaNo.frmReportOptions"
                     Call setUserLayoutProperties(PropNum, "frmReportOptions")
-                Case "episTree.frmAlertMgr"
+                Case "brilaNo.frmAlertMgr"
                     Call setUserLayoutProperties(PropNum, "frmAlertMgr")
                 Case "KmDxfLib.DxfView"
                     Call setUserLayoutProperties(PropNum, "frmDxfView")
@@ -308,7 +308,7 @@ Partial Public Class frmPKMMain
         ' The layout is forced before the alert splitter is read, so the check sees the docked
         ' size.
         SourceControl.performlayout()
-        If sType = "episTree.frmAlertMgr" Then
+        If sType = "brilaNo.frmAlertMgr" Then
             Dim frmf As frmFloat = frm
             ' frm must be a frmFloat with formAlert. When the splitter position is over 60, the
             ' message group's height is capped at 60.

@@ -15,7 +15,7 @@ Partial Public Class frmPKMMain
     ''' </summary>
     Private Sub TabControl1_beforeSelectedIndexChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles TabControl1.Selecting
         Try
-            If AppType = ApplicationType.episTreeDesign Or AppType = ApplicationType.episTreeDrawing Then
+            If AppType = ApplicationType.brilaNoDesign Or AppType = ApplicationType.brilaNoDrawing Then
                 If TabControl1.SelectedIndex > -1 Then
                     ' The call is late-bound on CObj(Me), so it is resolved only at run time; any
                     ' exception from it, including a missing member, is swallowed by the empty
@@ -26,7 +26,7 @@ Partial Public Class frmPKMMain
         Catch ex As Exception
         End Try
 
-        If TreeViewDataViewGlobals.Visible Then
+        If TreeViewDataViewGlobals IsNot Nothing AndAlso TreeViewDataViewGlobals.Visible Then
             Dim lNode As TreeNode
             lNode = TreeViewDataViewGlobals.SelectedNode
             ' Assigning the node that is already selected raises no selection event, so clearing
@@ -49,7 +49,7 @@ Partial Public Class frmPKMMain
         If TabControl1.SelectedIndex > -1 Then displayDataView()
         If Not CurrentTreeDV Is Nothing Then
             CurrentTreeDV.Focus()
-            If AppType = ApplicationType.episTreeDesign Or AppType = ApplicationType.episTreeDrawing Then
+            If AppType = ApplicationType.brilaNoDesign Or AppType = ApplicationType.brilaNoDrawing Then
                 If TabControl1.SelectedIndex > -1 AndAlso Not CurrentTreeDV.SelectedNode Is Nothing Then
                     CurrentTreeDV.SelectedNode.BackColor = MainForm.lightSelectColor
                 End If
@@ -61,7 +61,7 @@ Partial Public Class frmPKMMain
         Catch ex As Exception
         End Try
         Try
-            If AppType = ApplicationType.episTreeDesign Or AppType = ApplicationType.episTreeDrawing Then
+            If AppType = ApplicationType.brilaNoDesign Or AppType = ApplicationType.brilaNoDrawing Then
                 If TabControl1.SelectedIndex > -1 Then
                     Call CObj(Me).HandleDxfTab()
                 End If
@@ -156,9 +156,9 @@ Partial Public Class frmPKMMain
                 CurrentTreeDV.SelectedNode.BackColor = SystemColors.Window
                 CurrentTreeDV.SelectedNode.ForeColor = SystemColors.WindowText
             End If
-            ' Old highlight colours are cleared before the selection moves to the first root node
-            ' of CurrentTree.
-            CurrentTreeDV.SelectedNode = CurrentTree.Nodes(0)
+            ' Old highlight colours are cleared before the selection moves to the root node of the
+            ' data view (a node of the model tree CurrentTree does not belong to this view).
+            CurrentTreeDV.SelectedNode = CurrentTreeDV.Nodes(0)
             CurrentTreeDV.Focus()
         End If
     End Sub
@@ -635,7 +635,7 @@ Partial Public Class frmPKMMain
                     TabControl = CurrentTP.Controls(0).GetType().ToString
                     ' This is an exact match on the full type name, so a subclass of PKMTreeView
                     ' is not treated as the tree.
-                    If TabControl = "episTree.PKMTreeView" Then
+                    If TabControl = "brilaNo.PKMTreeView" Then
                         CurrentTree = CurrentTP.Controls(0)
                         CurrentTree.SelectedNode = Nothing
                         CurrentEntity = Nothing

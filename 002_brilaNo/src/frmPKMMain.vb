@@ -222,11 +222,6 @@ Partial Public Class frmPKMMain
     Public acProcess As System.Diagnostics.Process
 
     ''' <summary>
-    ''' Public Const values are copied into every caller at compile time. Code in other assemblies
-    ''' therefore keeps the old text until it is rebuilt.
-    ''' </summary>
-    Public Const MessageTitle As String = "episTree"
-    ''' <summary>
     ''' The leading backslash lets this be appended to a folder path that has no trailing separator.
     ''' If it were passed as the second argument of Path.Combine, it would come back on its own,
     ''' because a path starting with a backslash counts as rooted.

@@ -433,13 +433,13 @@ Partial Public Class frmReportOptions
             ' for every group. Disabling a GroupBox also disables every check box inside it, and
             ' those check boxes keep their Checked values. Nothing here sets Enabled back to True,
             ' so calling this again after AppType changes does not re-enable a group.
-            Case ApplicationType.episTreeU
+            Case ApplicationType.evmeTra
                 grpAttDExpSum.Enabled = False
                 grpAttSum.Enabled = False
                 grpGlobalSum.Enabled = False
                 grpLocalSum.Enabled = False
             ' Same as episTreeU except that grpAttSum stays enabled.
-            Case ApplicationType.episTree
+            Case ApplicationType.brilaNo
                 grpAttDExpSum.Enabled = False
                 grpGlobalSum.Enabled = False
                 grpLocalSum.Enabled = False

@@ -176,7 +176,7 @@ Partial Public Class frmReportOptions
                         ' Entities checked; in other editions it is enabled only when Entities is
                         ' checked.
                         Select Case frmPKMMain.AppType
-                            Case ApplicationType.episTreeU
+                            Case ApplicationType.evmeTra
                                 cbxRPETAttributes.Enabled = False
                             Case Else
                                 cbxRPETAttributes.Enabled = True
@@ -197,8 +197,8 @@ Partial Public Class frmReportOptions
                     ' Globals is disabled for both episTree and episTreeU and enabled for any
                     ' other edition, regardless of the other boxes in this section.
                     Select Case frmPKMMain.AppType
-                        Case ApplicationType.episTree, _
-                            ApplicationType.episTreeU
+                        Case ApplicationType.brilaNo, _
+                            ApplicationType.evmeTra
                             cbxRPETGlobals.Enabled = False
                         Case Else
                             cbxRPETGlobals.Enabled = True
@@ -230,7 +230,7 @@ Partial Public Class frmReportOptions
                     ' As in the first section, Attributes is disabled in the episTreeU edition;
                     ' the other Entity Summary options depend only on the on/off box.
                     Select Case frmPKMMain.AppType
-                        Case ApplicationType.episTreeU
+                        Case ApplicationType.evmeTra
                             cbxEntSumAttributes.Enabled = False
                         Case Else
                             cbxEntSumAttributes.Enabled = True

@@ -635,7 +635,7 @@ Partial Public Class frmReportOptions
                 ' cbxEntSumAttributes_CheckedChanged, which writes "False" to index 129. Other
                 ' application types only re-enable the box and keep its state.
                 Select Case frmPKMMain.AppType
-                    Case ApplicationType.episTreeU
+                    Case ApplicationType.evmeTra
                         cbxEntSumAttributes.Checked = False
                         cbxEntSumAttributes.Enabled = False
                     Case Else

@@ -272,10 +272,10 @@ Partial Public Class frmSearch
 
     Private Sub EnableApplicationType()
         Select Case (frmPKMMain.AppType)
-            Case ApplicationType.episTree, ApplicationType.episTreeU, ApplicationType.episTreeDrawing
+            Case ApplicationType.brilaNo, ApplicationType.evmeTra, ApplicationType.brilaNoDrawing
                 ' Only episTreeU clears cbxFTAtt. The other basic editions keep its checked state
                 ' but disable it.
-                If frmPKMMain.AppType = ApplicationType.episTreeU Then cbxFTAtt.Checked = False
+                If frmPKMMain.AppType = ApplicationType.evmeTra Then cbxFTAtt.Checked = False
                 cbxFTVars.Checked = False
                 cbxFTAtt.Enabled = False
                 cbxFTVars.Enabled = False
@@ -297,7 +297,7 @@ Partial Public Class frmSearch
                 AutoScroll = False
                 SizeGripStyle = System.Windows.Forms.SizeGripStyle.Hide
                 cbxFTVars.Checked = False
-            Case Else 'ApplicationType.episTreePro, ApplicationType.episTreeWbs
+            Case Else 'ApplicationType.brilaNoPro, ApplicationType.brilaNoWbs
                 Me.Controls.Remove(tctrlSearch)
                 Me.Controls.Remove(pnlHeader)
 

@@ -34,7 +34,7 @@ Partial Public Class frmSearch
             ' variable boxes and properties 21 and 24 unchanged. Unchecking always clears all of
             ' them.
             Select Case frmPKMMain.AppType
-                Case ApplicationType.episTree, ApplicationType.episTreeU
+                Case ApplicationType.brilaNo, ApplicationType.evmeTra
                 Case Else
                     cbxFTAtt.Checked = True
                     cbxFTVars.Checked = True

@@ -196,7 +196,7 @@ Partial Public Class frmSearch
                     Me.UpdateBackcolor()
                     ' Name matches switch the attributes view on except in episTreeU. Value
                     ' matches below switch it on in every application type.
-                    If (frmPKMMain.AppType <> ApplicationType.episTreeU) Then
+                    If (frmPKMMain.AppType <> ApplicationType.evmeTra) Then
                         frmPKMMain.ViewAttributesToolStripMenuItem.Checked = True
                     End If
                     Me.SelectKMEntAttribute(MatchParent.ParentObject, MatchParent)

@@ -234,9 +234,9 @@ Partial Public Class frmSearch
         ' The application type overrides the checkboxes: variables are never searched here, and
         ' for episTreeU attributes are not searched either.
         Select Case frmPKMMain.AppType
-            Case ApplicationType.episTree
+            Case ApplicationType.brilaNo
                 flgSrchGV = False
-            Case ApplicationType.episTreeU
+            Case ApplicationType.evmeTra
                 flgSrchGV = False
                 flgSrchAtt = False
         End Select

@@ -19,11 +19,6 @@ Partial Public Class frmSearch
 
 #Region "Module Level Variables: Search Logic"
 
-    ''' <summary>
-    ''' Declared as Object, so the PropertyList calls are late-bound; a wrong member or index fails
-    ''' at run time, not at compile time.
-    ''' </summary>
-    Private Property CurrentPKM As Object
 
 #End Region
 
@@ -65,7 +60,7 @@ Partial Public Class frmSearch
             index = 0
             ' Compare mode 1 is CompareMethod.Text, so matches ignore case. InStr returns 0 when
             ' nothing is found, which ends the loop.
-            If ptr < wH.Length Then index = InStr(wH.Substring(ptr), what, 1)
+            If ptr < wH.Length Then index = InStr(wH.Substring(ptr), what, CompareMethod.Text)
             If index = 0 Then
                 found = False
             Else
@@ -118,7 +113,7 @@ Partial Public Class frmSearch
         Else
             While found
                 index = 0
-                If ptr < wH.Length Then index = InStr(wH.Substring(ptr), what, 1)
+                If ptr < wH.Length Then index = InStr(wH.Substring(ptr), what, CompareMethod.Text)
                 If index = 0 Then
                     found = False
                 Else
@@ -315,7 +310,7 @@ Partial Public Class frmSearch
         ' This is set before the float window closes, so Disposed clears the panel property.
         isDocked = False
         Select Case frmPKMMain.AppType
-            Case ApplicationType.episTree, ApplicationType.episTreeU
+            Case ApplicationType.brilaNo, ApplicationType.evmeTra
                 frm.Width = 540
                 frm.Height = 150
             Case Else

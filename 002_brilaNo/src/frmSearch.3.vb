@@ -42,7 +42,7 @@ Partial Public Class frmSearch
             Select Case brilaNo.frmPKMMain.AppType
                 ' For these application types, checking the master box leaves attributes, global
                 ' and local variables as they are. Unchecking it still clears them.
-                Case ApplicationType.episTree, ApplicationType.episTreeU
+                Case ApplicationType.brilaNo, ApplicationType.evmeTra
                     'Search Options are all set when the project is loaded.
                 Case Else
                     cbxLIAttributes.Checked = True

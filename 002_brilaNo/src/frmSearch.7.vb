@@ -266,7 +266,7 @@ Partial Public Class frmSearch
             Select Case frmPKMMain.AppType
                 ' For these application types the derivation box is left as it is and property 13
                 ' is not set.
-                Case ApplicationType.episTree, ApplicationType.episTreeU
+                Case ApplicationType.brilaNo, ApplicationType.evmeTra
                 Case Else
                     cbxLTDervExps.Checked = True
                     CurrentPKM.PropertyList(13).Value = "True"

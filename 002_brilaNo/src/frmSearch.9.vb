@@ -4,9 +4,6 @@ Partial Public Class frmSearch
     Inherits System.Windows.Forms.Form
 
     Dim CurrentTreeNode As TreeNode
-    Private Property CurrentPKM
-
-    Private Property CurrentTree
 
 
     ''' <summary>

@@ -29,7 +29,7 @@ Partial Public Class frmSearch
         Scanning = False
         ' This relies on the order of the ApplicationType values: it is True for any type ranked
         ' above episTree except episTreeU.
-        NotEpisTreeAndU = frmPKMMain.AppType > ApplicationType.episTree AndAlso frmPKMMain.AppType <> ApplicationType.episTreeU
+        NotEpisTreeAndU = frmPKMMain.AppType > ApplicationType.brilaNo AndAlso frmPKMMain.AppType <> ApplicationType.evmeTra
         entNames = New Collection()
         attNames = New Collection()
         refNames = New Collection()
@@ -90,7 +90,7 @@ Partial Public Class frmSearch
 
         ' This runs last, after the hidden pages are removed and the remaining controls are set
         ' up.
-        AddFocusHandlers(Me)
+        PanelFocus.AddFocusHandlers(Me)
     End Sub
 
     'Form overrides dispose to clean up the component list.

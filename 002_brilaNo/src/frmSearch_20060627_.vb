@@ -4,7 +4,7 @@ Imports episTree.viewtreemanager
 Imports TXTextControl
 Imports TXTextControl.DocumentServer
 Imports TXTextControl.DocumentServer.PDF
-Imports Interop.Outlook
+Imports Microsoft.Office.Interop.Outlook
 Imports System.IO
 Partial Public Class frmSearch
     Inherits System.Windows.Forms.Form
@@ -21,7 +21,7 @@ Partial Public Class frmSearch
         ' Chooses the grid panel that shows the matched text. Attribute values are edited through
         ' sATValue instead of a grid.
         Select Case MatchType
-            Case KMTextType.None
+            Case 0 ' no match yet (KMTextType starts at 1)
                 Exit Sub
             Case KMTextType.Comment
                 CurrentFlexGrid = Mainform.frmComments
@@ -552,7 +552,7 @@ Partial Public Class frmSearch
                                 End If
                                 ' The variable names refresh can change CurrentVariable, so it is
                                 ' saved and restored.
-                                Dim selVariable As KMVariable = Mainform.CurrentVariable
+                                Dim selVariable As KMReference = Mainform.CurrentVariable
                                 If Not Mainform.frmGlobal Is Nothing Then
                                     Mainform.frmGlobal.UpdateGlobalVariablesNames()
                                 End If
@@ -573,5 +573,25 @@ Partial Public Class frmSearch
         AddToReplaceWithList()
         ' need to turn the program busy icon off
         Me.Cursor = System.Windows.Forms.Cursors.Arrow
+    End Sub
+
+    ''' <summary>
+    ''' Goes to the first match and runs Replace once per occurrence counted in the match list;
+    ''' Replace moves on with Find Next. The count is taken first, so replacement text that holds
+    ''' the search text does not loop, and Scanning keeps Find Next from asking to wrap.
+    ''' </summary>
+    Private Sub btnFTReplaceAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFTReplaceAll.Click
+        If CurrentPKM Is Nothing OrElse cboFTFindWhat.Text = "" Then Exit Sub
+        InitMatchList()
+        btnFTFindNext.PerformClick()
+        Dim occurrences As Integer = 0
+        For Each md As MatchPtr In MatchList
+            occurrences += (CStr(md.TextItem).Length - CStr(md.TextItem).ToUpper.Replace(cboFTFindWhat.Text.ToUpper, "").Length) \ cboFTFindWhat.Text.Length
+        Next
+        Scanning = True
+        For i As Integer = 1 To occurrences
+            btnFTReplace.PerformClick()
+        Next
+        Scanning = False
     End Sub
 End Class

@@ -233,7 +233,7 @@ Partial Public Class frmViewer
         ' shows a message box instead.
         Try
             'Get stream exposed by the assembly
-            myStream = Me.GetType().Assembly.GetManifestResourceStream("episTree.DRAGCOPY.CUR")
+            myStream = Me.GetType().Assembly.GetManifestResourceStream("brilaNo.DRAGCOPY.CUR")
             'Now set the dropcursor
             MyDropCursor = New Cursor(myStream)
 
@@ -247,7 +247,7 @@ Partial Public Class frmViewer
         End Try
         Try
             'same for the non-drop cursor
-            myStream = Me.GetType().Assembly.GetManifestResourceStream("episTree.nodrop.cur")
+            myStream = Me.GetType().Assembly.GetManifestResourceStream("brilaNo.nodrop.cur")
 
             MyNoDropCursor = New Cursor(myStream)
 

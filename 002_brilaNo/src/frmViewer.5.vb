@@ -115,7 +115,7 @@ Partial Public Class frmViewer
             If appWindow > 0 And Not tbcConsole Is Nothing Then
                 ' Cleared before ShowWindow, so the maximize happens only once.
                 isMaxChecked = False
-                ShowWindow(appWindow, SW_SHOWMAXIMIZED)
+                ShowWindow(appWindow, SW_MAXIMIZE)
             End If
         End If
     End Sub

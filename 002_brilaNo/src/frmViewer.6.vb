@@ -297,7 +297,7 @@ Partial Public Class frmViewer
                             ' position.
                             If cbxAnchor.Checked = False Then
                                 ShowWindow(appWindow, 1)
-                                SetWindowPos(appWindow, HWND_NOTTOPMOST,
+                                SetWindowPos(appWindow, HWND_NOTOPMOST,
                                          getRectLeft(appWindow),
                                          getRectTop(appWindow),
                                          getRectRight(appWindow) - getRectLeft(appWindow),

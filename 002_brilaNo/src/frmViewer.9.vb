@@ -7,8 +7,6 @@ Partial Public Class frmViewer
     Inherits System.Windows.Forms.Form
     'Drag and Drop Variables
 
-    Private Declare Function GetWindowLong Lib "user32.dll" Alias "GetWindowLongA" (ByVal hwnd As Integer, ByVal nIndex As Integer) As Integer
-    Private Declare Function GetForegroundWindow Lib "user32.dll" Alias "GetForegroundWindow" () As Integer
 
 
     ''' <summary>
@@ -85,6 +83,12 @@ Partial Public Class frmViewer
         End If
     End Sub
 
+    Private Sub tbcConsole_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tbcConsole.MouseDown
+        'Remember the drag rectangle around the press; tbcConsole_MouseMove starts the drag once the mouse leaves it.
+        Dim dragSize As Size = SystemInformation.DragSize
+        Me.dragBoxFromMouseDown = New Rectangle(New Point(e.X - dragSize.Width \ 2, e.Y - dragSize.Height \ 2), dragSize)
+    End Sub
+
     Private Sub tbcConsole_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tbcConsole.MouseUp
         'Reset the drag rectangle when the mouse button is raised.
         Me.dragBoxFromMouseDown = Rectangle.Empty
@@ -143,7 +147,5 @@ Partial Public Class frmViewer
         ' Leaves 54 pixels of the header width beside the label.
         pnlGrid.ResizeLabel(lblHeader, sender.width - 54)
     End Sub
-
-    Public Delegate Function pEnumWindowsProc(ByVal hwnd As Integer, ByVal lParam As Integer) As Boolean
 
 End Class

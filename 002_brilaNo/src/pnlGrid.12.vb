@@ -4,14 +4,6 @@ Imports episTree.GUIModules
 Partial Public Class pnlGrid
     Inherits System.Windows.Forms.UserControl
 
-    ''' <summary>
-    ''' These lists are typed Object and cast wherever they are used. Each one must already hold an
-    ''' instance of its matching list type, because the copy methods call Add on it without creating
-    ''' it.
-    ''' </summary>
-    Private CopiedAttributeList As Object
-    Private CopiedDExpressionList As Object
-    Private CopiedRefFileList As Object
 
 
     ''' <summary>

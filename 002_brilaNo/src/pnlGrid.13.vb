@@ -28,10 +28,6 @@ Imports ElbeVik.KMListItem
 Partial Public Class pnlGrid
     Inherits UserControl
 
-    Private WithEvents CopiedCommentList As Object
-    Private WithEvents CopiedReferenceList As Object
-    Private WithEvents CurrentVariableSaved As Object
-    Private WithEvents CurrentDExpression As Object
 
 
 #Region " Move is Complete "
@@ -200,7 +196,7 @@ Partial Public Class pnlGrid
         Dim currentCommentList As KMCommentList
 
         frmPKMMain.setCurrentCommentList()
-        currentCommentList = frmPKMMain.CurrentCommentList()
+        currentCommentList = frmPKMMain.CurrentCommentList
 
         ' An empty grid has only the header row, so the comment is appended with no anchor item.
         If flexGrid.Rows.Count = 1 Then

@@ -262,7 +262,7 @@ Partial Public Class pnlGrid
                     Case Keys.Insert
                         If e.Modifiers = Keys.Alt Then
                             AddPKMDataBefore()
-                            If frmPKMMain.AppType = ApplicationType.episTreeDesign OrElse frmPKMMain.AppType = ApplicationType.episTreeDrawing Then
+                            If frmPKMMain.AppType = ApplicationType.brilaNoDesign OrElse frmPKMMain.AppType = ApplicationType.brilaNoDrawing Then
                                 CObj(tMainForm).tmrGetNotesAndFilesSetup()
                                 CObj(tMainForm).tmrGetNotesAndFiles.Start()
                             End If
@@ -273,13 +273,13 @@ Partial Public Class pnlGrid
                                 ' Row is set to -1 before the browse click.
                                 Me.flexGrid.Row = -1
                                 Me.btnBrowseFile.PerformClick()
-                                If frmPKMMain.AppType = ApplicationType.episTreeDesign OrElse frmPKMMain.AppType = ApplicationType.episTreeDrawing Then
+                                If frmPKMMain.AppType = ApplicationType.brilaNoDesign OrElse frmPKMMain.AppType = ApplicationType.brilaNoDrawing Then
                                     CObj(tMainForm).tmrGetNotesAndFilesSetup()
                                     CObj(tMainForm).tmrGetNotesAndFiles.Start()
                                 End If
                             Else
                                 AddPKMDataAfter()
-                                If frmPKMMain.AppType = ApplicationType.episTreeDesign OrElse frmPKMMain.AppType = ApplicationType.episTreeDrawing Then
+                                If frmPKMMain.AppType = ApplicationType.brilaNoDesign OrElse frmPKMMain.AppType = ApplicationType.brilaNoDrawing Then
                                     CObj(tMainForm).tmrGetNotesAndFilesSetup()
                                     CObj(tMainForm).tmrGetNotesAndFiles.Start()
                                 End If

@@ -39,7 +39,6 @@ Partial Public Class pnlGrid
     '
     '--------------------------------------------------------------------------------------------------
 #Region " Control-Level Variables "
-    Dim flexGrid_SetList
 
 #End Region
 

@@ -12,11 +12,6 @@ Partial Public Class pnlGrid
     Inherits System.Windows.Forms.UserControl
 
 
-    Private inSetAttributeValuesList As Object
-    Private closedPKMList As Object
-    Private selectionFromTheList As Object
-    Private pipedAttributeList As Object
-    Private SavedPipedAttributeList As Object
 
     Private Function isFormulaEceptDash(ByVal tStr As String) As Boolean
 

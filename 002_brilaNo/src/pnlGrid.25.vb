@@ -424,7 +424,6 @@ Partial Public Class pnlGrid
     End Sub
 #End Region
 #Region "flexGrid_BeforeEdit "
-    Public inUpdatingVariable As Object  'to prevent update in progress
 
     '''''''''''''''
     'this sub triggers when the cursor enters a cell.  Its location is below

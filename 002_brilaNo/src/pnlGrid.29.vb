@@ -42,27 +42,27 @@ Partial Class pnlGrid
             ' The mail path applies only when the selected node holds a KMEntity or
             ' KMEntAttribute. Mail dropped on any other item falls to the Else branch.
             If (parentObject.GetType Is GetType(KMEntity) Or parentObject.GetType Is GetType(KMEntAttribute)) AndAlso _
-               (EpisTreeMailManager.OutlookDataPresent(e.Data) OrElse _
-                EpisTreeMailManager.OutlookExpressDataPresent(e.Data) OrElse _
-                EpisTreeMailManager.WebmailDataPresent(e.Data)) Then
+               (BrilaNoMailManager.OutlookDataPresent(e.Data) OrElse _
+                BrilaNoMailManager.OutlookExpressDataPresent(e.Data) OrElse _
+                BrilaNoMailManager.WebmailDataPresent(e.Data)) Then
                 e.Effect = DragDropEffects.Copy
                 Try
                     ' Each mail kind stores the data in fields and starts the timer, then returns.
                     ' A Windows Forms timer ticks on the UI thread, so the mail is read only after
                     ' this handler has finished.
-                    If EpisTreeMailManager.OutlookDataPresent(e.Data) Then
+                    If BrilaNoMailManager.OutlookDataPresent(e.Data) Then
                         currentDataType = "present"
                         currentOutlookData = e.Data
                         tmrHandleDropFromOutlook.Interval = 200
                         tmrHandleDropFromOutlook.Start()
                         Exit Sub
-                    ElseIf EpisTreeMailManager.OutlookExpressDataPresent(e.Data) Then
+                    ElseIf BrilaNoMailManager.OutlookExpressDataPresent(e.Data) Then
                         currentDataType = "express"
                         currentOutlookData = e.Data
                         tmrHandleDropFromOutlook.Interval = 200
                         tmrHandleDropFromOutlook.Start()
                         Exit Sub
-                    ElseIf EpisTreeMailManager.WebmailDataPresent(e.Data) Then
+                    ElseIf BrilaNoMailManager.WebmailDataPresent(e.Data) Then
                         currentDataType = "webmail"
                         currentOutlookData = e.Data
                         tmrHandleDropFromOutlook.Interval = 200
@@ -70,7 +70,7 @@ Partial Class pnlGrid
                         Exit Sub
                     End If
                 Catch ex As System.Exception
-                    EpisTreeMailManager.DisplayOutlookAccessMessage()
+                    BrilaNoMailManager.DisplayOutlookAccessMessage()
                     Exit Sub
                 End Try
 

@@ -16,14 +16,14 @@ Partial Public Class pnlGrid
     Try
       ' Any other data type imports nothing but still refreshes the views.
       If currentDataType = "present" Then
-        EpisTreeMailManager.GetOutlookMessages(CType(currentOutlookData, DataObject), currentObject)
+        BrilaNoMailManager.GetOutlookMessages(CType(currentOutlookData, DataObject), currentObject)
       ElseIf currentDataType = "express" Then
-        EpisTreeMailManager.GetOutlookExpressMessages(CType(currentOutlookData, DataObject), currentObject)
+        BrilaNoMailManager.GetOutlookExpressMessages(CType(currentOutlookData, DataObject), currentObject)
       ElseIf currentDataType = "webmail" Then
-        EpisTreeMailManager.DownloadMailPages(currentOutlookData, currentObject)
+        BrilaNoMailManager.DownloadMailPages(currentOutlookData, currentObject)
       End If
     Catch ex As Exception
-      EpisTreeMailManager.DisplayOutlookAccessMessage()
+      BrilaNoMailManager.DisplayOutlookAccessMessage()
     End Try
 
     ' This runs even when the import failed, so the tree shows whatever was imported.

@@ -294,10 +294,10 @@ Partial Public Class pnlGrid
                 ' The reference-file form is refreshed only when it exists and is showing this
                 ' same attribute, matched by UID. Otherwise it is showing another item's
                 ' references.
-                If Not (Me.frmPKMMain.frmRefFile Is Nothing) Then
+                If Not (frmPKMMain.frmRefFile Is Nothing) Then
                     If Not CurrentAttribute Is Nothing Then
                         If locationCriterion.UID = CurrentAttribute.UID Then
-                            Me.frmPKMMain.frmRefFile.updateAttributeRefFilePaths()
+                            frmPKMMain.frmRefFile.updateAttributeRefFilePaths()
                         End If
                     End If
                 End If
@@ -393,10 +393,10 @@ Partial Public Class pnlGrid
 
                         ' Refresh the reference-file form only if it is showing this same
                         ' expression.
-                        If Not (Me.frmPKMMain.frmRefFile Is Nothing) Then
+                        If Not (frmPKMMain.frmRefFile Is Nothing) Then
                             If Not (CurrentDExpression Is Nothing) Then
                                 If locationCriterion.UID = CurrentDExpression.UID Then
-                                    Me.frmPKMMain.frmRefFile.updateDerivationRefFilePaths()
+                                    frmPKMMain.frmRefFile.updateDerivationRefFilePaths()
                                 End If
                             End If
                         End If
@@ -524,10 +524,10 @@ Partial Public Class pnlGrid
                         newReference.Path = frmPKMMain.translateDriveLetter(filepathFromExplorer)
                         ' Refresh the reference-file form only if it is showing this same
                         ' variable, matched by UID.
-                        If Not (Me.frmPKMMain.frmRefFile Is Nothing) Then
+                        If Not (frmPKMMain.frmRefFile Is Nothing) Then
                             If Not (CurrentVariable Is Nothing) Then
                                 If locationCriterion.UID = CurrentVariable.uid Then
-                                    Me.frmPKMMain.frmRefFile.updateVariableRefFilePaths()
+                                    frmPKMMain.frmRefFile.updateVariableRefFilePaths()
                                 End If
                             End If
                         End If
@@ -656,10 +656,10 @@ Partial Public Class pnlGrid
                             newReference.Path = frmPKMMain.translateDriveLetter(filepathFromExplorer)
                             ' Refresh the reference-file form only if it is showing this same
                             ' variable.
-                            If Not (Me.frmPKMMain.frmRefFile Is Nothing) Then
+                            If Not (frmPKMMain.frmRefFile Is Nothing) Then
                                 If Not (CurrentVariable Is Nothing) Then
                                     If locationCriterion.UID = CurrentVariable.uid Then
-                                        Me.frmPKMMain.frmRefFile.updateVariableRefFilePaths()
+                                        frmPKMMain.frmRefFile.updateVariableRefFilePaths()
                                     End If
                                 End If
                             End If

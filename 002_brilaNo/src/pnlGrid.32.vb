@@ -6,13 +6,12 @@ Imports System.Windows.Forms.Form
 Imports System.Windows.Forms.Control
 Imports System.Threading
 Imports System.Runtime.InteropServices
-Imports episTree.frmPKMMain
+Imports brilaNo.frmPKMMain
 
 
 Partial Public Class pnlGrid
     Inherits System.Windows.Forms.UserControl
 
-    Private Const SHGFI_ICON As Int32 = &H100
 
     ''' <summary>
     ''' Field order and the fixed string lengths of 260 and 80 must match the Win32 SHFILEINFO
@@ -170,7 +169,7 @@ Partial Public Class pnlGrid
                 ' selected row.
                 flexGrid.Row = -1
                 btnBrowseFile.PerformClick()
-                If (frmPKMMain.AppType = ApplicationType.episTreeDesign) OrElse (frmPKMMain.AppType = ApplicationType.episTreeDrawing) Then
+                If (frmPKMMain.AppType = ApplicationType.brilaNoDesign) OrElse (frmPKMMain.AppType = ApplicationType.brilaNoDrawing) Then
                     CObj(tMainForm).tmrGetNotesAndFilesSetup()
                     CObj(tMainForm).tmrGetNotesAndFiles.Start()
                 End If
@@ -188,7 +187,7 @@ Partial Public Class pnlGrid
                 If (flexGrid.Rows.Count > attributeRows) Then
                     flexGrid.Select(flexGrid.Rows.Count - 1, 1)
                     tMainForm.MarkModified()
-                    If (frmPKMMain.AppType = ApplicationType.episTreeDesign) OrElse (frmPKMMain.AppType = ApplicationType.episTreeDrawing) Then
+                    If (frmPKMMain.AppType = ApplicationType.brilaNoDesign) OrElse (frmPKMMain.AppType = ApplicationType.brilaNoDrawing) Then
                         CObj(tMainForm).tmrGetNotesAndFilesSetup()
                         CObj(tMainForm).tmrGetNotesAndFiles.Start()
                     End If
@@ -340,6 +339,14 @@ Partial Public Class pnlGrid
         Return bounds
 
     End Function
+
+    Private Sub flexGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles flexGrid.MouseDown
+        ' isMouseDown keeps the grid from taking its own drag (flexGrid_DragOver); the drag box is
+        ' the area flexGrid_MouseMove must leave before rows are dragged. MouseUp resets both.
+        isMouseDown = True
+        Dim dragSize As Size = SystemInformation.DragSize
+        dragBoxFromMouseDown = New Rectangle(New Point(e.X - dragSize.Width \ 2, e.Y - dragSize.Height \ 2), dragSize)
+    End Sub
 
     Private Sub flexGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles flexGrid.MouseMove
 

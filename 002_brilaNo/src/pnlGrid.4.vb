@@ -27,10 +27,6 @@ Partial Public Class pnlGrid
 
   Private t As Integer
 
-  Private WithEvents CurrentVariable As Object
-  Private WithEvents CurrentEntity As KMEntity
-  Private WithEvents CurrentAttribute As KMEntAttribute
-  Private WithEvents CurrentDerivation As Object
 
   Private Declare Ansi Function FindExecutable Lib "shell32.dll" Alias "FindExecutableA" ( _
      ByVal lpFile As String, _

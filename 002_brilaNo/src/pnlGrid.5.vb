@@ -10,7 +10,6 @@ Partial Public Class pnlGrid
 
 #End Region
 
-    Private userEntry As Object
 
 #Region "UPDATE Variable values"
 

@@ -22,7 +22,6 @@ Partial Public Class pnlGrid
 		ByVal uFlags As Integer _
 		) As IntPtr
 
-	Private Property Icon As Image	'Stores the current Icon as a .Net Bitmap
 
 
 	''' <summary>

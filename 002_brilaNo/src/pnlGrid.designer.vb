@@ -137,8 +137,6 @@ Partial Class pnlGrid
     Private Declare Function SetWindowPos Lib "user32.dll" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal Width As Integer, ByVal Height As Integer, ByVal flags As Integer) As Boolean
     Private Declare Function ShowWindow Lib "user32.dll" (ByVal hwnd As Integer, ByVal cmd As Integer) As Boolean
     Public Declare Sub SwitchToThisWindow Lib "user32.dll" (ByVal hwnd As Integer, ByVal fAltTab As Boolean)
-    Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
-    Private Declare Function FindExecutable Lib "shell32.dll" Alias "FindExecutableA" (ByVal lpFile As String, ByVal lpDirectory As String, ByVal lpResult As String) As Long
 
     Public Sub New(ByVal KMGT As KMGridType)
         InitializeComponent()

@@ -10,11 +10,11 @@ Class ItemPtr
     Public ParentVariableTag
     Public ParentDerivationTag
     Public gridIndex
-    Sub New(ByVal Item, Optional ByVal ind As Integer = 0)        '' objects contained in: Tree, Entity Link
+    Sub New(ByVal Item As Object, Optional ByVal ind As Integer = 0)        '' objects contained in: Tree, Entity Link
         tag = Item
         gridIndex = ind
     End Sub
-    Sub New(ByVal Item, ByVal ItemParent, Optional ByVal ind As Integer = 0)
+    Sub New(ByVal Item As Object, ByVal ItemParent As Object, Optional ByVal ind As Integer = 0)
         tag = Item
         ParentTag = ItemParent
         gridIndex = ind
@@ -131,7 +131,7 @@ Class DExpPtr
     Public parentAttributeTag As KMEntAttribute
     Public DerivationExpressionText As String
     Public DerivationExpressionIndex As Integer
-    Sub New(ByVal Item, ByVal index As Integer)
+    Sub New(ByVal Item As Object, ByVal index As Integer)
         tag = Item
         ' Read once here; later changes to the item's expression are not seen through this
         ' field.
@@ -174,7 +174,7 @@ Class MatchPtr
     Public ParentVariableTag
     Public foundText As String
     Public gridIndex As Integer
-    Sub New(ByVal Parent, ByVal tTextItem, ByVal tTextType As KMTextType, ByVal txt As String, Optional ByVal ind As Integer = 0)
+    Sub New(ByVal Parent As Object, ByVal tTextItem As Object, ByVal tTextType As KMTextType, ByVal txt As String, Optional ByVal ind As Integer = 0)
         ParentTag = Parent
         TextItem = tTextItem
         TextType = tTextType
@@ -188,8 +188,8 @@ Class MatchPtr
     ''' Leaves gridIndex at 0 and ParentVariableTag unset; callers set the variable afterwards
     ''' when needed.
     ''' </summary>
-    Sub New(ByVal Parent, ByVal tTextItem, ByVal tTextType As KMTextType, _
-            ByVal ParAttribute, ByVal ParEntity, ByVal txt As String)
+    Sub New(ByVal Parent As Object, ByVal tTextItem As Object, ByVal tTextType As KMTextType, _
+            ByVal ParAttribute As Object, ByVal ParEntity As Object, ByVal txt As String)
         ParentTag = Parent
         TextItem = tTextItem
         TextType = tTextType

@@ -718,10 +718,10 @@ Public Class KMEntity
         Get
             ' This reads an XML attribute on the node, not a child element. The Expanded attribute
             ' must already exist, because no default is created.
-            Return CType(pr_SourceNode.Attributes.Item("Expanded").Value, Boolean)
+            Return CType(pr_SourceNode.Attributes("Expanded").Value, Boolean)
         End Get
         Set(ByVal Value As Boolean)
-            pr_SourceNode.Attributes.Item("Expanded").Value = Value.ToString
+            pr_SourceNode.Attributes("Expanded").Value = Value.ToString
         End Set
     End Property
 

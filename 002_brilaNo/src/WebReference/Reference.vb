@@ -25,7 +25,7 @@ Namespace WebReference
         
         Public Sub New()
             MyBase.New
-            Me.Url = "https://www.brilano.example/KeyGenerator.asmx"
+            Me.Url = Global.brilaNo.My.MySettings.Default.brilaNo_WebReference_KeyGenerator
             If (Me.IsLocalFileSystemWebService(Me.Url) = true) Then
                 Me.UseDefaultCredentials = true
                 Me.useDefaultCredentialsSetExplicitly = false

@@ -1,0 +1,76 @@
+''' <summary>
+''' Report options: positions in PKM.PropertyList, in the order frmPKMMain.InitializeProperties
+''' adds them (1 = Filename). frmReportOptions writes the same positions back by number.
+''' </summary>
+Public Enum PropertyKeys
+    GOCompanyTitle = 50
+    GOCompanyLogoFile = 51
+    GOOutputFile = 52
+    GOShowGridLines = 53
+    GOhtmlFormat = 54
+    GOdocFormat = 55
+    GOpdfFormat = 56
+    GOAllItems = 57
+    GOCurrentBranch = 58
+    GOCurrentEntity = 59
+    GOCompanyNamePosition = 60
+    GOReportTitlePosition = 62
+    GOReportBranchPosition = 64
+    GOCreationTimePosition = 66
+    GOKeymaterNamePosition = 68
+    GOPageNumberPosition = 70
+    RPETOnOff = 72
+    RPETTitle = 73
+    RPETPartNumber = 74
+    RPASOnOff = 76
+    RPASTitle = 77
+    RPASParentName = 78
+    RPASAttributeName = 79
+    RPASAttributeValue = 80
+    RPASRefFiles = 82
+    RPASComments = 83
+    RPASLocalVariables = 84
+    RPADSOnOff = 85
+    RPADSTitle = 86
+    RPADSParentName = 87
+    RPADSAttributeName = 88
+    RPADSAttributeValue = 89
+    RPADSRefFiles = 91
+    RPADSComments = 92
+    RPADSLocalVariables = 93
+    RPADSDExpNumber = 94
+    RPADSDExpression = 95
+    RPADSDExpRefFiles = 96
+    RPADSDExpComments = 97
+    RPGVSOnOff = 98
+    RPGVSTitle = 99
+    RPGVSGlobalVar = 100
+    RPGVSSourceEntity = 101
+    RPGVSSourceAttribute = 102
+    RPGVSSourceModel = 103
+    RPLVSOnOff = 104
+    RPLVSTitle = 105
+    RPLVSLocalVar = 106
+    RPLVSSourceEntity = 107
+    RPLVSSourceAttribute = 108
+    RPLVSSourceModel = 109
+    RPRFSOnOff = 110
+    RPRFSTitle = 111
+    RPRFSParentItem = 112
+    RPRFSRefFilename = 113
+    RPRFSAlias = 114
+    RPRFSFullPath = 115
+    RPRFSNotes = 116
+    ' The company logo alignment (rbnCL*, pnlLogoAlignBtns).
+    GOCreationInfoPosition = 118
+    RPESOnOff = 125
+    RPESTitle = 126
+    RPESRefFiles = 127
+    RPESComments = 128
+    RPESAttributes = 129
+    RPETEntities = 134
+    RPETAttributes = 135
+    RPETLocals = 136
+    RPETGlobals = 137
+    RPASParentNumber = 138
+End Enum
