@@ -2711,8 +2711,8 @@ Module GUIModules
                 SourceType = "*"
                 ' Reads the clipboard itself and, since iData is ByRef, hands that object back to
                 ' the caller. Text is preferred over RTF, and both are preferred over the custom
-                ' Comment format.
-                iData = System.Windows.Forms.Clipboard.GetDataObject()
+                ' Comment format. An empty clipboard reads as an empty data object (Mono gives Nothing).
+                iData = If(System.Windows.Forms.Clipboard.GetDataObject(), New System.Windows.Forms.DataObject)
                 If iData.GetDataPresent(DataFormats.Text) Then
                     sText = CStr(iData.GetData(System.Windows.Forms.DataFormats.Text))
                     CellContents.Add(CObj(sText))
@@ -2768,7 +2768,8 @@ Module GUIModules
 
         ' CellContents must not be Nothing, since it is cleared before use.
         CellContents.Clear()
-        Dim iData As System.Windows.Forms.IDataObject = System.Windows.Forms.Clipboard.GetDataObject()
+        ' An empty clipboard reads as an empty data object, as on .NET (Mono gives Nothing).
+        Dim iData As System.Windows.Forms.IDataObject = If(System.Windows.Forms.Clipboard.GetDataObject(), New System.Windows.Forms.DataObject)
         GetFromDataObject(iData, sText, SourceType, CellContents)
 
     End Sub

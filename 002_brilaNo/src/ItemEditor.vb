@@ -462,6 +462,15 @@ Public Class ItemEditor
             Me.txtItemName.Focus()
             Return False
         End If
+        'Make sure the attribute name is OK before anything is saved
+        If IsNumeric(Me.txtItemName.Text) Then
+            Dim errMess As String
+            errMess = TextCust.GetMessageText("pnlGrid.NumAtt")
+            If errMess = "" Then errMess = "Attributes may not have purely numeric names."
+            Dim header As String = TextCust.GetMessageText("MessageHeader")
+            MsgBox(errMess, MsgBoxStyle.Exclamation, header)
+            Return False
+        End If
 
         'Validate Attribute Name
         If Me.txtItemName.Text.Trim <> "" Then
@@ -495,15 +504,6 @@ Public Class ItemEditor
             End If
             'Save the Attribute Name 
             If Not eItem.Name.Equals(Me.txtItemName.Text) Then eItem.Name = Me.txtItemName.Text
-            'Now make sure the attribute name is OK
-            If IsNumeric(eItem.Name) Then
-                Dim errMess As String
-                errMess = TextCust.GetMessageText("pnlGrid.NumAtt")
-                If errMess = "" Then errMess = "Attributes may not have purely numeric names."
-                Dim header As String = TextCust.GetMessageText("MessageHeader")
-                MsgBox(errMess, MsgBoxStyle.Exclamation, header)
-                Return False
-            End If
 
 
             'Save Value is fixed option setting

@@ -61,31 +61,17 @@ Partial Public Class TreeViewWithControls
     Private Sub ReassignTags(ByVal Node As TreeNode)
         Dim curEnt As KMEntity = Node.Tag.kmobject
         Dim cList As KMEntityList = curEnt.SubEntityList
-        Dim att As KMEntAttribute
-        Dim ind As Integer = 1
-        Dim len As Object
+        Dim curNode As TreeNode
 
-        Dim curNode As TreeNode = Node.FirstNode
-
-        ' Rebinds the leading child nodes, in order, to AttributeList. The node must have at least
-        ' as many children as the entity has attributes.
-        For Each att In curEnt.AttributeList
-            curNode.Tag.kmobject = att
-            curNode = curNode.NextNode
-        Next
-
-        len = curEnt.AttributeList.Length
-
+        ' The view filters may hide attributes and system-defined items, so each child node is
+        ' rebound to the item of the moved copy that has its UID (the copy keeps the UIDs).
         For Each curNode In Node.Nodes
-            If ind <= len Then
-                ind = ind + 1
+            Dim uid As String = curNode.Tag.kmobject.UID
+            If TypeOf curNode.Tag.kmobject Is KMEntAttribute Then
+                curNode.Tag.kmobject = curEnt.AttributeList.Cast(Of KMEntAttribute).First(Function(a) a.UID = uid)
             Else
-                ' Child nodes are laid out with attribute nodes first and sub-entity nodes after
-                ' them. Counting from ind = 1, with two attributes the third child (ind 3) maps to
-                ' cList(3 - 2) = cList(1).
-                curNode.Tag.kmobject = cList(ind - len)
+                curNode.Tag.kmobject = cList.Cast(Of KMEntity).First(Function(x) x.UID = uid)
                 ReassignTags(curNode)
-                ind = ind + 1
             End If
         Next
 

@@ -798,7 +798,10 @@ Partial Public Class frmPKMMain
             ' Finally runs on every exit from the Try, Exit Sub included, but not for the returns
             ' above the Try. The working-set change is skipped when the OS name contains "Vista".
             If osInfo.OsName.ToString().Contains("Vista") = False Then
-                System.Diagnostics.Process.GetCurrentProcess.MinWorkingSet = CType(1, System.IntPtr)
+                Try
+                    System.Diagnostics.Process.GetCurrentProcess.MinWorkingSet = CType(1, System.IntPtr)
+                Catch ex As Exception
+                End Try
             End If
         End Try
 

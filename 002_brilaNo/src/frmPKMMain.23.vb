@@ -127,7 +127,8 @@ Partial Public Class frmPKMMain
                         ' gives insert index 2.
                         Me.TreeViewDataViewGlobals.SelectedNode.Parent.Nodes.Insert(varNodeIndex - 1, varTypeKMRNode)
                     Else
-                        Me.TreeViewDataViewGlobals.SelectedNode.Nodes.Insert(CType(CurrentPKM.GlobalReferenceList, ElbeVik.KMList).Length, varTypeKMRNode)
+                        ' The header's last child (Mono refuses an index past the end, which .NET clamps).
+                        Me.TreeViewDataViewGlobals.SelectedNode.Nodes.Add(varTypeKMRNode)
                     End If
 
                     Dim varNewGrandNTag As nTag = New nTag()

@@ -434,6 +434,9 @@ Partial Public Class frmPKMMain
         pnlBottomLeft.ContextMenuStrip = ContextMenu1
         pnlBottomMid.ContextMenuStrip = ContextMenu1
         pnlBottomRight.ContextMenuStrip = ContextMenu1
+        ' Mono binds a menu shortcut only to items shown or added with their keys set, so the hidden
+        ' Admin Edit item is added again to keep its Ctrl+Alt+K.
+        ContextMenu1.Items.Remove(AdminEditToolStripMenuItem) : ContextMenu1.Items.Add(AdminEditToolStripMenuItem)
 
         'Initialize the status bar panels
 

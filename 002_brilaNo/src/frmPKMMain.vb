@@ -184,7 +184,7 @@ Partial Public Class frmPKMMain
     Friend WithEvents SplitterValueView As System.Windows.Forms.Splitter
     Public isGlobalsTree As Boolean
     Public isGlobalBoxChecked As Boolean
-    Public isDataView As Boolean
+    Public isDataView As Boolean = True
     Public ShowSysDef As Boolean
     Public ShowReadOnly As Boolean
     Public ShowUom As Boolean
