@@ -544,7 +544,14 @@ Partial Class TreeViewWithControls
         isShiftKey = False
     End Sub
 
-    Private Sub MyBase_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    ' Mono's TreeView moves the selection before it raises KeyDown; the keys are taken here first,
+    ' as .NET raises KeyDown first, so a handled key (Shift+arrows) does not also move the selection.
+    Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
+        MyBase_KeyDown(Me, e)
+        If Not e.Handled Then MyBase.OnKeyDown(e)
+    End Sub
+
+    Private Sub MyBase_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         ' While a node is being dragged, every key is swallowed.
         If draggedNode IsNot Nothing Then
             e.Handled = True
