@@ -134,7 +134,7 @@ Module GUIModules
         CurrentItem = ItemType.None
     End Sub
     ''' <summary>
-    ''' Returns the text after the last backslash, or the whole path when there is none. InStrRev is
+    ''' Returns the text after the last backslash (or slash, as Mono writes paths), or the whole path when there is none. InStrRev is
     ''' 1-based, which makes p the zero-based start of the name: "C:\a\b.txt" gives p = 5 and
     ''' "b.txt".
     ''' </summary>
@@ -145,7 +145,7 @@ Module GUIModules
             Exit Function
         End If
         Try
-            p = InStrRev(Path, "\", , CompareMethod.Text)
+            p = InStrRev(Path.Replace("/", "\"), "\", , CompareMethod.Text)
             getFileName = Path.Substring(p, Len(Path) - p)
         Catch ex As Exception
             getFileName = Path

@@ -32,6 +32,8 @@ Partial Public Class frmPKMMain
         ' TabPage1 only holds the tab toolbar at design time (LayoutControls moves it to the
         ' selected model tab); model tabs must start at index 0 to line up with PKMList.
         TabControl1.TabPages.Remove(TabPage1)
+        ' The report options panel's menu flag is the Reports > Summary > Options item.
+        MMReportOpts = MMEditReports
 
         osInfo = New ClientInfo
         toolTip1 = New System.Windows.Forms.ToolTip(Me.components)
