@@ -160,7 +160,7 @@ Partial Public Class frmPKMMain
         tst = "test"
     End Sub
 
-    Private Sub frmPKMMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmPKMMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If Me.WindowState = FormWindowState.Minimized Then
             isMinimizedState = True
             Exit Sub

@@ -663,7 +663,7 @@ Partial Public Class frmPKMMain
                 ' C:\M and file C:\M\docs\a.pdf give BundlePath\docs\. A file directly in C:\M
                 ' yields "\" and goes to <name>_files\<name>_subfolderfiles\.
                 If varPathNode.InnerText.StartsWith(varBasePath) Then
-                    varFileName = System.IO.Path.GetDirectoryName(varPathNode.InnerText.Substring(varBasePath.Length))
+                    varFileName = System.IO.Path.GetDirectoryName(varPathNode.InnerText.Substring(varBasePath.Length)).Replace("/", "\")
 
                     If Not varFileName.StartsWith("\") Then varFileName = "\" & varFileName
 

@@ -137,11 +137,15 @@ Partial Public Class frmPKMMain
     ''' <summary> Opens a selected PKM File.</summary>
     ''' <param name="FileName">The FileName to open</param>
     Sub OpenSelectedFile(ByVal FileName As String)
-        ' A missing file only beeps and refreshes the recent-files menu; no message is shown.
+        ' A missing file only beeps and is dropped from the recent-files menu; no message is shown.
         If System.IO.File.Exists(FileName) Then
             OpenPKM(FileName)
         Else
             Beep()
+            If FileName = sRecentFile1 Then sRecentFile1 = ""
+            If FileName = sRecentFile2 Then sRecentFile2 = ""
+            If FileName = sRecentFile3 Then sRecentFile3 = ""
+            If FileName = sRecentFile4 Then sRecentFile4 = ""
             SetRecentFilesMenu()
         End If
     End Sub

@@ -330,6 +330,9 @@ Partial Public Class frmPKMMain
             Me.TabControl1.TabPages.Remove(removeTab)
 
             If removedPage IsNot Nothing Then
+                ' Mono keeps the index when a tab before the last goes, so the switch to the
+                ' neighbour would raise no SelectedIndexChanged and leave the closed model current.
+                Me.TabControl1.SelectedIndex = -1
                 Me.TabControl1.SelectedTab = removedPage
                 setTabContextMenu()
             Else

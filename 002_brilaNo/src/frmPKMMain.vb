@@ -402,16 +402,17 @@ Partial Public Class frmPKMMain
 #Region "Windows API Declarations"
     ''' <summary>
     ''' A Declare without Ansi, Unicode or Auto marshals strings as ANSI. RetPath is ByRef, so the
-    ''' native side can hand a new string back through it. The library is located only on the first
+    ''' native side can hand a new string back through it; Mono marshals a ByRef string only with
+    ''' an explicit LPStr. The library is located only on the first
     ''' call, so a missing FileLinks.dll shows up as a DllNotFoundException at that call, not when
     ''' the form loads.
     ''' </summary>
-    Public Declare Sub RefFileAPI_newLink Lib "FileLinks.dll" (ByVal path As String, ByRef RetPath As String, ByVal p2 As String)
+    Public Declare Sub RefFileAPI_newLink Lib "FileLinks.dll" (ByVal path As String, <MarshalAs(UnmanagedType.LPStr)> ByRef RetPath As String, ByVal p2 As String)
     ''' <summary>
     ''' Uses the same ANSI marshalling and lazy loading as RefFileAPI_newLink. The result comes back
     ''' through RetPath, not through a return value.
     ''' </summary>
-    Public Declare Sub RefFileAPI_updateLink Lib "FileLinks.dll" (ByVal path As String, ByRef RetPath As String)
+    Public Declare Sub RefFileAPI_updateLink Lib "FileLinks.dll" (ByVal path As String, <MarshalAs(UnmanagedType.LPStr)> ByRef RetPath As String)
 
     ''' <summary>
     ''' The ANSI export is named explicitly, which matches the default ANSI marshalling of the
