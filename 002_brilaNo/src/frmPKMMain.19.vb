@@ -240,8 +240,11 @@ endmove:
         Catch ex As Exception
         Finally
             If osInfo.OsName.ToString.Contains("Vista") = False Then
-                ' Runs whether or not Reload throws.
-                Process.GetCurrentProcess.MinWorkingSet = CType(1, IntPtr) ' Application Mimization
+                ' Runs whether or not Reload throws; a system that refuses the working-set change is ignored.
+                Try
+                    Process.GetCurrentProcess.MinWorkingSet = CType(1, IntPtr) ' Application Mimization
+                Catch ex As Exception
+                End Try
             End If
         End Try
 

@@ -406,12 +406,12 @@ Partial Public Class frmPKMMain
     ''' call, so a missing FileLinks.dll shows up as a DllNotFoundException at that call, not when
     ''' the form loads.
     ''' </summary>
-    Public Declare Sub RefFileAPI_newLink Lib "FileLinks.dll" (ByVal path As String, ByRef RetPath As String, ByVal p2 As String)
+    Public Declare Sub RefFileAPI_newLink Lib "FileLinks.dll" (ByVal path As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByRef RetPath As String, ByVal p2 As String)
     ''' <summary>
     ''' Uses the same ANSI marshalling and lazy loading as RefFileAPI_newLink. The result comes back
     ''' through RetPath, not through a return value.
     ''' </summary>
-    Public Declare Sub RefFileAPI_updateLink Lib "FileLinks.dll" (ByVal path As String, ByRef RetPath As String)
+    Public Declare Sub RefFileAPI_updateLink Lib "FileLinks.dll" (ByVal path As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByRef RetPath As String)
 
     ''' <summary>
     ''' The ANSI export is named explicitly, which matches the default ANSI marshalling of the

@@ -819,9 +819,10 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Private Function CanEdit(ByVal r As Integer, ByVal c As Integer) As Boolean
+        ''' <summary>AllowEditing limits the user only; code may still call StartEditing on any cell.</summary>
+        Private Function CanEdit(ByVal r As Integer, ByVal c As Integer, Optional ByVal byUser As Boolean = True) As Boolean
             Return Enabled AndAlso r >= _rows.Fixed AndAlso c >= _cols.Fixed AndAlso r < _rows.Count AndAlso c < _cols.Count AndAlso
-                   _rows(r).AllowEditing AndAlso _cols(c).AllowEditing
+                   (Not byUser OrElse _rows(r).AllowEditing AndAlso _cols(c).AllowEditing)
         End Function
 
         Private Function PickEditor(ByVal c As Integer) As Control
@@ -842,13 +843,13 @@ Namespace C1.Win.C1FlexGrid
                 If row = _editRow AndAlso col = _editCol Then Return True
                 FinishEditing()
             End If
-            If Not CanEdit(row, col) Then Return False
+            If Not CanEdit(row, col, False) Then Return False
             If (row <> _row OrElse col <> _col) AndAlso Not SetCursor(row, col, row, col) Then Return False
             _editRow = row : _editCol = col
             _editor = PickEditor(col)
             Dim e As New RowColEventArgs(row, col)
             RaiseEvent BeforeEdit(Me, e)
-            If e.Cancel OrElse Not CanEdit(row, col) Then
+            If e.Cancel OrElse Not CanEdit(row, col, False) Then
                 _editor = Nothing
                 Return False
             End If
@@ -997,7 +998,7 @@ Namespace C1.Win.C1FlexGrid
                 Case Keys.End : MoveTo(If(e.Control, _rows.Count - 1, _row), _cols.Count - 1, ext)
                 Case Keys.Tab : TabMove(e.Shift)
                 Case Keys.Enter : If KeyActionEnter = KeyActionEnum.MoveDown Then MoveBy(1, 0, False)
-                Case Keys.F2 : StartEditing()
+                Case Keys.F2 : If CanEdit(_row, _col) Then StartEditing()
                 Case Keys.Space
                     If GetCellCheck(_row, _col) = CheckEnum.None Then Return
                     ToggleCheck(_row, _col)
@@ -1016,7 +1017,7 @@ Namespace C1.Win.C1FlexGrid
             MyBase.OnKeyPress(e)
             If e.Handled OrElse Char.IsControl(e.KeyChar) Then Return
             If _editor Is Nothing Then
-                If Not StartEditing() Then Return
+                If Not CanEdit(_row, _col) OrElse Not StartEditing() Then Return
                 If _editor Is _textEditor Then _textEditor.Text = ""
             End If
             If _editor Is _textEditor Then _textEditor.TypeChar(e.KeyChar)
@@ -1184,7 +1185,7 @@ Namespace C1.Win.C1FlexGrid
             If be.Cancel Then Return
             MyBase.OnDoubleClick(e)
             Dim ht As HitTestInfo = HitTest(p.X, p.Y)
-            If _editor Is Nothing AndAlso ht.Row = _row AndAlso ht.Column = _col AndAlso GetCellCheck(_row, _col) = CheckEnum.None Then StartEditing()
+            If _editor Is Nothing AndAlso ht.Row = _row AndAlso ht.Column = _col AndAlso GetCellCheck(_row, _col) = CheckEnum.None AndAlso CanEdit(_row, _col) Then StartEditing()
         End Sub
 
         ''' <summary>Keeps MouseRow / MouseCol on the cell under a drag passing over the grid.</summary>
