@@ -260,9 +260,9 @@ Partial Public Class pnlGrid
             i += 1
             ' i counts from 1 and is compared with flexGrid.Row to tell the row being replaced
             ' from the other rows. Paths are compared case-insensitively.
-            If (tKMRefFile.Path.ToUpper = fname.ToUpper) AndAlso (ProcessType = "AddFile") Or
+            If (tKMRefFile.Path.ToUpper = fname.ToUpper) AndAlso ((ProcessType = "AddFile") Or
                     ((ProcessType = "ReplaceFile") And
-                    Not i = Me.flexGrid.Row) Then
+                    Not i = Me.flexGrid.Row)) Then
                 isdup = True
             End If
         Next

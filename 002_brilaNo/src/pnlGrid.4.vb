@@ -390,7 +390,7 @@ Partial Public Class pnlGrid
     Dim buffer As String
     Dim rValue As Long
     Dim charArray() As Char
-    Dim directory As String
+    Dim directory As String = ""
 
     ' A buffer of 255 spaces gives the API room to write the executable path.
     buffer = Space(255)
