@@ -549,10 +549,14 @@ Partial Public Class pnlGrid
         sComment.ClearSelection()
         FieldEditor = Nothing
         ' Collect right after dropping the editor reference so its memory is reclaimed now. The
-        ' working-set call is skipped on any OS whose name contains "Vista".
+        ' working-set call is skipped on any OS whose name contains "Vista"; a system that refuses
+        ' it is ignored, as in OpenPKM.
         GC.Collect()
-        If Not frmPKMMain.osInfo.OsName.ToString.Contains("Vista") Then _
-            Process.GetCurrentProcess.MinWorkingSet = New IntPtr(1)
+        Try
+            If Not frmPKMMain.osInfo.OsName.ToString.Contains("Vista") Then _
+                Process.GetCurrentProcess.MinWorkingSet = New IntPtr(1)
+        Catch ex As Exception
+        End Try
     End Function
     Public Sub ReplaceInNoteText(ByVal Comment As KMComment, ByVal ReplaceText As String)
         Dim FieldEditor As New FieldEditor
