@@ -97,6 +97,9 @@ Public Class BrilaNoMailManager
 
             MStream = CType(Data.GetData("Object Descriptor"), MemoryStream)
             If MStream Is Nothing Then Return False
+            ' The descriptor is read from its start each time: a drag within this process hands over
+            ' the same stream on every GetData, so an earlier check leaves it at its end.
+            MStream.Position = 0
 
             Dim Reader As New BinaryReader(MStream)
             Dim bytes() As Byte = Reader.ReadBytes(CType(Reader.BaseStream.Length, Integer))

@@ -46,6 +46,7 @@ Namespace C1.Win.C1FlexGrid
         Private ReadOnly _textEditor As New GridEditorTextBox()
         Private ReadOnly _comboEditor As New GridEditorComboBox()
         Private _editor As Control, _editRow As Integer, _editCol As Integer, _comboPicked As Boolean
+        Private _listSetInBeforeEdit As Boolean
         Private _columnInfo As String = "", _styleInfo As String = ""
         Private _borderStyle As Util.BaseControls.BorderStyleEnum = Util.BaseControls.BorderStyleEnum.Fixed3D
         Private _drawMode As DrawModeEnum = DrawModeEnum.Normal
@@ -830,6 +831,10 @@ Namespace C1.Win.C1FlexGrid
             Return _textEditor
         End Function
 
+        Friend Sub ComboListSet(ByVal c As Column)
+            If _editor IsNot Nothing AndAlso c Is _cols(_editCol) Then _listSetInBeforeEdit = True
+        End Sub
+
         Public Function StartEditing() As Boolean
             Return StartEditing(_row, _col)
         End Function
@@ -848,7 +853,12 @@ Namespace C1.Win.C1FlexGrid
             _editRow = row : _editCol = col
             _editor = PickEditor(col)
             Dim e As New RowColEventArgs(row, col)
+            _listSetInBeforeEdit = False
             RaiseEvent BeforeEdit(Me, e)
+            ' A list given to the cell's column during BeforeEdit has the editor prepared again,
+            ' which raises BeforeEdit once more.
+            If _listSetInBeforeEdit AndAlso Not e.Cancel Then RaiseEvent BeforeEdit(Me, e)
+            _listSetInBeforeEdit = False
             If e.Cancel OrElse Not CanEdit(row, col, False) Then
                 _editor = Nothing
                 Return False

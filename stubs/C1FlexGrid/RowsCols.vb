@@ -134,6 +134,7 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(ByVal value As String)
                 _comboList = If(value, "")
+                Grid.ComboListSet(Me)
             End Set
         End Property
 
