@@ -235,7 +235,8 @@ Partial Public Class pnlGrid
                 CObj(tMainForm).tmrGetNotesAndFilesSetup()
                 CObj(tMainForm).tmrGetNotesAndFiles.Start()
             End If
-            HighlightRefFile(Me.flexGrid.Row)
+            ' A declined duplicate adds no row, and with none selected there is no row to mark.
+            If Me.flexGrid.Row > 0 Then HighlightRefFile(Me.flexGrid.Row)
             tMainForm.frmTopOn()
             tMainForm.inBrowseButton = False
         Else
