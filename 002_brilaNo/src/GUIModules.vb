@@ -2248,7 +2248,7 @@ Module GUIModules
             Return ""
         End Try
 
-        Ret = FindExecutable(File, vbNullString, RetStr)
+        Ret = FindExecutable(File, "", RetStr)
         ' removes the short form path name with cryptic spaces
         RetStr = Trim$(RetStr)
         ' The temporary file is removed once the lookup is done.

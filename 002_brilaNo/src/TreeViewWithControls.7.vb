@@ -388,6 +388,8 @@ Partial Public Class TreeViewWithControls
         ' The value view and its splitter are shown only in the data view with attributes.
         mainForm.TreeValueView.Visible = mainForm.isDataViewWithAttributes
         mainForm.SplitterValueView.Visible = mainForm.isDataViewWithAttributes
+        ' Mono collapses a removed node that is selected, which would clear its Expanded flag.
+        SelectedNode = Nothing
         Nodes.Clear()
         Dim newNode As TreeNode
         Dim tg As nTag

@@ -571,26 +571,26 @@ Partial Public Class frmViewer
         Return myCommand
     End Function
     ''' <summary>
-    ''' Keeps the text after the last backslash; with no backslash the whole name is returned, e.g.
-    ''' "C:\A\b.exe" gives "b.exe".
+    ''' Keeps the text after the last backslash or slash (Mono's paths use "/"); with neither the whole
+    ''' name is returned, e.g. "C:\A\b.exe" gives "b.exe".
     ''' </summary>
     Private Function FileWithExtension(ByVal name As String) As String
         Dim linkPosition As Integer
         Dim locLength As Integer
-        linkPosition = name.LastIndexOf("\")
+        linkPosition = name.LastIndexOfAny("\/".ToCharArray)
         locLength = name.Length
         Return name.Substring(linkPosition + 1, locLength - linkPosition - 1)
 
     End Function
     ''' <summary>
-    ''' Cuts at the first dot after the last backslash, e.g. "C:\Apps\Viewer.exe" gives "Viewer" and
+    ''' Cuts at the first dot after the last backslash or slash, e.g. "C:\Apps\Viewer.exe" gives "Viewer" and
     ''' "a.b.exe" gives "a".
     ''' </summary>
     Private Function FileWithoutExtension(ByVal name As String) As String
         Dim linkPosition As Integer
         Dim locLength As Integer
         Dim extensionPosition As Integer
-        linkPosition = name.LastIndexOf("\")
+        linkPosition = name.LastIndexOfAny("\/".ToCharArray)
         locLength = name.Length
 
         name = name.Substring(linkPosition + 1, locLength - linkPosition - 1)
@@ -608,7 +608,7 @@ Partial Public Class frmViewer
         Dim retval As Long
         ' FindExecutable fills this 255-character buffer.
         FileFound = Space(255) 'pre-allocate string space
-        retval = FindExecutable(filePath, vbNullString, FileFound) 'find the executable               
+        retval = FindExecutable(filePath, "", FileFound) 'find the executable               
         ' Trim to returned, null terminated string      
         FileFound = Trim$(FileFound)
         ' FindExecutable reports failure with a return of 32 or less; the user is warned and
@@ -638,7 +638,7 @@ Partial Public Class frmViewer
         Dim FileFound As String
         Dim retval As Long
         FileFound = Space(255) 'pre-allocate string space
-        retval = FindExecutable(filePath, vbNullString, FileFound) 'find the executable               
+        retval = FindExecutable(filePath, "", FileFound) 'find the executable               
         ' Trim to returned, null terminated string      
         FileFound = Trim(FileFound)
         If (retval <= 32) Or (FileFound.Trim = "") Then

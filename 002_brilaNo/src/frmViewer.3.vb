@@ -9,7 +9,7 @@ Partial Public Class frmViewer
     ''' </summary>
     Private Sub findOutlookWindow(ByVal myProcess As System.Diagnostics.Process, ByVal docFile As Boolean, ByVal up As Boolean)
         fname = ""
-        Dim currentHwnd As Integer = myProcess.MainWindowHandle.ToInt32()
+        Dim currentHwnd As Integer = mainWindowOf(myProcess).ToInt32()
         Dim currentWindowProcessId As Integer
         Dim currentStyles As Integer
         Dim mask As Integer
@@ -89,11 +89,11 @@ Partial Public Class frmViewer
             If myPrecessArray.Length > 0 Then
                 myProcess = myPrecessArray(0)
                 If docFile Then
-                    If (myProcess.MainWindowTitle <> "") And myProcess.MainWindowTitle.ToUpper.IndexOf("OUTLOOK") < 0 Then
+                    If (mainTitleOf(myProcess) <> "") And mainTitleOf(myProcess).ToUpper.IndexOf("OUTLOOK") < 0 Then
                         Exit For
                     End If
                 Else
-                    If (myProcess.MainWindowTitle <> "") And myProcess.MainWindowTitle.ToUpper.IndexOf("OUTLOOK") > -1 Then
+                    If (mainTitleOf(myProcess) <> "") And mainTitleOf(myProcess).ToUpper.IndexOf("OUTLOOK") > -1 Then
                         Exit For
                     End If
                 End If
@@ -103,7 +103,7 @@ Partial Public Class frmViewer
         For ct As Integer = 0 To 20
 
             System.Threading.Thread.Sleep(100)
-            fname = myProcess.MainWindowTitle
+            fname = mainTitleOf(myProcess)
             If docFile And fname.ToUpper.IndexOf("OUTLOOK") > -1 Then
                 fname = ""
             End If
@@ -132,6 +132,40 @@ Partial Public Class frmViewer
             If fname <> "" Then
                 Exit For
             End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Mono's Process.MainWindowHandle is always 0, its MainWindowTitle is the text "null" and its
+    ''' WaitForInputIdle returns at once. These give them as Windows does: the main window is the
+    ''' process's first visible top-level window without an owner, found through EnumWindows, and
+    ''' waiting for input idle waits (at most 10 s) until the process shows that window.
+    ''' </summary>
+    Private Function mainWindowOf(ByVal p As Process) As IntPtr
+        Dim found As Integer = p.MainWindowHandle.ToInt32
+        Dim pid As Integer = p.Id
+        If found = 0 Then
+            EnumWindows(Function(hwnd As Integer, lParam As Integer)
+                            Dim windowPid As Integer
+                            GetWindowThreadProcessId(hwnd, windowPid)
+                            If windowPid = pid AndAlso (GetWindowLong(hwnd, GWL_STYLE) And WS_VISIBLE) = WS_VISIBLE AndAlso GetWindowLong(hwnd, GWL_HWNDPARENT) = 0 Then found = hwnd
+                            Return found = 0
+                        End Function, 0)
+        End If
+        Return New IntPtr(found)
+    End Function
+
+    Private Function mainTitleOf(ByVal p As Process) As String
+        Dim title As String = Space(SWP_HIDEWINDOW)
+        Dim length As Integer = SendMessage(mainWindowOf(p).ToInt32, WM_GETTEXT, SWP_HIDEWINDOW, title)
+        Return title.Substring(0, length)
+    End Function
+
+    Private Sub waitForMainWindow(ByVal p As Process)
+        p.WaitForInputIdle()
+        For tries As Integer = 1 To 100
+            If mainWindowOf(p) <> IntPtr.Zero OrElse p.HasExited Then Exit Sub
+            System.Threading.Thread.Sleep(100)
         Next
     End Sub
 

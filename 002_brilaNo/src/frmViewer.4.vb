@@ -486,7 +486,10 @@ Partial Public Class frmViewer
                             myProcess.Start()
                         Else
                             myProcess = New Process
-                            myProcess.StartInfo.FileName = filePath
+                            ' Mono cannot open a document through its file association, so the
+                            ' program FindExecutable names for it is started with the document.
+                            myProcess.StartInfo.FileName = If(appName = "null", filePath, getFullAppName(filePath))
+                            myProcess.StartInfo.Arguments = """" & filePath & """"
                             savedFilePath = filePath
 
                             myProcess.Start()
@@ -511,10 +514,10 @@ Partial Public Class frmViewer
                     ' Places the program window at 200,250 with size 710x510 and brings it
                     ' forward. Any failure here, including a missing window, is swallowed by the
                     ' empty Catch.
-                    SetWindowPos(myProcess.MainWindowHandle.ToInt32, -2, 200, 250, 710, 510, 16)
+                    SetWindowPos(mainWindowOf(myProcess).ToInt32, -2, 200, 250, 710, 510, 16)
 
-                    ShowWindow(myProcess.MainWindowHandle.ToInt32, 1)
-                    SwitchToThisWindow(myProcess.MainWindowHandle.ToInt32, False)
+                    ShowWindow(mainWindowOf(myProcess).ToInt32, 1)
+                    SwitchToThisWindow(mainWindowOf(myProcess).ToInt32, False)
 
                 Catch ex As Exception
                 End Try
@@ -524,11 +527,11 @@ Partial Public Class frmViewer
                         ' or no message loop. Examples are a shell launch handed to an instance
                         ' that was already running, or a console program. In that case the Tag is
                         ' never set and the tab is removed further down.
-                        myProcess.WaitForInputIdle()
+                        waitForMainWindow(myProcess)
                         '2.0 Create the structure for document processes
                         Dim myDocData As New AppDocData
                         myDocData.pid = myProcess.Id
-                        myDocData.mainWindow = myProcess.MainWindowHandle.ToInt32
+                        myDocData.mainWindow = mainWindowOf(myProcess).ToInt32
                         myDocData.applicationName = appName
                         TabPage1.Tag = myDocData
                         System.Threading.Thread.Sleep(200)
@@ -629,7 +632,7 @@ Partial Public Class frmViewer
                         Dim myDocData As New AppDocData
                         myDocData.applicationName = appDocName
                         myDocData.pid = myProcess.Id
-                        myDocData.mainWindow = myProcess.MainWindowHandle.ToInt32
+                        myDocData.mainWindow = mainWindowOf(myProcess).ToInt32
                         TabPage1.Tag = myDocData
                     Catch ex As Exception
                     End Try
@@ -655,7 +658,7 @@ Partial Public Class frmViewer
                         For appCount = 0 To 60
                             Sleep(1000)
                             Try
-                                If System.Diagnostics.Process.GetProcessesByName("Inventor")(0).MainWindowHandle <> 0 Then Exit For
+                                If mainWindowOf(System.Diagnostics.Process.GetProcessesByName("Inventor")(0)) <> 0 Then Exit For
                             Catch ex As Exception
 
                             End Try

@@ -45,7 +45,7 @@ Partial Public Class frmViewer
         Try
 
             a.pid = Me.myProcess.Id
-            a.mainWindow = Me.myProcess.MainWindowHandle.ToInt32
+            a.mainWindow = mainWindowOf(Me.myProcess).ToInt32
 
             a.applicationName = Me.appName
             TabPage1.Tag = a
@@ -264,14 +264,14 @@ Partial Public Class frmViewer
                         ' And binds tighter than Or, so this reads (rundll32 with "Picture" in the
                         ' title) Or (any app other than rundll32 and Word); those take the first
                         ' matching process, while Word must match by title below.
-                        If AppName = "rundll32" And wProcess.MainWindowTitle.IndexOf("Picture") > -1 Or (Not AppName = "rundll32" And Not AppName = WordAppName) Then
+                        If AppName = "rundll32" And mainTitleOf(wProcess).IndexOf("Picture") > -1 Or (Not AppName = "rundll32" And Not AppName = WordAppName) Then
                             tag = New AppDocData
-                            tag.mainWindow = wProcess.MainWindowHandle.ToInt32
+                            tag.mainWindow = mainWindowOf(wProcess).ToInt32
                             tag.applicationName = AppName
                             tag.pid = wProcess.Id
-                            If AppName.ToUpper = WordAppName Then tag.docWindow = wProcess.MainWindowHandle().ToInt32
+                            If AppName.ToUpper = WordAppName Then tag.docWindow = mainWindowOf(wProcess).ToInt32
 
-                            If AppName.ToUpper() = OutlookAppName Then myPage.Text = wProcess.MainWindowTitle
+                            If AppName.ToUpper() = OutlookAppName Then myPage.Text = mainTitleOf(wProcess)
 
                             myPage.Tag = tag
                             Exit For
@@ -284,13 +284,13 @@ Partial Public Class frmViewer
                             If runningName.StartsWith("**") Then runningName = runningName.Substring(2)
                             Dim tabIndex As Integer = runningName.IndexOf(".")
                             If tabIndex > -1 Then runningName = runningName.Substring(0, tabIndex)
-                            If wProcess.MainWindowTitle.ToUpper.IndexOf(runningName.ToUpper()) > -1 Then
+                            If mainTitleOf(wProcess).ToUpper.IndexOf(runningName.ToUpper()) > -1 Then
 
                                 tag = New AppDocData
-                                tag.mainWindow = wProcess.MainWindowHandle.ToInt32
+                                tag.mainWindow = mainWindowOf(wProcess).ToInt32
                                 tag.applicationName = AppName
                                 tag.pid = wProcess.Id
-                                tag.docWindow = wProcess.MainWindowHandle().ToInt32
+                                tag.docWindow = mainWindowOf(wProcess).ToInt32
                                 myPage.Tag = tag
                             End If
                         End If
@@ -313,7 +313,7 @@ Partial Public Class frmViewer
                 Dim appData As AppDocData = myPage.Tag
 
                 Dim runningProcess As Process = Process.GetProcessById(appData.pid)
-                thisWindow = runningProcess.MainWindowHandle.ToInt32()
+                thisWindow = mainWindowOf(runningProcess).ToInt32()
 
                 If thisWindow > 0 Then
                     Dim appDup As Boolean = False
@@ -334,8 +334,8 @@ Partial Public Class frmViewer
                         appWindow = thisWindow
                         myPage.Tag.mainWindow = appWindow
                         If appName.ToUpper = OutlookAppName And myPage.Text.ToUpper.IndexOf("OUTLOOK") > -1 And _
- runningProcess.MainWindowTitle.ToUpper.IndexOf("OUTLOOK") > -1 Then
-                            myPage.Text = runningProcess.MainWindowTitle
+ mainTitleOf(runningProcess).ToUpper.IndexOf("OUTLOOK") > -1 Then
+                            myPage.Text = mainTitleOf(runningProcess)
                         End If
 
                         Exit For

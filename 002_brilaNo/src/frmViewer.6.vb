@@ -542,11 +542,11 @@ Partial Public Class frmViewer
             ' Only an instance whose title is the bare application name, with no document name in
             ' it, is killed. A process still showing a document keeps running. A process that is
             ' already gone makes GetProcessById throw, and that is ignored.
-            If excisting.MainWindowTitle.Trim = "Microsoft Excel" Or
-               excisting.MainWindowTitle.Trim = "Microsoft PowerPoint" Or
-               excisting.MainWindowTitle.Trim = "Microsoft Word" Or
-               excisting.MainWindowTitle.Trim = "Microsoft Project" Or
-               excisting.MainWindowTitle.Trim = "Microsoft Office Word" Then
+            If mainTitleOf(excisting).Trim = "Microsoft Excel" Or
+               mainTitleOf(excisting).Trim = "Microsoft PowerPoint" Or
+               mainTitleOf(excisting).Trim = "Microsoft Word" Or
+               mainTitleOf(excisting).Trim = "Microsoft Project" Or
+               mainTitleOf(excisting).Trim = "Microsoft Office Word" Then
 
                 excisting.Kill()
             End If
@@ -617,7 +617,7 @@ Partial Public Class frmViewer
                     End If
 
                 End If
-                processId = proc.MainWindowHandle.ToInt32
+                processId = mainWindowOf(proc).ToInt32
             Catch ex As Exception
                 closeCurrentTab(page)
                 ' Only one ended process is handled per call, and the pages after it are not
@@ -634,10 +634,10 @@ Partial Public Class frmViewer
                     If myPage IsNot Nothing Then
                         Try
                             Dim proc1 As Process = System.Diagnostics.Process.GetProcessById(docData.pid)
-                            Dim title1 As String = proc1.MainWindowTitle
+                            Dim title1 As String = mainTitleOf(proc1)
 
                             Dim Proc2 = System.Diagnostics.Process.GetProcessById(myPage.Tag.pid)
-                            Dim title2 = Proc2.MainWindowTitle
+                            Dim title2 = mainTitleOf(Proc2)
                             Dim fileName2 As String = extractFileNameFromTitle(title2)
 
                             DocText = page.Text
@@ -781,7 +781,7 @@ Partial Public Class frmViewer
 
                         Try
                             Dim proc3 As Process = System.Diagnostics.Process.GetProcessById(docData.pid)
-                            Dim title3 As String = proc3.MainWindowTitle
+                            Dim title3 As String = mainTitleOf(proc3)
                             Dim fileName3 As String = extractFileNameFromTitle(title3)
 
                             ' Fallback when the first pass selected nothing. A page of a different

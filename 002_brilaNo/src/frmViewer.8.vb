@@ -218,10 +218,10 @@ Partial Public Class frmViewer
                                     Dim myProcess As Process
 
                                     myProcess = System.Diagnostics.Process.GetProcessById(myTabPid)
-                                    oldWindowTitle = myProcess.MainWindowTitle
+                                    oldWindowTitle = mainTitleOf(myProcess)
                                     appDD.pid = myProcess.Id
-                                    appDD.docWindow = myProcess.MainWindowHandle.ToInt32
-                                    appDD.mainWindow = myProcess.MainWindowHandle.ToInt32
+                                    appDD.docWindow = mainWindowOf(myProcess).ToInt32
+                                    appDD.mainWindow = mainWindowOf(myProcess).ToInt32
                                     appDD.applicationName = myProcess.ProcessName
                                     Exit For
                                 End If
@@ -244,13 +244,13 @@ Partial Public Class frmViewer
                                 If (x > -1) Then
                                     cntlID = cntlID.Substring(0, x)
                                 End If
-                                Dim extProcessWindow As String = FileWithoutExtension(extractFileNameFromTitle(ExtProcess1.MainWindowTitle))
+                                Dim extProcessWindow As String = FileWithoutExtension(extractFileNameFromTitle(mainTitleOf(ExtProcess1)))
 
 
                                 ' VB And binds tighter than Or, so the project-application
                                 ' exclusion applies only to the title-mismatch test. A newly
                                 ' found imaging process with a usable title always passes.
-                                If ((oldWindowTitle <> "" And oldWindowTitle <> "Untitled Message" And Not oldWindowTitle.StartsWith("RE:") And Not oldWindowTitle.StartsWith("FW:")) Or (ExtProcess1.MainWindowTitle <> "" And cntlID.ToUpper() <> extProcessWindow.ToUpper()) And Not (AppDoc1.applicationName = projectAppName)) Then
+                                If ((oldWindowTitle <> "" And oldWindowTitle <> "Untitled Message" And Not oldWindowTitle.StartsWith("RE:") And Not oldWindowTitle.StartsWith("FW:")) Or (mainTitleOf(ExtProcess1) <> "" And cntlID.ToUpper() <> extProcessWindow.ToUpper()) And Not (AppDoc1.applicationName = projectAppName)) Then
                                     If (inCloseTab = True) Then
                                         inCloseTab = False
                                         ' A pending tab close is finished here by sending
@@ -278,7 +278,7 @@ Partial Public Class frmViewer
                                                 ' index, has the same base name and the same process
                                                 ' name as the hosted window's title.
                                                 If intCount <> myPageIndex _
-                                                    And FileWithoutExtension(currentWindowTitle).ToUpper = FileWithoutExtension(extractFileNameFromTitle(ExtProcess1.MainWindowTitle)).ToUpper _
+                                                    And FileWithoutExtension(currentWindowTitle).ToUpper = FileWithoutExtension(extractFileNameFromTitle(mainTitleOf(ExtProcess1))).ToUpper _
                                                     And ExtProcess1.ProcessName.ToUpper.Equals(myTPage.Tag.applicationName.ToUpper) Then
                                                     winMatch = True
                                                     Exit For
@@ -290,13 +290,13 @@ Partial Public Class frmViewer
                                             ' other than bare "Microsoft Office Word". It is
                                             ' also made when no other tab matches, except for
                                             ' Word or NOTEPAD whose main window is unchanged.
-                                            If (((oldWindowTitle <> "") And (oldWindowTitle <> "Microsoft Office Word")) Or ((winMatch = False) And Not ((AppDoc1.applicationName = WordAppName Or AppDoc1.applicationName = "NOTEPAD") And AppDoc1.mainWindow = ExtProcess1.MainWindowHandle.ToInt32))) Then
+                                            If (((oldWindowTitle <> "") And (oldWindowTitle <> "Microsoft Office Word")) Or ((winMatch = False) And Not ((AppDoc1.applicationName = WordAppName Or AppDoc1.applicationName = "NOTEPAD") And AppDoc1.mainWindow = mainWindowOf(ExtProcess1).ToInt32))) Then
                                                 Dim extTab As New TabPage
                                                 extTab.Name = ""
                                                 If oldWindowTitle <> "" Then
                                                     extTab.Text = extractFileNameFromTitle(oldWindowTitle)
                                                 Else
-                                                    extTab.Text = extractFileNameFromTitle(ExtProcess1.MainWindowTitle)
+                                                    extTab.Text = extractFileNameFromTitle(mainTitleOf(ExtProcess1))
                                                 End If
 
                                                 Try
@@ -310,7 +310,7 @@ Partial Public Class frmViewer
                                                     If appDD.applicationName = "" Then
                                                         appDD.applicationName = AppDoc1.applicationName
                                                         appDD.pid = AppDoc1.pid
-                                                        appDD.mainWindow = ExtProcess1.MainWindowHandle.ToInt32
+                                                        appDD.mainWindow = mainWindowOf(ExtProcess1).ToInt32
                                                         documentName = FileWithoutExtension(extTab.Text)
                                                         applicationName = appDD.applicationName
                                                         Dim doc As Int32 = docWindow
@@ -367,7 +367,7 @@ Partial Public Class frmViewer
                                                 If Not tabExists Then
                                                     ' Bare application titles mean no document is open,
                                                     ' so they add no tab.
-                                                    If (ExtProcess1.MainWindowTitle.Trim().Equals("Microsoft Excel")) Or (ExtProcess1.MainWindowTitle.Trim().Equals("Microsoft PowerPoint")) Or (ExtProcess1.MainWindowTitle.Trim().Equals("Microsoft Word")) Or (ExtProcess1.MainWindowTitle.Trim().Equals("Microsoft Office Word")) Or ExtProcess1.MainWindowTitle.StartsWith("Corel Paint Shop Pro X - ") Then
+                                                    If (mainTitleOf(ExtProcess1).Trim().Equals("Microsoft Excel")) Or (mainTitleOf(ExtProcess1).Trim().Equals("Microsoft PowerPoint")) Or (mainTitleOf(ExtProcess1).Trim().Equals("Microsoft Word")) Or (mainTitleOf(ExtProcess1).Trim().Equals("Microsoft Office Word")) Or mainTitleOf(ExtProcess1).StartsWith("Corel Paint Shop Pro X - ") Then
                                                     Else
                                                         ' A new tab is added only for a different, non-zero
                                                         ' document window in the same process, with generic
@@ -380,18 +380,18 @@ Partial Public Class frmViewer
                                                                 myPage = tbcConsole.SelectedTab
                                                                 myPageIndex = tbcConsole.SelectedIndex
                                                             End If
-                                                        ElseIf (FileWithoutExtension(myPage.Text) <> FileWithoutExtension(extractFileNameFromTitle(ExtProcess1.MainWindowTitle)) And FileWithoutExtension(myPage.Text) <> "**" & FileWithoutExtension(extractFileNameFromTitle(ExtProcess1.MainWindowTitle))) Then
+                                                        ElseIf (FileWithoutExtension(myPage.Text) <> FileWithoutExtension(extractFileNameFromTitle(mainTitleOf(ExtProcess1))) And FileWithoutExtension(myPage.Text) <> "**" & FileWithoutExtension(extractFileNameFromTitle(mainTitleOf(ExtProcess1)))) Then
 
                                                             ' Otherwise the current tab is renamed when its base
                                                             ' name differs both with and without the "**"
                                                             ' marker.
-                                                            myPage.Text = extractFileNameFromTitle(ExtProcess1.MainWindowTitle)
+                                                            myPage.Text = extractFileNameFromTitle(mainTitleOf(ExtProcess1))
                                                             ' Explorer tabs keep the full window title as their
                                                             ' name and shown filename. Other programs have both
                                                             ' cleared.
                                                             If AppDoc1.applicationName.ToUpper = ExplorerAppName Then
-                                                                myPage.Name = ExtProcess1.MainWindowTitle
-                                                                txtViewerFilename.Text = ExtProcess1.MainWindowTitle
+                                                                myPage.Name = mainTitleOf(ExtProcess1)
+                                                                txtViewerFilename.Text = mainTitleOf(ExtProcess1)
                                                             Else
                                                                 myPage.Name = ""
                                                                 txtViewerFilename.Text = ""
@@ -411,12 +411,12 @@ Partial Public Class frmViewer
                                                 ' matches, except for soffice processes. A process
                                                 ' showing only a bare Office title is killed without
                                                 ' a close request.
-                                                If (ExtProcess1.MainWindowTitle.Trim().Equals("Microsoft Excel")) Or (ExtProcess1.MainWindowTitle.Trim().Equals("Microsoft PowerPoint")) Or (ExtProcess1.MainWindowTitle.Trim().Equals("Microsoft Word")) Or (ExtProcess1.MainWindowTitle.Trim().Equals("Microsoft Office Word")) Then
+                                                If (mainTitleOf(ExtProcess1).Trim().Equals("Microsoft Excel")) Or (mainTitleOf(ExtProcess1).Trim().Equals("Microsoft PowerPoint")) Or (mainTitleOf(ExtProcess1).Trim().Equals("Microsoft Word")) Or (mainTitleOf(ExtProcess1).Trim().Equals("Microsoft Office Word")) Then
                                                     ExtProcess1.Kill()
                                                 Else
                                                     'check string mismatch
                                                     Dim tabPageName As String
-                                                    Dim currentTitle As String = extractFileNameFromTitle(ExtProcess1.MainWindowTitle)
+                                                    Dim currentTitle As String = extractFileNameFromTitle(mainTitleOf(ExtProcess1))
 
                                                     If myPage.Text.StartsWith("**") Then
                                                         tabPageName = myPage.Text.Substring(2)
