@@ -383,6 +383,8 @@ Partial Public Class TreeViewWithControls
                 RestoreAndRemoveDragSelection(mainForm.frmLocal)
                 doesGridNeedRefresh = False
             ElseIf dragData.Data.GetDataPresent("KMDocViewerData") Then
+                ' The console tab drag is over, as the grids' drops record; floats dock again.
+                mainForm.DCtabDragFlag = False
                 AddFiles(dropNd.Tag.kmobject, New String() {CType(dragData.Data.GetData("KMDocViewerData"), String)}, False)
 
             ElseIf dragData.Data.GetDataPresent("KMObjectList") Then

@@ -159,6 +159,10 @@ Partial Public Class frmPKMMain
         If loadingPanels = False Then ResizePanels(pnlBottom, True)
 
         If sType = "brilaNo.frmViewer" Then
+            formView.Visible = True
+            ' Shown again, Mono stacks the console's tab panel over its header and buttons.
+            formView.pnlButtons.BringToFront()
+            formView.pnlHeader.BringToFront()
             If formView.isDocked = True Then
                 If formView.tbcConsole IsNot Nothing Then
                     If formView.tbcConsole.TabCount > 0 Then 'test Is required, otherwise a System.NullReferenceException is thrown.
@@ -324,6 +328,10 @@ Partial Public Class frmPKMMain
 
         frm.Controls.Remove(SourceControl)
         SourceControl.pnlHeader.visible = True
+        ' Docked into an empty side, the panel is still hidden and collapsed; under Mono a form
+        ' that is shown with such a panel loops on showing itself, so it stays hidden until
+        ' AddToDock has sized the panels.
+        SourceControl.Visible = False
         dockPanel.Controls.Add(SourceControl)
 
     End Sub
