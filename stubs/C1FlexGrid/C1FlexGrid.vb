@@ -832,7 +832,7 @@ Namespace C1.Win.C1FlexGrid
         End Function
 
         Friend Sub ComboListSet(ByVal c As Column)
-            If _editor IsNot Nothing AndAlso c Is _cols(_editCol) Then _listSetInBeforeEdit = True
+            If _editor IsNot Nothing AndAlso _editCol < _cols.Count AndAlso c Is _cols(_editCol) Then _listSetInBeforeEdit = True
         End Sub
 
         Public Function StartEditing() As Boolean
