@@ -81,8 +81,8 @@ Public Class frmDummy
         Dim tempStr As String
         tempStr = Assembly.GetExecutingAssembly().Location
         Dim i As Integer
-        ' Drops the file name from the assembly path to get its folder.
-        i = InStrRev(tempStr, "\")
+        ' Drops the file name from the assembly path to get its folder (Mono gives slashes).
+        i = Math.Max(InStrRev(tempStr, "\"), InStrRev(tempStr, "/"))
         tempStr = Microsoft.VisualBasic.Left(tempStr, i - 1)
 
         ' This probe writes te.txt into the program folder. Without write access it stops before

@@ -430,6 +430,7 @@ Partial Class ReportBuilderPanel
         Me.lstDrafts.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader3})
         Me.lstDrafts.ContextMenuStrip = Me.ContextMenuStrip1
         Me.lstDrafts.FullRowSelect = True
+        Me.lstDrafts.LabelEdit = True
         Me.lstDrafts.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.None
         Me.lstDrafts.Location = New System.Drawing.Point(27, 149)
         Me.lstDrafts.MultiSelect = False

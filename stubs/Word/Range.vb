@@ -56,6 +56,7 @@ Namespace Microsoft.Office.Interop.Word
         ''' <summary>Replaces the range's text; the range then covers the new text.</summary>
         Friend Sub SetText(ByVal Text As String)
             Story.Text = Story.Text.Remove(Start, [End] - Start).Insert(Start, Text)
+            Story.Moved(Start, Text.Length - ([End] - Start))
             [End] = Start + Text.Length
         End Sub
 
@@ -66,6 +67,7 @@ Namespace Microsoft.Office.Interop.Word
         ''' <summary>Adds Text at the end of the range and extends the range over it.</summary>
         Public Sub InsertAfter(ByVal Text As String)
             Story.Text = Story.Text.Insert([End], Text)
+            Story.Moved([End], Text.Length)
             [End] += Text.Length
         End Sub
 
@@ -75,7 +77,7 @@ Namespace Microsoft.Office.Interop.Word
 
         ''' <summary>A section break starts a new section with its own headers and footers.</summary>
         Public Sub InsertBreak(ByVal Type As WdBreakType)
-            Story.Owner.Sections.List.Add(New Section(Story.Owner))
+            Story.Owner.Sections.List.Add(New Section(Story.Owner) With {.Start = Start})
         End Sub
     End Class
 
