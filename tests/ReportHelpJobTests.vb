@@ -248,4 +248,87 @@ Public Class ReportHelpJobTests
         frmPKMMain.formAbout.btnOK.PerformClick()
         Assert.True(main.MMHelpAbout.Enabled)
     End Sub
+
+    ' S3-S5, S7: the licence dialog shows the refusal the licensing library gives (no days, no
+    ' trial); Activate sends the purchase code to the key service, which refuses, and the dialog
+    ' says so; Cancel refuses the run. The licence notes it opens ship beside the program.
+    <Fact>
+    Public Sub LicenceDialogAndActivationRefuse()
+        Dim main = StartMain()
+        Dim days As Integer, registered, expired As Boolean
+        frmPKMMain.GetInformation(days, registered, expired)
+        Dim dummy As frmDummy = Nothing, busy As Boolean
+        Answer = Function(f)
+                     If Not TypeOf f Is frmDummy Then Return DialogResult.OK
+                     If busy Then Return DialogResult.None
+                     If dummy IsNot Nothing Then Return DialogResult.Cancel
+                     dummy = f
+                     dummy.tbxPurchaseCode.Text = "ABCD-1234"
+                     busy = True
+                     dummy.BeginInvoke(Sub()
+                                           dummy.btnActivate.PerformClick()
+                                           busy = False
+                                       End Sub)
+                     Return DialogResult.None
+                 End Function
+        Using service As New KeyServer.KeyService()
+            service.Start()
+            Assert.False(main.allowToRun(days, registered, expired))
+        End Using
+        Assert.Equal("0 days left on your trial.", dummy.Label1.Text)
+        Assert.False(dummy.btnTrial.Enabled)
+        Assert.Contains(Dialogs, Function(d) d.Contains("Invalid purchase code"))
+        Assert.StartsWith("{\rtf", File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "License Notes.rtf")))
+    End Sub
+
+    ' S8: after Save the trial reminder comes up (on exit: StartTests).
+    <Fact>
+    Public Sub TrialReminderAfterSave()
+        Dim main = StartWithModel()
+        main.MMSave.PerformClick()
+        Assert.Contains(Dialogs, Function(d) d.Contains("Your trial period has expired.") AndAlso d.Contains("Buy Now"))
+    End Sub
+
+    ' D1: "Do not ask me again" keeps the answer; the message is not shown a second time.
+    <Fact>
+    Public Sub CheckedMessageKeepsTheAnswer()
+        StartMain()
+        Answer = Function(f)
+                     CType(f.Controls.Find("chkSuppress", True)(0), CheckBox).Checked = True
+                     CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
+                     Return DialogResult.OK
+                 End Function
+        Assert.Equal(MsgBoxResult.Yes, BrilaNoMailManager.DisplaySaveWebBrowserWarning())
+        Assert.Equal(MsgBoxResult.Yes, BrilaNoMailManager.DisplaySaveWebBrowserWarning())
+        Assert.Single(Dialogs)
+    End Sub
+
+    ' D3: the web-mail choice, as DownloadMailPages makes it, stores the chosen way.
+    <Fact>
+    Public Sub WebMailChoiceIsStored()
+        StartMain()
+        Answer = Function(f)
+                     All(f).OfType(Of RadioButton).Single(Function(r) CStr(r.Tag) = "2").Checked = True
+                     CType(f.Controls.Find("cmdApply", True)(0), Button).PerformClick()
+                     Return DialogResult.OK
+                 End Function
+        Assert.Equal(DialogResult.OK, New SuppressibleRadioOption().ShowDialog())
+        Assert.Equal(WebArchive.WebArchiveType.Complete, frmPKMMain.userProp.UrlDragAction)
+    End Sub
+
+    ' D4: the web-page archive shows its progress; Cancel ends it with nothing saved (Mono's
+    ' WebBrowser has no engine to load the page).
+    <Fact>
+    Public Sub WebArchiveShowsProgressUntilCancel()
+        Dim main = StartMain()
+        Dim shown As String = ""
+        Answer = Function(f)
+                     Dim w = CType(f, WebArchive)
+                     shown = w.ToolStripLabel2.Text & " " & w.ToolStripLabel4.Text
+                     w.BeginInvoke(Sub() w.cmdCancel.PerformClick())
+                     Return DialogResult.None
+                 End Function
+        Assert.Equal("", New WebArchive(main).SaveWebPage("http://127.0.0.1:9/mail", Dir, WebArchive.WebArchiveType.TextFile))
+        Assert.Equal("Loading... 0% Complete", shown)
+    End Sub
 End Class
