@@ -956,8 +956,8 @@ Partial Class WizardPanelControl
         '
         'pnlSeqModelBuilder
         '
-        Me.pnlSeqModelBuilder.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
-                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        ' Not anchored right: inside the auto-sizing pnlSeqMain, Mono shrinks a right-anchored panel to nothing.
+        Me.pnlSeqModelBuilder.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.pnlSeqModelBuilder.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.pnlSeqModelBuilder.BackColor = System.Drawing.SystemColors.Window
         Me.pnlSeqModelBuilder.Controls.Add(Me.Label5)
