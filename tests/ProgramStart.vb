@@ -21,6 +21,7 @@ Friend Module ProgramStart
         Answer = Function(f) DialogResult.Cancel
         If watcher Is Nothing Then watcher = New Timer With {.Interval = 200}
         watcher.Start()
+        ForgetEarlierStart()
         Dim main As frmPKMMain = brilaNo.My.MyProject.Forms.frmPKMMain
         RemoveHandler main.Shown, DirectCast([Delegate].CreateDelegate(GetType(EventHandler), main, "frmPKMMain_Shown"), EventHandler)
         ' Load clicks File > New and lays out the panels (DLoad) only when the command line is
@@ -31,6 +32,18 @@ Friend Module ProgramStart
         Application.DoEvents()
         Return main
     End Function
+
+    ' A test may close the main form; the next start then finds the shared fields as a new process
+    ' has them: the first values again, the objects the class makes for itself made anew.
+    Private firstValues As Dictionary(Of FieldInfo, Object)
+    Private Sub ForgetEarlierStart()
+        Dim fields = GetType(frmPKMMain).GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).Where(Function(f) Not f.IsLiteral AndAlso Not f.IsInitOnly)
+        If firstValues Is Nothing Then firstValues = fields.ToDictionary(Function(f) f, Function(f) f.GetValue(Nothing)) : Exit Sub
+        For Each f As FieldInfo In fields
+            Dim v As Object = firstValues(f)
+            f.SetValue(Nothing, If(v Is Nothing OrElse TypeOf v Is String OrElse f.FieldType.IsValueType, v, Activator.CreateInstance(f.FieldType)))
+        Next
+    End Sub
 
     ' The caption and every text a dialog shows (Mono's message box keeps its text in a field).
     Function TextOf(ByVal f As Form) As String
