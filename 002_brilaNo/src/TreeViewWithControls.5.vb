@@ -59,6 +59,8 @@ Partial Class TreeViewWithControls
             frmPKMMain.frmRefFile.btnReplace.Enabled = False
         End If
         CurrentNode = e.Node
+        ' The Insert items follow the node chosen by keys as well as by the mouse.
+        setInsertContextMenu(e.Node)
 
         ' Old light highlights must be cleared before this node is recorded as the highlighted
         ' one. Reversing the order would clear the new node's record.
