@@ -21,6 +21,12 @@ Friend Module ProgramStart
         Answer = Function(f) DialogResult.Cancel
         If watcher Is Nothing Then watcher = New Timer With {.Interval = 200}
         watcher.Start()
+        ' The form's Shared fields (model list, panels) start as in a new process, not as an
+        ' earlier start in this test run left them.
+        For Each f As FieldInfo In GetType(frmPKMMain).GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
+            If Not f.IsLiteral Then f.SetValue(Nothing, If(f.FieldType.IsValueType, Activator.CreateInstance(f.FieldType), Nothing))
+        Next
+        GetType(frmPKMMain).TypeInitializer.Invoke(Nothing, Nothing)
         Dim main As frmPKMMain = brilaNo.My.MyProject.Forms.frmPKMMain
         RemoveHandler main.Shown, DirectCast([Delegate].CreateDelegate(GetType(EventHandler), main, "frmPKMMain_Shown"), EventHandler)
         ' Load clicks File > New and lays out the panels (DLoad) only when the command line is

@@ -2,7 +2,7 @@
  * DocViewer.exe next to libwinstubs.so; shell32.c's FindExecutable names it for documents. It
  * shows the text of the file given on its command line in an X11 window titled
  * "<file name> - DocViewer", the way such programs title their windows, and ends when the window
- * is asked to close (WM_DELETE_WINDOW). */
+ * is asked to close (WM_DELETE_WINDOW). Like those programs it takes a backslash in a path for '/'. */
 #include <stdio.h>
 #include <string.h>
 #include <X11/Xlib.h>
@@ -12,12 +12,15 @@
 
 int main(int argc, char **argv)
 {
-    static char text[16384], title[512];
+    static char text[16384], title[4200], unix_path[4096];
     char *lines[MAX_LINES];
     int count = 0;
     const char *path = argc > 1 ? argv[1] : "";
-    const char *name = strrchr(path, '/');
-    FILE *f = fopen(path, "r");
+    size_t i;
+    for (i = 0; path[i] && i + 1 < sizeof unix_path; i++) unix_path[i] = path[i] == '\\' ? '/' : path[i];
+    unix_path[i] = '\0';
+    const char *name = strrchr(unix_path, '/');
+    FILE *f = fopen(unix_path, "r");
     if (f != NULL) {
         size_t n = fread(text, 1, sizeof text - 1, f);
         text[n] = '\0';
@@ -25,7 +28,7 @@ int main(int argc, char **argv)
     }
     for (char *line = strtok(text, "\r\n"); line != NULL && count < MAX_LINES; line = strtok(NULL, "\r\n"))
         lines[count++] = line;
-    snprintf(title, sizeof title, "%s - DocViewer", name ? name + 1 : path);
+    snprintf(title, sizeof title, "%s - DocViewer", name ? name + 1 : unix_path);
 
     Display *d = XOpenDisplay(NULL);
     if (d == NULL) return 1;

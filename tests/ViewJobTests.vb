@@ -1,0 +1,295 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports System.Xml.Linq
+Imports brilaNo
+Imports ElbeVik
+
+' Issue 8, the View menu, panels and the Document Console, run from the started program on the
+' model tests/data/views/pump.kmm. Documents open in DocViewer.exe, the stand-in document program
+' (stubs/native), whose windows the console finds and places through the user32 stand-ins.
+Public Class ViewJobTests
+    Implements IDisposable
+
+    Private ReadOnly main As frmPKMMain
+    Private Shared ReadOnly data As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "data", "views"))
+
+    ' A copy of the model each time: Mono keeps a closed program's file shares until collected.
+    Public Sub New()
+        main = StartMain()
+        Dim model As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".kmm")
+        File.Copy(Path.Combine(data, "pump.kmm"), model)
+        main.OpenPKM(model)
+    End Sub
+
+    ' Ends the document programs the console started and closes the program without saving.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each tp As TabPage In If(frmPKMMain.formView?.tbcConsole?.TabPages.Cast(Of TabPage), Enumerable.Empty(Of TabPage))
+            Try
+                Process.GetProcessById(CType(tp.Tag, AppDocData).pid).Kill()
+            Catch ex As Exception
+            End Try
+        Next
+        Wait(300)
+        Answer = Function(f) DialogResult.No
+        main.Close()
+    End Sub
+
+    Private Shared Sub Wait(ByVal ms As Integer)
+        Dim clock = Stopwatch.StartNew()
+        Do While clock.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    Private Function Field(Of T)(ByVal name As String) As T
+        Return CType(GetType(frmPKMMain).GetField("_" & name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), T)
+    End Function
+
+    Private Shared Function Names(ByVal nodes As TreeNodeCollection) As List(Of String)
+        Return nodes.Cast(Of TreeNode).SelectMany(Function(n) {n.Text}.Concat(Names(n.Nodes))).ToList()
+    End Function
+
+    Private Function Slot(ByVal panel As Panel) As String
+        Return XDocument.Load(main.localAppDir & "/userProperties.xml").Root.Element(panel.Name & "Contents").Value.Trim()
+    End Function
+
+    ' Opens a document with the console's Open button (Doc View first), the file dialog answered
+    ' by its own Open button.
+    Private Function OpenDocument(ByVal name As String) As frmViewer
+        If frmPKMMain.formView Is Nothing Then main.MMDocView.PerformClick()
+        Dim viewer As frmViewer = frmPKMMain.formView
+        viewer.OpenFileDialog1.FileName = Path.Combine(data, name)
+        Answer = Function(f)
+                     f.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control))).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+                     Return DialogResult.OK
+                 End Function
+        viewer.btnBrowse.PerformClick()
+        Answer = Function(f) DialogResult.Cancel
+        Wait(500)
+        Return viewer
+    End Function
+
+    Private Shared Function Tag(ByVal viewer As frmViewer, ByVal index As Integer) As AppDocData
+        Return CType(viewer.tbcConsole.TabPages(index).Tag, AppDocData)
+    End Function
+
+    <Fact>
+    Public Sub V1_RefreshShowsTheModelAgain()
+        frmPKMMain.CurrentPKM.RootEntity.SubEntityList(1).Name = "Motor drive"
+        main.MMRefresh.PerformClick()
+        Assert.Contains("Motor drive", Names(frmPKMMain.TreeViewDataView.Nodes))
+    End Sub
+
+    <Fact>
+    Public Sub V2_ExpandAndCollapseAllInTheDataView()
+        main.MMExpandAll.PerformClick()
+        Dim root As TreeNode = frmPKMMain.TreeViewDataView.Nodes(0)
+        Assert.True(root.IsExpanded AndAlso root.Nodes(0).IsExpanded)
+        Assert.True(frmPKMMain.CurrentPKM.RootEntity.Expanded AndAlso frmPKMMain.CurrentPKM.RootEntity.SubEntityList(1).Expanded)
+        Assert.Equal("Modified", frmPKMMain.CurrentPKM.PropertyList(3).Value)
+        main.MMCollapseAll.PerformClick()
+        Assert.False(frmPKMMain.TreeViewDataView.Nodes(0).Nodes(0).IsExpanded)
+    End Sub
+
+    <Fact>
+    Public Sub V3_LargeIcons()
+        main.MMMLargeIcons.PerformClick()
+        Assert.Equal(38, Field(Of ToolStrip)("ToolBar1").Height)
+        Assert.Equal(24, Field(Of ToolStrip)("ToolBar1").ImageScalingSize.Width)
+        main.MMMLargeIcons.PerformClick()
+        Assert.Equal(25, Field(Of ToolStrip)("ToolBar1").Height)
+    End Sub
+
+    <Fact>
+    Public Sub V4_ArrangementsPlaceThePanels()
+        main.MMDocView.PerformClick()
+        Assert.IsType(Of frmViewer)(main.pnlTopRightMid.Controls(0))
+        Assert.Equal("frmRefFile", Slot(main.pnlBottomMid))
+        main.MMBrowserView.PerformClick()
+        Assert.Equal({" Browser View", "frmComments", "frmRefFile"}, {CStr(main.cboLayout.SelectedItem), Slot(main.pnlTopRightMid), Slot(main.pnlBottomMid)})
+        main.MMInfoView.PerformClick()
+        Assert.Equal({"frmComments", "frmRefFile"}, {Slot(main.pnlTopRightMid), Slot(main.pnlTopRightLower)})
+        Assert.Same(frmPKMMain.frmRefFile, main.pnlTopRightLower.Controls(0))
+    End Sub
+
+    <Fact>
+    Public Sub V5_ShowAndHideEachPanel()
+        main.MMViewComments.PerformClick()
+        main.MMViewReferenceFile.PerformClick()
+        Assert.Equal(0, main.pnlTopRightMid.Controls.Count + main.pnlTopRightLower.Controls.Count)
+        For Each item In {main.MMViewComments, main.MMViewReferenceFile, main.MMViewDocument, main.MMViewDerivation, main.MMViewGlobalVars, main.MMViewLocalVars}
+            item.PerformClick()
+            Assert.True(item.Checked, item.Name)
+            Assert.Single(Application.OpenForms.OfType(Of frmFloat))
+            item.PerformClick()
+            Assert.False(item.Checked, item.Name)
+            Assert.Empty(Application.OpenForms.OfType(Of frmFloat))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub V6_UndockDockAndClosePanels()
+        frmPKMMain.frmComments.cmdUndock.PerformClick()
+        Dim float As frmFloat = Application.OpenForms.OfType(Of frmFloat).Single()
+        Assert.Same(float, frmPKMMain.frmComments.ParentForm)
+        Assert.Equal("frmRefFile", Slot(main.pnlTopRightMid))
+        main.AddToDock(float, main.pnlTopRightUpper)
+        Assert.True(frmPKMMain.frmComments.isDocked)
+        Assert.Equal({"frmComments", "frmRefFile"}, {Slot(main.pnlTopRightUpper), Slot(main.pnlTopRightMid)})
+        frmPKMMain.frmRefFile.cmdClose.PerformClick()
+        Assert.False(main.MMViewReferenceFile.Checked)
+        Assert.Equal({"", "frmComments"}, {Slot(main.pnlTopRightUpper), Slot(main.pnlTopRightMid)})
+    End Sub
+
+    <Fact>
+    Public Sub V7_TreeFilters()
+        main.MMTreeViewAttributes.PerformClick()
+        Assert.Contains("Flow", Names(frmPKMMain.TreeViewDataView.Nodes))
+        Assert.DoesNotContain("Standard Parts", Names(frmPKMMain.TreeViewDataView.Nodes))
+        main.MMTreeViewFixedItems.PerformClick()
+        Assert.Contains("Standard Parts", Names(frmPKMMain.TreeViewDataView.Nodes))
+        main.MMHideAll.PerformClick()
+        Assert.Equal({"Pump Station", "Motor", "Bearing", "Valve"}, Names(frmPKMMain.TreeViewDataView.Nodes))
+    End Sub
+
+    <Fact>
+    Public Sub V9_TaskPane()
+        Dim pane As Panel = Field(Of Panel)("pnlTaskPane")
+        Field(Of ToolStripMenuItem)("ReportsToolStripMenuItem").PerformClick()
+        Assert.IsType(Of ReportBuilder.ReportBuilderPanel)(pane.Controls(0))
+        main.cmdCloseTaskPane.PerformClick()
+        Assert.False(pane.Visible)
+        Field(Of ToolStripMenuItem)("GettingStartedToolStripMenuItem1").PerformClick()
+        Assert.True(pane.Visible)
+        Assert.IsType(Of WizardPanelControl)(pane.Controls(0))
+    End Sub
+
+    <Fact>
+    Public Sub DC1_OpenDocumentInTheConsole()
+        Dim viewer = OpenDocument("datasheet.txt")
+        Assert.Equal("datasheet.txt", viewer.tbcConsole.SelectedTab.Text)
+        Assert.Equal(Path.Combine(data, "datasheet.txt"), viewer.txtViewerFilename.Text)
+        Assert.Equal("DocViewer", Process.GetProcessById(Tag(viewer, 0).pid).ProcessName)
+        Assert.Equal(Tag(viewer, 0).mainWindow, viewer.appWindow)
+        Assert.NotEqual(0, viewer.appWindow)
+    End Sub
+
+    ' No menu passes a template label; displayNewDocument is the console's entry for them. The test
+    ' host's base folder lacks the program's trailing separator, which the template path needs.
+    <Fact>
+    Public Sub DC2_NewDocumentFromTemplate()
+        Dim setup = CType(GetType(AppDomain).GetMethod("getSetup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(AppDomain.CurrentDomain, Nothing), AppDomainSetup)
+        setup.ApplicationBase = setup.ApplicationBase.TrimEnd("/"c) & "/"
+        main.MMDocView.PerformClick()
+        frmPKMMain.formView.displayNewDocument("MS" & Chr(153) & "  Word", False)
+        Assert.True(File.Exists(main.localAppDir & "\DocumentTemplates\New Document1.doc"))
+        Assert.Equal("New Document1.doc", frmPKMMain.formView.tbcConsole.SelectedTab.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DC3_SwitchTabs()
+        OpenDocument("datasheet.txt")
+        Dim viewer = OpenDocument("manual.txt")
+        Assert.Equal(Tag(viewer, 1).mainWindow, viewer.appWindow)
+        viewer.tbcConsole.SelectedIndex = 0
+        Assert.Equal(Path.Combine(data, "datasheet.txt"), viewer.txtViewerFilename.Text)
+        Assert.Equal(Tag(viewer, 0).mainWindow, viewer.appWindow)
+    End Sub
+
+    <Fact>
+    Public Sub DC4_CloseOneDocumentThenAll()
+        OpenDocument("datasheet.txt")
+        Dim viewer = OpenDocument("manual.txt")
+        Dim programs = {Tag(viewer, 0).pid, Tag(viewer, 1).pid}.Select(Function(pid) Process.GetProcessById(pid)).ToList()
+        viewer.btnCloseDocument.PerformClick()
+        Wait(1500)
+        Assert.Equal("datasheet.txt", viewer.tbcConsole.TabPages.Cast(Of TabPage).Single().Text)
+        Assert.True(programs(1).HasExited)
+        Answer = Function(f) DialogResult.Yes
+        viewer.btnCloseForm.PerformClick()
+        Wait(1500)
+        Assert.True(programs(0).HasExited)
+        Assert.Null(frmPKMMain.formView)
+        Assert.False(main.MMViewDocument.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub DC5_AnchorKeepsTheDocumentOnTheConsole()
+        Dim viewer = OpenDocument("datasheet.txt")
+        Dim right = GetType(frmViewer).GetMethod("getRectRight", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim before As Integer = right.Invoke(Nothing, {viewer.appWindow})
+        main.Width -= 150
+        Wait(1000)
+        Assert.Equal(before - 150, CInt(right.Invoke(Nothing, {viewer.appWindow})))
+        viewer.cbxAnchor.Checked = False
+        main.Width += 150
+        Wait(1000)
+        Assert.Equal(before - 150, CInt(right.Invoke(Nothing, {viewer.appWindow})))
+    End Sub
+
+    ' The drop the console tab drag ends in (DoDragDrop needs a real pointer): the data the tab
+    ' drag carries, dropped on the Motor node.
+    <Fact>
+    Public Sub DC6_TabDroppedOnTheModelAttachesTheDocument()
+        Dim viewer = OpenDocument("datasheet.txt")
+        Dim tree As TreeViewWithControls = frmPKMMain.TreeViewDataView
+        Dim target = tree.PointToScreen(tree.Nodes(0).Nodes(0).Bounds.Location + New Drawing.Size(5, 5))
+        Dim drag As New DataObject("KMDocViewerData", viewer.tbcConsole.SelectedTab.Name)
+        main.DCtabDragFlag = True
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {New DragEventArgs(drag, 0, target.X, target.Y, DragDropEffects.Move, DragDropEffects.Move)})
+        Wait(1000)
+        Assert.Equal(Path.Combine(data, "datasheet.txt"), frmPKMMain.CurrentPKM.RootEntity.SubEntityList(1).ReferenceFileList(1).Path)
+        Assert.False(main.DCtabDragFlag)
+        Assert.Equal("**datasheet.txt", viewer.tbcConsole.SelectedTab.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DC7_TimerDropsTheTabOfAnEndedProgram()
+        OpenDocument("datasheet.txt")
+        Dim viewer = OpenDocument("manual.txt")
+        Process.GetProcessById(Tag(viewer, 0).pid).Kill()
+        Wait(1500)
+        Assert.Equal("manual.txt", viewer.tbcConsole.TabPages.Cast(Of TabPage).Single().Text)
+    End Sub
+
+    <Fact>
+    Public Sub DC8_UndockDockAndCloseTheConsole()
+        Dim viewer = OpenDocument("datasheet.txt")
+        Dim program = Process.GetProcessById(Tag(viewer, 0).pid)
+        viewer.cmdUndock.PerformClick()
+        viewer = frmPKMMain.formView
+        Assert.False(viewer.isDocked)
+        Assert.Equal("datasheet.txt", viewer.tbcConsole.SelectedTab.Text)
+        main.AddToDock(viewer.ParentForm, main.pnlTopRightUpper)
+        Assert.True(viewer.isDocked AndAlso viewer.Visible)
+        Assert.Same(viewer, main.pnlTopRightMid.Controls(0))
+        Answer = Function(f) DialogResult.No
+        viewer.cmdClose.PerformClick()
+        Assert.Null(frmPKMMain.formView)
+        Assert.False(program.HasExited)
+        program.Kill()
+    End Sub
+
+    ' This edition offers no Rule View and no rule or variable panels; choosing it changes nothing.
+    <Fact>
+    Public Sub RuleViewIsNotOfferedInThisEdition()
+        Assert.False(main.MMRuleView.Available)
+        Assert.DoesNotContain(" Rule View", main.cboLayout.Items.Cast(Of String))
+        main.MMRuleView.PerformClick()
+        Assert.Equal({"frmComments", "frmRefFile"}, {Slot(main.pnlTopRightMid), Slot(main.pnlTopRightLower)})
+    End Sub
+
+    ' Exit answered Cancel keeps the console, its documents and their programs.
+    <Fact>
+    Public Sub ExitCancelledKeepsTheConsole()
+        Dim viewer = OpenDocument("datasheet.txt")
+        Answer = Function(f) DialogResult.Cancel
+        viewer.btnCloseForm.PerformClick()
+        Wait(500)
+        Assert.Same(viewer, frmPKMMain.formView)
+        Assert.False(viewer.inCloseAllProcesses)
+        Assert.False(Process.GetProcessById(Tag(viewer, 0).pid).HasExited)
+    End Sub
+
+End Class
