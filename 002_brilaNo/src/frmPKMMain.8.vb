@@ -259,7 +259,7 @@ Partial Public Class frmPKMMain
 
     End Sub
     Public Sub displayDataView()
-        isDataView = True
+
         setTabContextMenu()
         ' When PKMIndex is 0, CurrentPKM keeps whatever model it held before.
         If PKMIndex <> 0 Then
