@@ -127,7 +127,8 @@ Partial Public Class frmPKMMain
                         ' gives insert index 2.
                         Me.TreeViewDataViewGlobals.SelectedNode.Parent.Nodes.Insert(varNodeIndex - 1, varTypeKMRNode)
                     Else
-                        Me.TreeViewDataViewGlobals.SelectedNode.Nodes.Insert(CType(CurrentPKM.GlobalReferenceList, ElbeVik.KMList).Length, varTypeKMRNode)
+                        ' The header's last child (Mono refuses an index past the end, which .NET clamps).
+                        Me.TreeViewDataViewGlobals.SelectedNode.Nodes.Add(varTypeKMRNode)
                     End If
 
                     Dim varNewGrandNTag As nTag = New nTag()
@@ -663,7 +664,7 @@ Partial Public Class frmPKMMain
                 ' C:\M and file C:\M\docs\a.pdf give BundlePath\docs\. A file directly in C:\M
                 ' yields "\" and goes to <name>_files\<name>_subfolderfiles\.
                 If varPathNode.InnerText.StartsWith(varBasePath) Then
-                    varFileName = System.IO.Path.GetDirectoryName(varPathNode.InnerText.Substring(varBasePath.Length))
+                    varFileName = System.IO.Path.GetDirectoryName(varPathNode.InnerText.Substring(varBasePath.Length)).Replace("/", "\")
 
                     If Not varFileName.StartsWith("\") Then varFileName = "\" & varFileName
 

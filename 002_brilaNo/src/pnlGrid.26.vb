@@ -235,7 +235,8 @@ Partial Public Class pnlGrid
                 CObj(tMainForm).tmrGetNotesAndFilesSetup()
                 CObj(tMainForm).tmrGetNotesAndFiles.Start()
             End If
-            HighlightRefFile(Me.flexGrid.Row)
+            ' A declined duplicate adds no row, and with none selected there is no row to mark.
+            If Me.flexGrid.Row > 0 Then HighlightRefFile(Me.flexGrid.Row)
             tMainForm.frmTopOn()
             tMainForm.inBrowseButton = False
         Else
@@ -260,9 +261,9 @@ Partial Public Class pnlGrid
             i += 1
             ' i counts from 1 and is compared with flexGrid.Row to tell the row being replaced
             ' from the other rows. Paths are compared case-insensitively.
-            If (tKMRefFile.Path.ToUpper = fname.ToUpper) AndAlso (ProcessType = "AddFile") Or
+            If (tKMRefFile.Path.ToUpper = fname.ToUpper) AndAlso ((ProcessType = "AddFile") Or
                     ((ProcessType = "ReplaceFile") And
-                    Not i = Me.flexGrid.Row) Then
+                    Not i = Me.flexGrid.Row)) Then
                 isdup = True
             End If
         Next
