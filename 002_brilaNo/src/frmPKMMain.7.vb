@@ -328,10 +328,13 @@ Partial Public Class frmPKMMain
 
         frm.Controls.Remove(SourceControl)
         SourceControl.pnlHeader.visible = True
-        ' Docked into an empty side, the panel is still hidden and collapsed; under Mono a form
-        ' that is shown with such a panel loops on showing itself, so it stays hidden until
-        ' AddToDock has sized the panels.
+        ' Under Mono a form in a panel loops on showing itself when the panel is shown (docked into
+        ' an empty side, still hidden and collapsed) or grows back from no size. So the console
+        ' stays hidden until AddToDock has sized the panels, and the middle slots, where a lone
+        ' panel goes, keep room for it inside their borders.
         SourceControl.Visible = False
+        pnlTopRightMid.MinimumSize = New Size(3, 3)
+        pnlBottomMid.MinimumSize = New Size(3, 3)
         dockPanel.Controls.Add(SourceControl)
 
     End Sub

@@ -75,10 +75,11 @@ Partial Public Class frmViewer
     End Function
 
     Private Overloads Sub me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
-        ' Enforces a 100-pixel minimum height. The assignment raises SizeChanged again, but the
-        ' height is then 100, so it does not recurse further.
+        ' Enforces a 100-pixel minimum height on the floating console. The assignment raises
+        ' SizeChanged again, but the height is then 100, so it does not recurse further. Docked, its
+        ' panel sets the height (and under Mono setting it here loops without end).
         If Me.Size.Height < 100 Then
-            Me.Size = New System.Drawing.Size(Me.Size.Width, 100)
+            If Not isDocked Then Me.Size = New System.Drawing.Size(Me.Size.Width, 100)
             restoreappWindow()
         End If
     End Sub
