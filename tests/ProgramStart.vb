@@ -21,6 +21,8 @@ Friend Module ProgramStart
         Answer = Function(f) DialogResult.Cancel
         If watcher Is Nothing Then watcher = New Timer With {.Interval = 200}
         watcher.Start()
+        ' A main form an earlier test left open goes, so each start gets a new form as a new process does.
+        brilaNo.My.MyProject.Forms.frmPKMMain = Nothing
         ' The form's Shared fields (model list, panels) start as in a new process, not as an
         ' earlier start in this test run left them.
         For Each f As FieldInfo In GetType(frmPKMMain).GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
