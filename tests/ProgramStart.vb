@@ -20,7 +20,8 @@ Friend Module ProgramStart
         Dialogs.Clear()
         Answer = Function(f) DialogResult.Cancel
         If watcher Is Nothing Then watcher = New Timer With {.Interval = 200}
-        watcher.Start()
+        ' Mono ticks a timer only on the thread that started it; each test may run on another.
+        watcher.Stop() : watcher.Start()
         ' A main form an earlier test left open goes, so each start gets a new form as a new process does.
         brilaNo.My.MyProject.Forms.frmPKMMain = Nothing
         ' The form's Shared fields (model list, panels) start as in a new process, not as an
