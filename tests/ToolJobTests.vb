@@ -1,0 +1,178 @@
+Imports System.Windows.Forms
+Imports brilaNo
+Imports C1.Win.C1FlexGrid
+
+' Issue 9, Tools: the Alert Manager, Search, Customize Text, Variable Manager, XML view, Options and
+' the expression checker, run from the started program on the model tests/data/tools/plant.kmm.
+Public Class ToolJobTests
+    Implements IDisposable
+
+    Private ReadOnly main As frmPKMMain
+
+    ' Opens the plant model in the running program through File > Open (the file dialog's Open button).
+    Public Sub New()
+        main = RunningMain()
+        Dim kmm As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "data", "tools", "plant.kmm")
+        Answer = Function(f) If(f.Text = "Open", ClickButton(f, "Open"), DialogResult.Cancel)
+        main.OpenFileDialog1.FileName = Path.GetFullPath(kmm)
+        main.MMOpen.PerformClick()
+        Answer = Function(f) DialogResult.Cancel
+    End Sub
+
+    ' Closes the tool windows and File > Close the model without saving it.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.OfType(Of frmAlertPopup).ToList()
+            f.Close()
+        Next
+        If frmPKMMain.formAlertManager IsNot Nothing Then frmPKMMain.formAlertManager.btnCloseForm.PerformClick()
+        Answer = Function(f) DialogResult.No
+        main.MMClose.PerformClick()
+    End Sub
+
+    Private Shared Function ClickButton(ByVal f As Form, ByVal text As String) As DialogResult
+        Dim b As Button = AllControls(f).OfType(Of Button).First(Function(x) x.Text = text)
+        b.PerformClick()
+        Return DialogResult.OK
+    End Function
+
+    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    Private Shared Sub EditCell(ByVal g As C1FlexGrid, ByVal r As Integer, ByVal c As Integer, ByVal text As String)
+        g.StartEditing(r, c)
+        g.Editor.Text = text
+        g.FinishEditing()
+    End Sub
+
+    Private Shared Sub Key(ByVal c As Control, ByVal k As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
+    End Sub
+
+    ' Selects an attribute in the data view (attributes shown) and types a rule into the Rules panel.
+    Private Sub TypeRule(ByVal attribute As String, ByVal rule As String)
+        main.ViewAttributesToolStripMenuItem.Checked = True
+        main.CurrentTreeDV.SelectedNode = main.CurrentTreeDV.Nodes.Cast(Of TreeNode).SelectMany(Function(n) Flatten(n)).First(Function(n) n.Text = attribute)
+        If Not main.MMViewDerivation.Checked Then main.MMViewDerivation.PerformClick()
+        Dim g As C1FlexGrid = main.frmDerivation.flexGrid
+        g.Focus()
+        Key(g, Keys.Insert)
+        EditCell(g, g.Rows.Count - 1, 1, rule)
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Flatten(ByVal n As TreeNode) As IEnumerable(Of TreeNode)
+        Return {n}.Concat(n.Nodes.Cast(Of TreeNode).SelectMany(Function(x) Flatten(x)))
+    End Function
+
+    ' Tools > Alert Manager; its first alert, named HighTemp, mailed to the operator.
+    Private Function OpenAlertManager() As frmAlertMgr
+        main.MMAlertManager.PerformClick()
+        Dim am As frmAlertMgr = frmPKMMain.formAlertManager
+        EditCell(am.C1FlexGrid1, 1, 1, "HighTemp")
+        EditCell(am.C1FlexGrid1, 1, 2, "operator@example.com")
+        EditCell(am.C1FlexGrid1, 1, 3, "Boiler too hot")
+        am.tbMessage.Text = "The boiler is over its limit."
+        Return am
+    End Function
+
+    ' Tools > Options, Alerts page: the SMTP server and sender address, Apply.
+    Private Sub SetMailServer(ByVal server As String)
+        Answer = Function(f)
+                     Dim o As frmOptions = TryCast(f, frmOptions)
+                     If o Is Nothing Then Return DialogResult.Cancel
+                     o.TreeView1.SelectedNode = o.TreeView1.Nodes.Add("Alerts")
+                     o.tbSMTP.Text = server
+                     o.tbUserName.Text = "plant@example.com"
+                     o.cmdEmailConfig.PerformClick()
+                     o.cmdClose.PerformClick()
+                     Return DialogResult.Cancel
+                 End Function
+        main.MMOptions.PerformClick()
+        Answer = Function(f) DialogResult.Cancel
+    End Sub
+
+#Region "Alert Manager (T1, AL1-AL4)"
+
+    <Fact>
+    Public Sub T1_AlertManagerOpensWithAFirstAlert()
+        main.MMAlertManager.PerformClick()
+        Dim g As C1FlexGrid = frmPKMMain.formAlertManager.C1FlexGrid1
+        Assert.Equal("ALERT1", g.GetData(1, 1))
+        Assert.Equal("ALERT1", frmPKMMain.CurrentPKM.UserAlertList.Item(1).Name)
+        Assert.True(main.MMinsertAlert.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub AL1_DefineAlertsWithUniqueNames()
+        Dim am As frmAlertMgr = OpenAlertManager()
+        Key(am.C1FlexGrid1, Keys.Insert)
+        EditCell(am.C1FlexGrid1, 2, 1, "hightemp")
+        Dim alerts As ElbeVik.KMAlertList = frmPKMMain.CurrentPKM.UserAlertList
+        Assert.Equal({"HighTemp", "operator@example.com", "Boiler too hot", "The boiler is over its limit."},
+                     {alerts.Item(1).Name, alerts.Item(1).AlertTo, alerts.Item(1).AlertSubject, alerts.Item(1).AlertText})
+        ' A name already taken (in any case) is refused and a generated one given.
+        Assert.Equal("ALERT2", alerts.Item(2).Name)
+        Assert.Contains(Dialogs, Function(d) d.Contains("Duplicate name: hightemp"))
+    End Sub
+
+    <Fact>
+    Public Sub AL2_ActivateAllAlerts()
+        Dim am As frmAlertMgr = OpenAlertManager()
+        am.C1FlexGrid1.Select(1, 4)
+        Key(am.C1FlexGrid1, Keys.Space)
+        Assert.Equal("Inactive", frmPKMMain.CurrentPKM.UserAlertList.Item(1).Status)
+        am.cmdActivateAllAlerts.PerformClick()
+        Assert.Equal("Active", frmPKMMain.CurrentPKM.UserAlertList.Item(1).Status)
+        Assert.Equal(CheckEnum.Checked, am.C1FlexGrid1.GetCellCheck(1, 4))
+    End Sub
+
+    <Fact>
+    Public Sub AL3_RuleFiresPopupAndMail()
+        Dim smtp = netDumbster.smtp.SimpleSmtpServer.Start(25)
+        Try
+            SetMailServer("127.0.0.1")
+            OpenAlertManager()
+            TypeRule("Temperature", "=ALERT = [HighTemp] POPUP EMAIL")
+            Dim pop As frmAlertPopup = Application.OpenForms.OfType(Of frmAlertPopup).Single()
+            Assert.Equal("The boiler is over its limit.", pop.tbxAlert.Text)
+            Dim mail = smtp.ReceivedEmail.Single()
+            Assert.Equal({"operator@example.com", "plant@example.com", "Boiler too hot"},
+                         {mail.ToAddresses(0).Address, mail.FromAddress.Address, mail.Subject})
+            ' "Do not show this alert again" makes it inactive: the rule fires nothing more.
+            pop.cbxSuppress.Checked = True
+            pop.btnClose.PerformClick()
+            Assert.Equal("Inactive", frmPKMMain.CurrentPKM.UserAlertList.Item(1).Status)
+            TypeRule("Temperature", "=ALERT = [HighTemp] POPUP EMAIL")
+            Assert.Empty(Application.OpenForms.OfType(Of frmAlertPopup))
+            Assert.Equal(1, smtp.ReceivedEmailCount)
+        Finally
+            smtp.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AL4_CloseAlertManager()
+        Dim am As frmAlertMgr = OpenAlertManager()
+        am.btnCloseForm.PerformClick()
+        Application.DoEvents()
+        Assert.Null(frmPKMMain.formAlertManager)
+        Assert.True(main.MMAlertManager.Enabled)
+        Assert.False(main.MMAlertManager.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub AlertRuleErrors()
+        SetMailServer("")
+        OpenAlertManager()
+        ' A name that is no alert: the expression checker asks what it is.
+        TypeRule("Temperature", "=ALERT = Boiler POPUP")
+        Assert.Contains(Dialogs, Function(d) d.StartsWith("Expression Checker") AndAlso d.Contains("Create New Alert"))
+        ' No mail server set: the e-mail alert reports the settings.
+        TypeRule("Temperature", "=ALERT = [HighTemp] EMAIL")
+        Assert.Contains(Dialogs, Function(d) d.Contains("Email settings are invalid"))
+    End Sub
+
+#End Region
+
+End Class
