@@ -9,14 +9,16 @@ Public Class ToolJobTests
 
     Private ReadOnly main As frmPKMMain
 
-    ' Opens the plant model in the running program through File > Open (the file dialog's Open button).
+    ' Opens a copy of the plant model in the running program.
     Public Sub New()
         main = RunningMain()
-        Dim kmm As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "data", "tools", "plant.kmm")
-        Answer = Function(f) If(f.Text = "Open", ClickButton(f, "Open"), DialogResult.Cancel)
-        main.OpenFileDialog1.FileName = Path.GetFullPath(kmm)
-        main.MMOpen.PerformClick()
-        Answer = Function(f) DialogResult.Cancel
+        Dim kmm As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "plant.kmm")
+        Directory.CreateDirectory(Path.GetDirectoryName(kmm))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "data", "tools", "plant.kmm"), kmm)
+        ' What File > Open does once its dialog returns the file (Mono's dialog keeps an old folder).
+        main.OpenPKM(kmm)
+        main.SetNewPathforFiles(kmm)
+        main.MarkSaved()
     End Sub
 
     ' Closes the tool windows and File > Close the model without saving it.
@@ -25,15 +27,11 @@ Public Class ToolJobTests
             f.Close()
         Next
         If frmPKMMain.formAlertManager IsNot Nothing Then frmPKMMain.formAlertManager.btnCloseForm.PerformClick()
+        If main.MMSearch.Checked Then frmPKMMain.formSearch.btnFTCancel.PerformClick()
+        main.SearchFlag = False ' what the search panel's 5 s timer does: grid edits count again
         Answer = Function(f) DialogResult.No
         main.MMClose.PerformClick()
     End Sub
-
-    Private Shared Function ClickButton(ByVal f As Form, ByVal text As String) As DialogResult
-        Dim b As Button = AllControls(f).OfType(Of Button).First(Function(x) x.Text = text)
-        b.PerformClick()
-        Return DialogResult.OK
-    End Function
 
     Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
@@ -167,10 +165,94 @@ Public Class ToolJobTests
         OpenAlertManager()
         ' A name that is no alert: the expression checker asks what it is.
         TypeRule("Temperature", "=ALERT = Boiler POPUP")
-        Assert.Contains(Dialogs, Function(d) d.StartsWith("Expression Checker") AndAlso d.Contains("Create New Alert"))
+        Assert.True(Dialogs.Any(Function(d) d.StartsWith("Expression Checker") AndAlso d.Contains("Create New Alert")), String.Join(vbLf, Dialogs))
         ' No mail server set: the e-mail alert reports the settings.
         TypeRule("Temperature", "=ALERT = [HighTemp] EMAIL")
         Assert.Contains(Dialogs, Function(d) d.Contains("Email settings are invalid"))
+    End Sub
+
+#End Region
+
+#Region "Search (T2, SR1-SR4, SR6)"
+
+    ' Tools > Search, find what: this edition searches entity names and notes.
+    Private Function OpenSearch(ByVal findWhat As String) As frmSearch
+        main.MMSearch.PerformClick()
+        frmPKMMain.formSearch.cboFTFindWhat.Text = findWhat
+        Return frmPKMMain.formSearch
+    End Function
+
+    Private Function Notes() As String()
+        Return {"Boiler", "Pump"}.Select(Function(n) frmPKMMain.CurrentPKM.RootEntity.SubEntityList.Cast(Of ElbeVik.KMEntity).First(Function(e) e.Name = n).CommentList.Item(1).uText).ToArray()
+    End Function
+
+    ' The Go To Items and Find in Category pages are left out of this edition's search panel
+    ' (EnableApplicationType); their buttons are clicked as the pages would.
+    Private Shared Sub ClickHidden(ByVal b As Button)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub T2_SearchPanelOpens()
+        OpenSearch("")
+        Assert.NotNull(frmPKMMain.formSearch)
+        Assert.False(main.MMSearch.Enabled)
+        Assert.False(main.SearchToolStripButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SR1_FindNextAndPrevious()
+        Dim s As frmSearch = OpenSearch("steam")
+        s.btnFTFindNext.PerformClick()
+        Assert.Equal("Boiler", frmPKMMain.CurrentEntity.Name)
+        s.btnFTFindNext.PerformClick()
+        Assert.Equal("Pump", frmPKMMain.CurrentEntity.Name)
+        s.btnFTFindPrevious.PerformClick()
+        Assert.Equal("Boiler", frmPKMMain.CurrentEntity.Name)
+        Assert.Equal("Boiler", main.CurrentTreeDV.SelectedNode.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SR2_ReplaceAndReplaceAll()
+        Dim s As frmSearch = OpenSearch("steam")
+        s.cboFTReplaceWith.Text = "water"
+        s.btnFTFindNext.PerformClick()
+        s.btnFTReplace.PerformClick()
+        Assert.Equal({"Vent the water before opening.", "Check the steam valve weekly."}, Notes())
+        s.cboFTFindWhat.Text = "the"
+        s.cboFTReplaceWith.Text = "that"
+        s.btnFTReplaceAll.PerformClick()
+        Assert.Equal({"Vent that water before opening.", "Check that steam valve weekly."}, Notes())
+    End Sub
+
+    <Fact>
+    Public Sub SR3_ListItemsAndGoTo()
+        Dim s As frmSearch = OpenSearch("")
+        ClickHidden(s.btnLIListItems)
+        Dim g As C1FlexGrid = s.fgLIListDisplay
+        Assert.Equal({"Entities ...", "Plant", "Boiler", "Pump"}, Enumerable.Range(1, 4).Select(Function(r) CStr(g.GetData(r, 1)).Trim()))
+        g.Select(3, 1)
+        ClickHidden(s.btnLIGoTo)
+        Assert.Equal("Boiler", frmPKMMain.CurrentEntity.Name)
+    End Sub
+
+    <Fact>
+    Public Sub SR4_ListNoteTextsAndGoTo()
+        Dim s As frmSearch = OpenSearch("")
+        ClickHidden(s.btnLTListText)
+        Dim g As C1FlexGrid = s.fgLTListDisplay
+        Assert.Equal("Check the steam valve weekly.", CStr(g.GetData(3, 1)).Trim())
+        g.Select(3, 1)
+        ClickHidden(s.btnLTGoTo)
+        Assert.Equal("Pump", frmPKMMain.CurrentEntity.Name)
+    End Sub
+
+    <Fact>
+    Public Sub SR6_CloseSearchPanel()
+        OpenSearch("").btnFTCancel.PerformClick()
+        Application.DoEvents()
+        Assert.Null(frmPKMMain.formSearch)
+        Assert.True(main.MMSearch.Enabled)
     End Sub
 
 #End Region

@@ -32,6 +32,9 @@ Partial Public Class frmPKMMain
         ' TabPage1 only holds the tab toolbar at design time (LayoutControls moves it to the
         ' selected model tab); model tabs must start at index 0 to line up with PKMList.
         TabControl1.TabPages.Remove(TabPage1)
+        ' The designer makes no MMReportOpts; Reports > Summary > Options opens the Report Options
+        ' panel and carries its check mark.
+        MMReportOpts = MMEditReports
 
         osInfo = New ClientInfo
         toolTip1 = New System.Windows.Forms.ToolTip(Me.components)
