@@ -29,6 +29,8 @@ Public Class ToolJobTests
         If frmPKMMain.formAlertManager IsNot Nothing Then frmPKMMain.formAlertManager.btnCloseForm.PerformClick()
         If main.MMSearch.Checked Then frmPKMMain.formSearch.btnFTCancel.PerformClick()
         main.SearchFlag = False ' what the search panel's 5 s timer does: grid edits count again
+        If frmPKMMain.formEditModuleText IsNot Nothing Then frmPKMMain.formEditModuleText.CloseButton.PerformClick()
+        If frmPKMMain.formVarDefinition IsNot Nothing Then frmPKMMain.formVarDefinition.btnClose.PerformClick()
         Answer = Function(f) DialogResult.No
         main.MMClose.PerformClick()
     End Sub
@@ -253,6 +255,79 @@ Public Class ToolJobTests
         Application.DoEvents()
         Assert.Null(frmPKMMain.formSearch)
         Assert.True(main.MMSearch.Enabled)
+    End Sub
+
+#End Region
+
+#Region "Customize Text (T3, CT1-CT2), Variable Manager (T4), XML (T5)"
+
+    ' Tools > Customize Text: the alternative text (column 2) of the first row of a grid.
+    Private Function CustomizeText(ByVal grid As Func(Of frmEditModuleText, C1FlexGrid), ByVal altText As String) As String
+        main.MMEditAltText.PerformClick()
+        Dim g As C1FlexGrid = grid(frmPKMMain.formEditModuleText)
+        g.SetData(1, 2, altText)
+        Return CStr(g.GetData(1, 4))
+    End Function
+
+    <Fact>
+    Public Sub T3_CustomizeTextOpensTheTextGrids()
+        main.MMEditAltText.PerformClick()
+        Dim t As frmEditModuleText = frmPKMMain.formEditModuleText
+        Assert.True(t.Visible)
+        Assert.True(t.MM_MessagesflexGrid.Rows.Count > 1)
+        Assert.True(t.PG_ControlsFlexGrid.Rows.Count > 1)
+    End Sub
+
+    <Fact>
+    Public Sub CT1_ChangeACaptionAndAMessage()
+        Dim caption As String = CustomizeText(Function(t) t.PG_ControlsFlexGrid, "My caption")
+        Dim message As String = CustomizeText(Function(t) t.MM_MessagesflexGrid, "My message")
+        Dim saved As Date = File.GetLastWriteTime(main.localAppDir & "\KMControlList.dat")
+        Threading.Thread.Sleep(1100)
+        frmPKMMain.formEditModuleText.ApplyButton.PerformClick()
+        Assert.Equal("My caption", TextCust.GetControlText(caption))
+        Assert.Equal("My message", TextCust.GetMessageText(message))
+        Assert.True(File.GetLastWriteTime(main.localAppDir & "\KMControlList.dat") > saved)
+    End Sub
+
+    <Fact>
+    Public Sub CT2_ClearAlternateTexts()
+        Dim message As String = CustomizeText(Function(t) t.MM_MessagesflexGrid, "My message")
+        frmPKMMain.formEditModuleText.ApplyButton.PerformClick()
+        frmPKMMain.formEditModuleText.ClearButton.PerformClick()
+        Assert.Equal("", TextCust.CkMsg.Item(message).MessageAltText)
+        Assert.NotEqual("My message", TextCust.GetMessageText(message))
+        frmPKMMain.formEditModuleText.CloseButton.PerformClick()
+        Assert.Null(frmPKMMain.formEditModuleText)
+    End Sub
+
+    <Fact>
+    Public Sub T4_VariableManagerDefinesGlobalAndLocalVariables()
+        TypeRule("Temperature", "120")
+        main.MMDefineGlobalVariable.PerformClick()
+        Dim v As frmVarDefinition = frmPKMMain.formVarDefinition
+        v.rbGlobalVar.Checked = True
+        v.txtName.Text = "Limit"
+        v.txtValue.Text = "100"
+        v.btnDefineVariable.PerformClick()
+        ' A local variable of Temperature whose source is the attribute Boiler : Temperature.
+        v.rbLocalVar.Checked = True
+        v.txtName.Text = "BoilerTemp"
+        v.cboSourceAttribute.SelectedIndex = v.cboSourceAttribute.Items.IndexOf("\Plant\Boiler : Temperature")
+        v.GetType().GetMethod("cboSourceAttribute_SelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(v, {v.cboSourceAttribute, EventArgs.Empty})
+        v.btnDefineVariable.PerformClick()
+        Dim g As ElbeVik.KMReference = frmPKMMain.CurrentPKM.GlobalReferenceList.Item(1)
+        Assert.Equal({"Limit", "100"}, {g.name, g.EmbeddedValue})
+        Dim l As ElbeVik.KMReference = frmPKMMain.CurrentAttribute.LocalReferenceList.Item(1)
+        Assert.Equal({"BoilerTemp", "120", "A0000000a-0000-0000-0000-000000000003"}, {l.name, v.txtValue.Text, l.SourceUID})
+    End Sub
+
+    <Fact>
+    Public Sub T5_ViewModelXml()
+        Record.Exception(Sub() main.MMViewXML.PerformClick())
+        Dim xml As New XmlDocument
+        xml.Load(main.localAppDir & "/plant.kmm.xml")
+        Assert.Equal("Plant", xml.SelectSingleNode("PKM/KM-Entity/Ent-Name").InnerText)
     End Sub
 
 #End Region

@@ -134,9 +134,9 @@ Module GUIModules
         CurrentItem = ItemType.None
     End Sub
     ''' <summary>
-    ''' Returns the text after the last backslash, or the whole path when there is none. InStrRev is
-    ''' 1-based, which makes p the zero-based start of the name: "C:\a\b.txt" gives p = 5 and
-    ''' "b.txt".
+    ''' Returns the text after the last backslash or slash (file dialogs under Mono give slashes),
+    ''' or the whole path when there is none. InStrRev is 1-based, which makes p the zero-based
+    ''' start of the name: "C:\a\b.txt" gives p = 5 and "b.txt".
     ''' </summary>
     Public Function getFileName(ByVal Path As String) As String
         Dim p As Integer
@@ -145,7 +145,7 @@ Module GUIModules
             Exit Function
         End If
         Try
-            p = InStrRev(Path, "\", , CompareMethod.Text)
+            p = Math.Max(InStrRev(Path, "\", , CompareMethod.Text), InStrRev(Path, "/"))
             getFileName = Path.Substring(p, Len(Path) - p)
         Catch ex As Exception
             getFileName = Path

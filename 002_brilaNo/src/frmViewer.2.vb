@@ -638,7 +638,7 @@ Partial Public Class frmViewer
         Dim FileFound As String
         Dim retval As Long
         FileFound = Space(255) 'pre-allocate string space
-        retval = FindExecutable(filePath, vbNullString, FileFound) 'find the executable               
+        retval = FindExecutable(filePath, "", FileFound) 'find the executable               
         ' Trim to returned, null terminated string      
         FileFound = Trim(FileFound)
         If (retval <= 32) Or (FileFound.Trim = "") Then
