@@ -214,10 +214,15 @@ Public Class ItemJobTests
         main.MMHelpGettingStarted.PerformClick()
         Dim gs As WizardPanelControl = Member(main, "get_GSPanel")
         ' The file dialog takes the path in its file-name box and the Open button.
-        Answer = Function(f) If(Not TypeOf Member(f, "owner") Is FileDialog, DialogResult.OK, Later(f, Sub()
-                                          CType(Member(Member(f, "owner"), "fileNameComboBox"), ComboBox).Text = kmm
-                                          Descendants(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                                      End Sub))
+        ' Asked again on each watcher tick while the dialog stays open (under load the first click may not take).
+        Answer = Function(f)
+                     If Not TypeOf Member(f, "owner") Is FileDialog Then Return DialogResult.OK
+                     f.BeginInvoke(Sub()
+                                       CType(Member(Member(f, "owner"), "fileNameComboBox"), ComboBox).Text = kmm
+                                       Descendants(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                                   End Sub)
+                     Return f.DialogResult
+                 End Function
         Click(gs.lnkOpen)
         Assert.Equal("Plant", frmPKMMain.CurrentPKM.RootEntity.Name)
         Assert.Contains(gs.pnlOpen.Controls.Cast(Of Control), Function(l) l.Text = Path.GetFileName(kmm))
