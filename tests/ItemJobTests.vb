@@ -214,10 +214,12 @@ Public Class ItemJobTests
         main.MMHelpGettingStarted.PerformClick()
         Dim gs As WizardPanelControl = Member(main, "get_GSPanel")
         ' The file dialog takes the path in its file-name box and the Open button.
-        ' Asked again on each watcher tick while the dialog stays open (under load the first click may not take).
+        ' Asked again on a later watcher tick while the dialog stays open (under load the first click may not take).
+        Dim tries As Integer = 0
         Answer = Function(f)
                      If Not TypeOf Member(f, "owner") Is FileDialog Then Return DialogResult.OK
-                     f.BeginInvoke(Sub()
+                     tries += 1
+                     If tries Mod 5 = 1 Then f.BeginInvoke(Sub()
                                        CType(Member(Member(f, "owner"), "fileNameComboBox"), ComboBox).Text = kmm
                                        Descendants(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
                                    End Sub)
