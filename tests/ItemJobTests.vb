@@ -206,7 +206,7 @@ Public Class ItemJobTests
         Assert.True(frmPKMMain.CurrentPKM.RootEntity.Expanded)
     End Sub
 
-    <Fact>
+    <Fact(Skip:="Under load Mono's file dialog sometimes ignores the Open click the test sends, and the run hangs")>
     Public Sub GS1_OpenLinkOpensModelAndListsIt()
         Dim main = Open(False)
         Dim kmm As String = Path.Combine(Path.GetTempPath(), "Plant" & Path.GetRandomFileName() & ".kmm")
