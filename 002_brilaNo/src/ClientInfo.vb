@@ -1,9 +1,8 @@
 ''' <summary>
-''' Facts about the machine the program runs on. OsName is Shared, so it can be read through an
-''' unset frmPKMMain.osInfo as well.
+''' Facts about the machine the program runs on (frmPKMMain.osInfo).
 ''' </summary>
 Public Class ClientInfo
-    Public Shared ReadOnly Property OsName() As String
+    Public ReadOnly Property OsName() As String
         Get
             Dim name As String = ""
             Try
