@@ -41,6 +41,16 @@ Friend Module ProgramStart
         Return main
     End Function
 
+    ' The program starts once per test process (its forms share state that a second start trips
+    ' over): the running main form with the dialog record cleared, or a first start.
+    Function RunningMain() As frmPKMMain
+        Dim main As frmPKMMain = frmPKMMain.MainForm
+        If main Is Nothing OrElse main.IsDisposed Then Return StartMain()
+        Dialogs.Clear()
+        Answer = Function(f) DialogResult.Cancel
+        Return main
+    End Function
+
     ' The caption and every text a dialog shows (Mono's message box keeps its text in a field).
     Function TextOf(ByVal f As Form) As String
         Dim s As String = f.Text

@@ -71,7 +71,7 @@ Public Class frmExprChecker
             ' With no resolver, external DTDs and entities in the file are not fetched.
             docEmailConfig.XmlResolver = Nothing
             docEmailConfig.Load(Environment.GetFolderPath _
-            (Environment.SpecialFolder.LocalApplicationData) + "\brilaNo\brilaNo\userEmailConfig.xml")
+            (Environment.SpecialFolder.LocalApplicationData) + "\episTree\episTree\userEmailConfig.xml")
             ' A missing file or element throws inside the Try. Fields read before the failure keep
             ' their values, and the rest keep what the emailConfig constructor gave them.
             Dim nodeEmailConfig As XmlElement = CType(docEmailConfig.SelectSingleNode("emailConfig"), XmlElement)

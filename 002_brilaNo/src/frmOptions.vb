@@ -144,7 +144,7 @@ Public Class frmOptions
         ec = New emailConfig
         Try
             Dim xdoc As New XmlDocument
-            xdoc.Load(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + "\brilaNo\brilaNo\userEmailConfig.xml")
+            xdoc.Load(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + "\episTree\episTree\userEmailConfig.xml")
             Dim xroot As XmlElement = xdoc.SelectSingleNode("emailConfig")
             node = xroot.SelectSingleNode("smtpServer")
             ec.smtpServer = node.InnerText
@@ -201,7 +201,7 @@ Public Class frmOptions
             node = xmlDoc.CreateElement("userPasswd")
             node.InnerText = ec.userPasswd
             root.AppendChild(node)
-            Dim sSaveLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + "\brilaNo\brilaNo\userEmailConfig.xml"
+            Dim sSaveLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + "\episTree\episTree\userEmailConfig.xml"
             xmlDoc.Save(sSaveLocation)
             lblStatus.Visible = False
             lblStatus.ForeColor = Color.Black

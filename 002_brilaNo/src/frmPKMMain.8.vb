@@ -267,6 +267,7 @@ Partial Public Class frmPKMMain
         End If
         If Not frmGlobal Is Nothing Then frmGlobal.DisplayPKMData()
         LayoutControls()
+        isDataView = True
         TreeViewDataView.LoadAttributes(CurrentPKM)
 
         If isGlobalBoxChecked Then

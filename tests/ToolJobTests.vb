@@ -1,0 +1,335 @@
+Imports System.Windows.Forms
+Imports brilaNo
+Imports C1.Win.C1FlexGrid
+
+' Issue 9, Tools: the Alert Manager, Search, Customize Text, Variable Manager, XML view, Options and
+' the expression checker, run from the started program on the model tests/data/tools/plant.kmm.
+Public Class ToolJobTests
+    Implements IDisposable
+
+    Private ReadOnly main As frmPKMMain
+
+    ' Opens a copy of the plant model in the running program.
+    Public Sub New()
+        main = RunningMain()
+        Dim kmm As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "plant.kmm")
+        Directory.CreateDirectory(Path.GetDirectoryName(kmm))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "data", "tools", "plant.kmm"), kmm)
+        ' What File > Open does once its dialog returns the file (Mono's dialog keeps an old folder).
+        main.OpenPKM(kmm)
+        main.SetNewPathforFiles(kmm)
+        main.MarkSaved()
+    End Sub
+
+    ' Closes the tool windows and File > Close the model without saving it.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.OfType(Of frmAlertPopup).ToList()
+            f.Close()
+        Next
+        If frmPKMMain.formAlertManager IsNot Nothing Then frmPKMMain.formAlertManager.btnCloseForm.PerformClick()
+        If main.MMSearch.Checked Then frmPKMMain.formSearch.btnFTCancel.PerformClick()
+        main.SearchFlag = False ' what the search panel's 5 s timer does: grid edits count again
+        If frmPKMMain.formEditModuleText IsNot Nothing Then frmPKMMain.formEditModuleText.CloseButton.PerformClick()
+        If frmPKMMain.formVarDefinition IsNot Nothing Then frmPKMMain.formVarDefinition.btnClose.PerformClick()
+        Answer = Function(f) DialogResult.No
+        main.MMClose.PerformClick()
+    End Sub
+
+    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    Private Shared Sub EditCell(ByVal g As C1FlexGrid, ByVal r As Integer, ByVal c As Integer, ByVal text As String)
+        g.StartEditing(r, c)
+        g.Editor.Text = text
+        g.FinishEditing()
+    End Sub
+
+    Private Shared Sub Key(ByVal c As Control, ByVal k As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
+    End Sub
+
+    ' Selects an attribute in the data view (attributes shown) and types a rule into the Rules panel.
+    Private Sub TypeRule(ByVal attribute As String, ByVal rule As String)
+        main.ViewAttributesToolStripMenuItem.Checked = True
+        main.CurrentTreeDV.SelectedNode = main.CurrentTreeDV.Nodes.Cast(Of TreeNode).SelectMany(Function(n) Flatten(n)).First(Function(n) n.Text = attribute)
+        If Not main.MMViewDerivation.Checked Then main.MMViewDerivation.PerformClick()
+        Dim g As C1FlexGrid = main.frmDerivation.flexGrid
+        g.Focus()
+        Key(g, Keys.Insert)
+        EditCell(g, g.Rows.Count - 1, 1, rule)
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Flatten(ByVal n As TreeNode) As IEnumerable(Of TreeNode)
+        Return {n}.Concat(n.Nodes.Cast(Of TreeNode).SelectMany(Function(x) Flatten(x)))
+    End Function
+
+    ' Tools > Alert Manager; its first alert, named HighTemp, mailed to the operator.
+    Private Function OpenAlertManager() As frmAlertMgr
+        main.MMAlertManager.PerformClick()
+        Dim am As frmAlertMgr = frmPKMMain.formAlertManager
+        EditCell(am.C1FlexGrid1, 1, 1, "HighTemp")
+        EditCell(am.C1FlexGrid1, 1, 2, "operator@example.com")
+        EditCell(am.C1FlexGrid1, 1, 3, "Boiler too hot")
+        am.tbMessage.Text = "The boiler is over its limit."
+        Return am
+    End Function
+
+    ' Tools > Options, Alerts page: the SMTP server and sender address, Apply.
+    Private Sub SetMailServer(ByVal server As String)
+        Answer = Function(f)
+                     Dim o As frmOptions = TryCast(f, frmOptions)
+                     If o Is Nothing Then Return DialogResult.Cancel
+                     o.TreeView1.SelectedNode = o.TreeView1.Nodes.Add("Alerts")
+                     o.tbSMTP.Text = server
+                     o.tbUserName.Text = "plant@example.com"
+                     o.cmdEmailConfig.PerformClick()
+                     o.cmdClose.PerformClick()
+                     Return DialogResult.Cancel
+                 End Function
+        main.MMOptions.PerformClick()
+        Answer = Function(f) DialogResult.Cancel
+    End Sub
+
+#Region "Alert Manager (T1, AL1-AL4)"
+
+    <Fact>
+    Public Sub T1_AlertManagerOpensWithAFirstAlert()
+        main.MMAlertManager.PerformClick()
+        Dim g As C1FlexGrid = frmPKMMain.formAlertManager.C1FlexGrid1
+        Assert.Equal("ALERT1", g.GetData(1, 1))
+        Assert.Equal("ALERT1", frmPKMMain.CurrentPKM.UserAlertList.Item(1).Name)
+        Assert.True(main.MMinsertAlert.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub AL1_DefineAlertsWithUniqueNames()
+        Dim am As frmAlertMgr = OpenAlertManager()
+        Key(am.C1FlexGrid1, Keys.Insert)
+        EditCell(am.C1FlexGrid1, 2, 1, "hightemp")
+        Dim alerts As ElbeVik.KMAlertList = frmPKMMain.CurrentPKM.UserAlertList
+        Assert.Equal({"HighTemp", "operator@example.com", "Boiler too hot", "The boiler is over its limit."},
+                     {alerts.Item(1).Name, alerts.Item(1).AlertTo, alerts.Item(1).AlertSubject, alerts.Item(1).AlertText})
+        ' A name already taken (in any case) is refused and a generated one given.
+        Assert.Equal("ALERT2", alerts.Item(2).Name)
+        Assert.Contains(Dialogs, Function(d) d.Contains("Duplicate name: hightemp"))
+    End Sub
+
+    <Fact>
+    Public Sub AL2_ActivateAllAlerts()
+        Dim am As frmAlertMgr = OpenAlertManager()
+        am.C1FlexGrid1.Select(1, 4)
+        Key(am.C1FlexGrid1, Keys.Space)
+        Assert.Equal("Inactive", frmPKMMain.CurrentPKM.UserAlertList.Item(1).Status)
+        am.cmdActivateAllAlerts.PerformClick()
+        Assert.Equal("Active", frmPKMMain.CurrentPKM.UserAlertList.Item(1).Status)
+        Assert.Equal(CheckEnum.Checked, am.C1FlexGrid1.GetCellCheck(1, 4))
+    End Sub
+
+    <Fact>
+    Public Sub AL3_RuleFiresPopupAndMail()
+        Dim smtp = netDumbster.smtp.SimpleSmtpServer.Start(25)
+        Try
+            SetMailServer("127.0.0.1")
+            OpenAlertManager()
+            TypeRule("Temperature", "=ALERT = [HighTemp] POPUP EMAIL")
+            Dim pop As frmAlertPopup = Application.OpenForms.OfType(Of frmAlertPopup).Single()
+            Assert.Equal("The boiler is over its limit.", pop.tbxAlert.Text)
+            Dim mail = smtp.ReceivedEmail.Single()
+            Assert.Equal({"operator@example.com", "plant@example.com", "Boiler too hot"},
+                         {mail.ToAddresses(0).Address, mail.FromAddress.Address, mail.Subject})
+            ' "Do not show this alert again" makes it inactive: the rule fires nothing more.
+            pop.cbxSuppress.Checked = True
+            pop.btnClose.PerformClick()
+            Assert.Equal("Inactive", frmPKMMain.CurrentPKM.UserAlertList.Item(1).Status)
+            TypeRule("Temperature", "=ALERT = [HighTemp] POPUP EMAIL")
+            Assert.Empty(Application.OpenForms.OfType(Of frmAlertPopup))
+            Assert.Equal(1, smtp.ReceivedEmailCount)
+        Finally
+            smtp.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AL4_CloseAlertManager()
+        Dim am As frmAlertMgr = OpenAlertManager()
+        am.btnCloseForm.PerformClick()
+        Application.DoEvents()
+        Assert.Null(frmPKMMain.formAlertManager)
+        Assert.True(main.MMAlertManager.Enabled)
+        Assert.False(main.MMAlertManager.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub AlertRuleErrors()
+        SetMailServer("")
+        OpenAlertManager()
+        ' A name that is no alert: the expression checker asks what it is.
+        TypeRule("Temperature", "=ALERT = Boiler POPUP")
+        Assert.True(Dialogs.Any(Function(d) d.StartsWith("Expression Checker") AndAlso d.Contains("Create New Alert")), String.Join(vbLf, Dialogs))
+        ' No mail server set: the e-mail alert reports the settings.
+        TypeRule("Temperature", "=ALERT = [HighTemp] EMAIL")
+        Assert.Contains(Dialogs, Function(d) d.Contains("Email settings are invalid"))
+    End Sub
+
+#End Region
+
+#Region "Search (T2, SR1-SR4, SR6)"
+
+    ' Tools > Search, find what: this edition searches entity names and notes.
+    Private Function OpenSearch(ByVal findWhat As String) As frmSearch
+        main.MMSearch.PerformClick()
+        frmPKMMain.formSearch.cboFTFindWhat.Text = findWhat
+        Return frmPKMMain.formSearch
+    End Function
+
+    Private Function Notes() As String()
+        Return {"Boiler", "Pump"}.Select(Function(n) frmPKMMain.CurrentPKM.RootEntity.SubEntityList.Cast(Of ElbeVik.KMEntity).First(Function(e) e.Name = n).CommentList.Item(1).uText).ToArray()
+    End Function
+
+    ' The Go To Items and Find in Category pages are left out of this edition's search panel
+    ' (EnableApplicationType); their buttons are clicked as the pages would.
+    Private Shared Sub ClickHidden(ByVal b As Button)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub T2_SearchPanelOpens()
+        OpenSearch("")
+        Assert.NotNull(frmPKMMain.formSearch)
+        Assert.False(main.MMSearch.Enabled)
+        Assert.False(main.SearchToolStripButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SR1_FindNextAndPrevious()
+        Dim s As frmSearch = OpenSearch("steam")
+        s.btnFTFindNext.PerformClick()
+        Assert.Equal("Boiler", frmPKMMain.CurrentEntity.Name)
+        s.btnFTFindNext.PerformClick()
+        Assert.Equal("Pump", frmPKMMain.CurrentEntity.Name)
+        s.btnFTFindPrevious.PerformClick()
+        Assert.Equal("Boiler", frmPKMMain.CurrentEntity.Name)
+        Assert.Equal("Boiler", main.CurrentTreeDV.SelectedNode.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SR2_ReplaceAndReplaceAll()
+        Dim s As frmSearch = OpenSearch("steam")
+        s.cboFTReplaceWith.Text = "water"
+        s.btnFTFindNext.PerformClick()
+        s.btnFTReplace.PerformClick()
+        Assert.Equal({"Vent the water before opening.", "Check the steam valve weekly."}, Notes())
+        s.cboFTFindWhat.Text = "the"
+        s.cboFTReplaceWith.Text = "that"
+        s.btnFTReplaceAll.PerformClick()
+        Assert.Equal({"Vent that water before opening.", "Check that steam valve weekly."}, Notes())
+    End Sub
+
+    <Fact>
+    Public Sub SR3_ListItemsAndGoTo()
+        Dim s As frmSearch = OpenSearch("")
+        ClickHidden(s.btnLIListItems)
+        Dim g As C1FlexGrid = s.fgLIListDisplay
+        Assert.Equal({"Entities ...", "Plant", "Boiler", "Pump"}, Enumerable.Range(1, 4).Select(Function(r) CStr(g.GetData(r, 1)).Trim()))
+        g.Select(3, 1)
+        ClickHidden(s.btnLIGoTo)
+        Assert.Equal("Boiler", frmPKMMain.CurrentEntity.Name)
+    End Sub
+
+    <Fact>
+    Public Sub SR4_ListNoteTextsAndGoTo()
+        Dim s As frmSearch = OpenSearch("")
+        ClickHidden(s.btnLTListText)
+        Dim g As C1FlexGrid = s.fgLTListDisplay
+        Assert.Equal("Check the steam valve weekly.", CStr(g.GetData(3, 1)).Trim())
+        g.Select(3, 1)
+        ClickHidden(s.btnLTGoTo)
+        Assert.Equal("Pump", frmPKMMain.CurrentEntity.Name)
+    End Sub
+
+    <Fact>
+    Public Sub SR6_CloseSearchPanel()
+        OpenSearch("").btnFTCancel.PerformClick()
+        Application.DoEvents()
+        Assert.Null(frmPKMMain.formSearch)
+        Assert.True(main.MMSearch.Enabled)
+    End Sub
+
+#End Region
+
+#Region "Customize Text (T3, CT1-CT2), Variable Manager (T4), XML (T5)"
+
+    ' Tools > Customize Text: the alternative text (column 2) of the first row of a grid.
+    Private Function CustomizeText(ByVal grid As Func(Of frmEditModuleText, C1FlexGrid), ByVal altText As String) As String
+        main.MMEditAltText.PerformClick()
+        Dim g As C1FlexGrid = grid(frmPKMMain.formEditModuleText)
+        g.SetData(1, 2, altText)
+        Return CStr(g.GetData(1, 4))
+    End Function
+
+    <Fact>
+    Public Sub T3_CustomizeTextOpensTheTextGrids()
+        main.MMEditAltText.PerformClick()
+        Dim t As frmEditModuleText = frmPKMMain.formEditModuleText
+        Assert.True(t.Visible)
+        Assert.True(t.MM_MessagesflexGrid.Rows.Count > 1)
+        Assert.True(t.PG_ControlsFlexGrid.Rows.Count > 1)
+    End Sub
+
+    <Fact>
+    Public Sub CT1_ChangeACaptionAndAMessage()
+        Dim caption As String = CustomizeText(Function(t) t.PG_ControlsFlexGrid, "My caption")
+        Dim message As String = CustomizeText(Function(t) t.MM_MessagesflexGrid, "My message")
+        Dim saved As Date = File.GetLastWriteTime(main.localAppDir & "\KMControlList.dat")
+        Threading.Thread.Sleep(1100)
+        frmPKMMain.formEditModuleText.ApplyButton.PerformClick()
+        Assert.Equal("My caption", TextCust.GetControlText(caption))
+        Assert.Equal("My message", TextCust.GetMessageText(message))
+        Assert.True(File.GetLastWriteTime(main.localAppDir & "\KMControlList.dat") > saved)
+    End Sub
+
+    <Fact>
+    Public Sub CT2_ClearAlternateTexts()
+        Dim message As String = CustomizeText(Function(t) t.MM_MessagesflexGrid, "My message")
+        frmPKMMain.formEditModuleText.ApplyButton.PerformClick()
+        frmPKMMain.formEditModuleText.ClearButton.PerformClick()
+        Assert.Equal("", TextCust.CkMsg.Item(message).MessageAltText)
+        Assert.NotEqual("My message", TextCust.GetMessageText(message))
+        frmPKMMain.formEditModuleText.CloseButton.PerformClick()
+        Assert.Null(frmPKMMain.formEditModuleText)
+    End Sub
+
+    <Fact>
+    Public Sub T4_VariableManagerDefinesGlobalAndLocalVariables()
+        TypeRule("Temperature", "120")
+        main.MMDefineGlobalVariable.PerformClick()
+        Dim v As frmVarDefinition = frmPKMMain.formVarDefinition
+        v.rbGlobalVar.Checked = True
+        v.txtName.Text = "Limit"
+        v.txtValue.Text = "100"
+        v.btnDefineVariable.PerformClick()
+        ' A local variable of Temperature whose source is the attribute Boiler : Temperature.
+        v.rbLocalVar.Checked = True
+        v.txtName.Text = "BoilerTemp"
+        v.cboSourceAttribute.SelectedIndex = v.cboSourceAttribute.Items.IndexOf("\Plant\Boiler : Temperature")
+        v.GetType().GetMethod("cboSourceAttribute_SelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(v, {v.cboSourceAttribute, EventArgs.Empty})
+        v.btnDefineVariable.PerformClick()
+        Dim g As ElbeVik.KMReference = frmPKMMain.CurrentPKM.GlobalReferenceList.Item(1)
+        Assert.Equal({"Limit", "100"}, {g.name, g.EmbeddedValue})
+        Dim l As ElbeVik.KMReference = frmPKMMain.CurrentAttribute.LocalReferenceList.Item(1)
+        Assert.Equal({"BoilerTemp", "120", "A0000000a-0000-0000-0000-000000000003"}, {l.name, v.txtValue.Text, l.SourceUID})
+    End Sub
+
+    <Fact>
+    Public Sub T5_ViewModelXml()
+        Record.Exception(Sub() main.MMViewXML.PerformClick())
+        Dim xml As New XmlDocument
+        xml.Load(main.localAppDir & "/plant.kmm.xml")
+        Assert.Equal("Plant", xml.SelectSingleNode("PKM/KM-Entity/Ent-Name").InnerText)
+    End Sub
+
+#End Region
+
+End Class
