@@ -332,4 +332,120 @@ Public Class ToolJobTests
 
 #End Region
 
+#Region "Options (T6, OP1-OP8)"
+
+    ' Tools > Options; the page's steps run while the modal dialog is up, then Close.
+    Private Sub InOptions(ByVal page As String, ByVal steps As Action(Of frmOptions))
+        Answer = Function(f)
+                     Dim o As frmOptions = TryCast(f, frmOptions)
+                     If o Is Nothing Then Return If(f.Text.Contains("Folder"), ClickButton(f, "OK"), DialogResult.Cancel)
+                     o.TreeView1.SelectedNode = o.TreeView1.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = page)
+                     If o.TreeView1.SelectedNode Is Nothing Then o.TreeView1.SelectedNode = o.TreeView1.Nodes.Add(page)
+                     steps(o)
+                     o.cmdClose.PerformClick()
+                     Return DialogResult.Cancel
+                 End Function
+        main.MMOptions.PerformClick()
+        Answer = Function(f) DialogResult.Cancel
+    End Sub
+
+    Private Shared Function ClickButton(ByVal f As Form, ByVal text As String) As DialogResult
+        AllControls(f).OfType(Of Button).First(Function(b) b.Text = text).PerformClick()
+        Return DialogResult.OK
+    End Function
+
+    <Fact>
+    Public Sub T6_OptionsShowsItsPages()
+        Dim pages As String() = Nothing
+        InOptions("Messages", Sub(o)
+                                  pages = o.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                                  Assert.True(o.grpReactivateMsgs.Visible)
+                                  Assert.False(o.TabControl1.Visible)
+                              End Sub)
+        Assert.Equal({"File Locations", "Messages", "Notes"}, pages)
+        Assert.Null(frmPKMMain.formOptions)
+    End Sub
+
+    <Fact>
+    Public Sub OP1_OutlookAndWebPageFolders()
+        ' Browse For Folder: pick the first folder of its tree, OK.
+        Answer = Function(f)
+                     Dim tree As TreeView = AllControls(f).OfType(Of TreeView).First()
+                     tree.Nodes(0).Expand()
+                     tree.SelectedNode = tree.Nodes(0).Nodes(0)
+                     Return ClickButton(f, "OK")
+                 End Function
+        Dim o As New frmOptions
+        o.Show()
+        o.cmdFindOutlookFolder.PerformClick()
+        o.cbxDisplayWebPageProps.Checked = False
+        Assert.True(Directory.Exists(o.txtOutlookItemLocation.Text), String.Join(vbLf, Dialogs))
+        Assert.Equal(o.txtOutlookItemLocation.Text, frmPKMMain.userProp.pathOutlookSaveLocation)
+        Assert.True(frmPKMMain.userProp.skipPromptforWebPageLocation)
+        o.cmdClose.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub OP2_MailSettingsKept()
+        SetMailServer("127.0.0.1")
+        InOptions("Alerts", Sub(o) Assert.Equal({"127.0.0.1", "plant@example.com"}, {o.tbSMTP.Text, o.tbUserName.Text}))
+    End Sub
+
+    <Fact>
+    Public Sub OP3_ReactivateMessages()
+        Dim msg As ElbeVik.CheckedMsg = TextCust.CkMsg.Cast(Of DictionaryEntry).Select(Function(d) CType(d.Value, ElbeVik.CheckedMsg)).First()
+        msg.Suppress = True
+        frmPKMMain.userProp.skipTip = True
+        Dim status As String = Nothing
+        InOptions("Messages", Sub(o)
+                                  o.cmdReactivateMsgs.PerformClick()
+                                  status = o.lblStatus.Text
+                              End Sub)
+        Assert.False(msg.Suppress)
+        Assert.False(frmPKMMain.userProp.skipTip)
+        Assert.Equal("All deactivated messages have been reactivated.", status)
+    End Sub
+
+    <Fact>
+    Public Sub OP4_WebMailKeptAs()
+        InOptions("Web based email", Sub(o)
+                                         o.rbTextFile.Checked = True
+                                         o.cbxDisplayEmailProps.Checked = False
+                                     End Sub)
+        Assert.Equal(WebArchive.WebArchiveType.TextFile, frmPKMMain.userProp.UrlDragAction)
+        Assert.True(frmPKMMain.userProp.skipPromptforUrlDragAction)
+    End Sub
+
+    <Fact>
+    Public Sub OP5_DefaultNoteFont()
+        InOptions("Notes", Sub(o) o.TextControl2.Selection.FontName = "DejaVu Serif")
+        Assert.Equal("DejaVu Serif", frmPKMMain.userProp.defaultEditorFontName)
+    End Sub
+
+    <Fact>
+    Public Sub OP6_FileVerification()
+        Dim verify As Boolean = frmPKMMain.userProp.verifyFiles
+        InOptions("File Locations", Sub(o) o.cbxFileVerification.Checked = Not verify)
+        Assert.Equal(Not verify, frmPKMMain.userProp.verifyFiles)
+    End Sub
+
+    <Fact>
+    Public Sub OP7_ResolveFilesListsMissingFiles()
+        frmPKMMain.CurrentEntity.AppendReferenceFile().Path = "/nowhere/spec.pdf"
+        Dim listed As String = Nothing
+        Answer = Function(f)
+                     Dim r As ResolveFileDialog = TryCast(f, ResolveFileDialog)
+                     If r IsNot Nothing Then listed = String.Join(",", r.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                     Return DialogResult.Cancel
+                 End Function
+        Dim o As New frmOptions
+        o.Show()
+        o.TabControl1.SelectedTab = o.TabPage3
+        o.Button1.PerformClick()
+        o.Close()
+        Assert.True(listed IsNot Nothing AndAlso listed.Contains("spec.pdf"), String.Join(vbLf, Dialogs))
+    End Sub
+
+#End Region
+
 End Class
