@@ -448,4 +448,66 @@ Public Class ToolJobTests
 
 #End Region
 
+#Region "Expression checker and pickers (EX1-EX3)"
+
+    ' A rule naming the unknown Limit opens the expression checker; steps run in it.
+    Private Function CheckRule(ByVal rule As String, ByVal steps As Action(Of frmExprChecker)) As String
+        Dim seen As String = Nothing
+        Answer = Function(f)
+                     Dim x As frmExprChecker = TryCast(f, frmExprChecker)
+                     If x Is Nothing Then Return DialogResult.Cancel
+                     seen = x.txtExpression.SelectedText
+                     steps(x)
+                     Return x.DialogResult
+                 End Function
+        TypeRule("Temperature", rule)
+        Answer = Function(f) DialogResult.Cancel
+        Return seen
+    End Function
+
+    <Fact>
+    Public Sub EX1_CheckerSelectsTheUnknownNameAndTurnsTextIntoALiteral()
+        Dim result As String = Nothing
+        Assert.Equal("Limit", CheckRule("=Limit * 2", Sub(x)
+                                                          x.btnTextAll.PerformClick()
+                                                          result = x.txtExpression.Text
+                                                          x.btnOK.PerformClick()
+                                                      End Sub))
+        Assert.Equal("""=Limit * 2""", result)
+    End Sub
+
+    <Fact>
+    Public Sub EX2_CheckerDeclaresAGlobalVariable()
+        CheckRule("=Limit * 2", Sub(x)
+                                    x.btnCreateGlobal.PerformClick()
+                                    x.btnOK.PerformClick()
+                                End Sub)
+        Assert.Equal("Limit", frmPKMMain.CurrentPKM.GlobalReferenceList.Item(1).name)
+        Assert.Equal("={Limit} * 2", frmPKMMain.CurrentAttribute.Derivation.ExpressionList(1).DExpression)
+    End Sub
+
+    <Fact>
+    Public Sub EX3_PickAVariableIntoAnAlertMessage()
+        Dim am As frmAlertMgr = OpenAlertManager()
+        main.MMDefineGlobalVariable.PerformClick()
+        frmPKMMain.formVarDefinition.rbGlobalVar.Checked = True
+        frmPKMMain.formVarDefinition.txtName.Text = "Limit"
+        frmPKMMain.formVarDefinition.btnDefineVariable.PerformClick()
+        Answer = Function(f)
+                     Dim v As FindVars = TryCast(f, FindVars)
+                     If v Is Nothing Then Return DialogResult.Cancel
+                     v.LBFindVars.SelectedItem = v.LBFindVars.Items.Cast(Of Object).First(Function(i) i.ToString().Contains("Limit"))
+                     v.Button2.PerformClick()
+                     Return v.DialogResult
+                 End Function
+        am.tbMessage.Text = "Over ?"
+        am.tbMessage.SelectionStart = 6
+        For Each c As Char In "?{"
+            am.GetType().GetMethod("tbMessage_CharacterEntered", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(am, {am.tbMessage, New KeyPressEventArgs(c)})
+        Next
+        Assert.Equal("Over {Limit}", am.tbMessage.Text)
+    End Sub
+
+#End Region
+
 End Class
