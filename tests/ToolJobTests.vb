@@ -508,6 +508,27 @@ Public Class ToolJobTests
         Assert.Equal("Over {Limit}", am.tbMessage.Text)
     End Sub
 
+    <Fact>
+    Public Sub SearchAndVariableErrors()
+        Dim s As frmSearch = OpenSearch("turbine")
+        s.btnFTFindNext.PerformClick()
+        Assert.Contains(Dialogs, Function(d) d.Contains("No match was found for ""turbine"""))
+        main.MMDefineGlobalVariable.PerformClick()
+        Dim v As frmVarDefinition = frmPKMMain.formVarDefinition
+        ' Local scope with no attribute chosen; then a global name taken in another case.
+        v.txtName.Text = "Limit"
+        v.btnDefineVariable.PerformClick()
+        Assert.Contains(Dialogs, Function(d) d.Contains("Select an attribute before defining a local variable."))
+        v.rbGlobalVar.Checked = True
+        v.txtName.Text = "Limit"
+        v.btnDefineVariable.PerformClick()
+        v.btnNew.PerformClick()
+        v.txtName.Text = "LIMIT"
+        v.btnDefineVariable.PerformClick()
+        Assert.Contains(Dialogs, Function(d) d.Contains("A variable named ""LIMIT"" already exists."))
+        Assert.Equal(1, frmPKMMain.CurrentPKM.GlobalReferenceList.Length)
+    End Sub
+
 #End Region
 
 End Class
