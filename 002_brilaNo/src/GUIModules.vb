@@ -423,6 +423,9 @@ Module GUIModules
         If tPanel Is Nothing Then
             Exit Sub
         Else
+            ' Mono leaves a fill-docked auto-scroll form's hidden scroll bar at -1..-1, and taking the
+            ' form out of its panel then throws when the bar is set back to 0; a range up to 0 holds it.
+            frm.HorizontalScroll.Maximum = 0
             frm.Parent.Controls.Remove(frm)
 
             If tPanel.Parent.Name = "pnlFloat" Then
