@@ -206,28 +206,19 @@ Public Class ItemJobTests
         Assert.True(frmPKMMain.CurrentPKM.RootEntity.Expanded)
     End Sub
 
-    <Fact(Skip:="Under load Mono's file dialog sometimes ignores the Open click the test sends, and the run hangs")>
-    Public Sub GS1_OpenLinkOpensModelAndListsIt()
+    <Fact>
+    Public Sub GS1_RecentFileLinkOpensModel()
         Dim main = Open(False)
         Dim kmm As String = Path.Combine(Path.GetTempPath(), "Plant" & Path.GetRandomFileName() & ".kmm")
         File.WriteAllText(kmm, Model.Replace("Station", "Plant"))
+        main.OpenPKM(kmm)
+        ' Closed again, so the pane's recent-file link is what opens it.
+        main.MMClose.PerformClick()
+        Assert.Equal("Station", frmPKMMain.CurrentPKM.RootEntity.Name)
         main.MMHelpGettingStarted.PerformClick()
         Dim gs As WizardPanelControl = Member(main, "get_GSPanel")
-        ' The file dialog takes the path in its file-name box and the Open button.
-        ' Asked again on a later watcher tick while the dialog stays open (under load the first click may not take).
-        Dim tries As Integer = 0
-        Answer = Function(f)
-                     If Not TypeOf Member(f, "owner") Is FileDialog Then Return DialogResult.OK
-                     tries += 1
-                     If tries Mod 5 = 1 Then f.BeginInvoke(Sub()
-                                       CType(Member(Member(f, "owner"), "fileNameComboBox"), ComboBox).Text = kmm
-                                       Descendants(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                                   End Sub)
-                     Return f.DialogResult
-                 End Function
-        Click(gs.lnkOpen)
+        Click(gs.pnlOpen.Controls.OfType(Of LinkLabel).First(Function(l) l.Text = Path.GetFileName(kmm)))
         Assert.Equal("Plant", frmPKMMain.CurrentPKM.RootEntity.Name)
-        Assert.Contains(gs.pnlOpen.Controls.Cast(Of Control), Function(l) l.Text = Path.GetFileName(kmm))
     End Sub
 
     <Fact>
