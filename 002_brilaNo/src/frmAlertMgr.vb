@@ -70,6 +70,7 @@ Partial Public Class frmAlertMgr
 			tMainForm.clearPanelProp("frmAlertMgr")
 			tMainForm.restoreTreeFocus()
 			tMainForm.resizeMainForm()
+			frmPKMMain.formAlertManager = Nothing
 		End If
 		tMainForm.MMinsertAlert.Enabled = False
 	End Sub
@@ -757,6 +758,7 @@ Partial Public Class frmAlertMgr
 			tMainForm.CMInsertAlerts.Enabled = False
 			If isDocked Then
 				tMainForm.clearPanelProp("frmAlertMgr")
+				frmPKMMain.formAlertManager = Nothing
 			End If
 			tMainForm.MMinsertAlert.Enabled = False
 		End If
