@@ -586,7 +586,7 @@ Partial Public Class frmSearch
         btnFTFindNext.PerformClick()
         Dim occurrences As Integer = 0
         For Each md As MatchPtr In MatchList
-            occurrences += (CStr(md.TextItem).Length - CStr(md.TextItem).ToUpper.Replace(cboFTFindWhat.Text.ToUpper, "").Length) \ cboFTFindWhat.Text.Length
+            occurrences += CountReplacements(CStr(md.TextItem), cboFTFindWhat.Text)
         Next
         Scanning = True
         For i As Integer = 1 To occurrences
