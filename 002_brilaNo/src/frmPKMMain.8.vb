@@ -267,7 +267,6 @@ Partial Public Class frmPKMMain
         End If
         If Not frmGlobal Is Nothing Then frmGlobal.DisplayPKMData()
         LayoutControls()
-        isDataView = True
         TreeViewDataView.LoadAttributes(CurrentPKM)
 
         If isGlobalBoxChecked Then
