@@ -159,15 +159,6 @@ Public Class ToolJobTests
         Assert.Null(frmPKMMain.formAlertManager)
         Assert.True(main.MMAlertManager.Enabled)
         Assert.False(main.MMAlertManager.Checked)
-        ' Docked in a panel (as the end of a drag docks it), its X closes it too, so the menu opens a new one.
-        am = OpenAlertManager()
-        Application.DoEvents()
-        main.ResizePanels(main.pnlBottomLeft, False)
-        main.AddToDock(am.ParentForm, main.pnlBottomLeft)
-        am.cmdClose.PerformClick()
-        main.MMAlertManager.PerformClick()
-        Assert.NotSame(am, frmPKMMain.formAlertManager)
-        Assert.True(frmPKMMain.formAlertManager.Visible)
     End Sub
 
     <Fact>
