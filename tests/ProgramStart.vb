@@ -14,9 +14,9 @@ Friend Module ProgramStart
     Friend Answer As Func(Of Form, DialogResult) = Function(f) DialogResult.Cancel
     Private WithEvents watcher As Timer
 
-    Function StartMain() As frmPKMMain
-        ' A fresh per-user folder for each start, as on a first run.
-        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()))
+    Function StartMain(Optional ByVal restart As Boolean = False) As frmPKMMain
+        ' A fresh per-user folder for each start, as on a first run; a restart keeps the last one.
+        If Not restart Then Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()))
         Dialogs.Clear()
         Answer = Function(f) DialogResult.Cancel
         If watcher Is Nothing Then watcher = New Timer With {.Interval = 200}

@@ -482,6 +482,7 @@ Partial Public Class frmPKMMain
                 Me.cboLayout.Items.Add(New String(CType(" Rule View", Char())))
         End Select
         Me.cboLayout.Items.Add(New String(CType(" Custom View", Char())))
+        SetViewMenu()
         isManualSelection = True
         Try
             ' If this assignment throws, the first item, Info View, is selected instead.
