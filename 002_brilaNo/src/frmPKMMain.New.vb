@@ -53,6 +53,7 @@ Partial Public Class frmPKMMain
 
         initializeKMMessagesAndControls(False)
         initRecentFiles()
+        SetRecentFilesMenu()
     End Sub
 
 End Class
