@@ -267,6 +267,12 @@ Public Class EditJobTests
         Answer = Fill("Weight", "12")
         Click(main.MMInsertAttribute)
         Assert.Equal("Count=5,Code=X1,Weight=12|", Shown("Stock"))
+        ' Shift+Insert on an entity opens Add Item once: two dialogs in all.
+        Pick("Stock")
+        Answer = Fill("Height", "3")
+        Key(Keys.Shift Or Keys.Insert)
+        Assert.Equal("Count=5,Code=X1,Weight=12,Height=3|", Shown("Stock"))
+        Assert.Equal(2, answered.Count)
     End Sub
 
     <Fact>

@@ -96,8 +96,6 @@ Partial Public Class TreeViewWithControls
         Dim tempNode As TreeNode
         Select Case kmObjType.Name
             Case "KMEntity"
-                mainForm.MMInsertAttribute.PerformClick()
-
                 frmPKMMain.MainForm.MMInsertAttribute.PerformClick()
 
             Case "KMEntAttribute"
