@@ -100,6 +100,16 @@ Public Class ItemJobTests
         Dim att As KMEntAttribute = Node(main, "Pump", "Colour").Tag.kmobject
         Assert.Equal("=Red|Green|Blue", att.Derivation.ExpressionList(att.Derivation.ExpressionList.Length).DExpression)
         Assert.Equal("Green", att.Value)
+        ' A value that is not among the new entries gives way to the first.
+        main.CurrentTreeDV.SelectedNode = Node(main, "Pump", "Length")
+        Answer = Function(f) Later(f, Sub()
+                                          Dim ed = DirectCast(f, ItemEditor)
+                                          ed.chkList.Checked = True
+                                          ed.txtLstAttValues.Text = "Low" & vbCrLf & "Medium"
+                                          ed.OK_Button.PerformClick()
+                                      End Sub)
+        main.MMEditItem.PerformClick()
+        Assert.Equal("Low", CType(Node(main, "Pump", "Length").Tag.kmobject, KMEntAttribute).Value)
     End Sub
 
     <Fact>

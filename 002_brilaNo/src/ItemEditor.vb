@@ -500,7 +500,7 @@ Public Class ItemEditor
 
 
                 frmPKMMain.saveInUndoStack()
-                ItemEditor.EditAttributeListValue(eItem, nAttValues, eItem.Value)
+                ItemEditor.EditAttributeListValue(eItem, nAttValues, If(Array.IndexOf(nAttValues, eItem.Value) >= 0, eItem.Value, nAttValues(0)))
             End If
             'Save the Attribute Name 
             If Not eItem.Name.Equals(Me.txtItemName.Text) Then eItem.Name = Me.txtItemName.Text
