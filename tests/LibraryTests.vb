@@ -95,6 +95,17 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
+    Public Sub EV6_RemovedRuleStaysRemovedAfterReload()
+        Dim kmm As String = WriteModel()
+        Dim pkm As New PKM(kmm)
+        Dim att As KMEntAttribute = pkm.RootEntity.AppendAttribute("Cost", "A1")
+        att.Derivation.RemoveExpression(att.Derivation.AppendExpression("=1+1", "D1"))
+        pkm.Save()
+        Assert.Equal(0, New PKM(kmm).RootEntity.AttributeList(1).Derivation.ExpressionList.Length)
+        File.Delete(kmm)
+    End Sub
+
+    <Fact>
     Public Sub EV_UndoRebuildsModelFromSnapshot()
         Dim kmm As String = WriteModel()
         Dim pkm As New PKM(kmm)

@@ -457,6 +457,6 @@ End Class
         End Function
 
         Public Sub RemoveExpression(ByVal tExpression As KMDExp)
-            ExpressionList.Delete(tExpression)
+            tExpression.Delete()
         End Sub
     End Class
