@@ -488,7 +488,6 @@ Public Class FindVars
             lastSelect = True
         End If
 
-        g.Dispose() 'clean up memory
     End Sub
 
     Private Sub LBFindVars_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles LBFindVars.DoubleClick
