@@ -488,14 +488,31 @@ Public Class ToolJobTests
 
     <Fact>
     Public Sub EX3_PickAVariableIntoAnAlertMessage()
+        TypeRule("Temperature", "120")
         Dim am As frmAlertMgr = OpenAlertManager()
         main.MMDefineGlobalVariable.PerformClick()
-        frmPKMMain.formVarDefinition.rbGlobalVar.Checked = True
-        frmPKMMain.formVarDefinition.txtName.Text = "Limit"
-        frmPKMMain.formVarDefinition.btnDefineVariable.PerformClick()
+        Dim d As frmVarDefinition = frmPKMMain.formVarDefinition
+        d.rbGlobalVar.Checked = True
+        d.txtName.Text = "Limit"
+        d.btnDefineVariable.PerformClick()
+        ' A local variable of Temperature, sourced from Boiler : Temperature.
+        d.rbLocalVar.Checked = True
+        d.txtName.Text = "BoilerTemp"
+        d.cboSourceAttribute.SelectedIndex = d.cboSourceAttribute.Items.IndexOf("\Plant\Boiler : Temperature")
+        d.GetType().GetMethod("cboSourceAttribute_SelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {d.cboSourceAttribute, EventArgs.Empty})
+        d.btnDefineVariable.PerformClick()
+        ' What painting the picker's list throws (Mono would show it in a dialog and leave a red X).
+        Dim thrown As New List(Of Exception)
+        Dim onThrow As New Threading.ThreadExceptionEventHandler(Sub(o, e) thrown.Add(e.Exception))
+        AddHandler Application.ThreadException, onThrow
+        Dim locals As String = Nothing
         Answer = Function(f)
                      Dim v As FindVars = TryCast(f, FindVars)
                      If v Is Nothing Then Return DialogResult.Cancel
+                     ' Local Variable on and off: the list is rebuilt and painted row by row.
+                     v.CheckBox1.Checked = True
+                     locals = String.Join(",", v.LBFindVars.Items.Cast(Of Object))
+                     v.CheckBox1.Checked = False
                      v.LBFindVars.SelectedItem = v.LBFindVars.Items.Cast(Of Object).First(Function(i) i.ToString().Contains("Limit"))
                      v.Button2.PerformClick()
                      Return v.DialogResult
@@ -505,6 +522,9 @@ Public Class ToolJobTests
         For Each c As Char In "?{"
             am.GetType().GetMethod("tbMessage_CharacterEntered", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(am, {am.tbMessage, New KeyPressEventArgs(c)})
         Next
+        RemoveHandler Application.ThreadException, onThrow
+        Assert.Empty(thrown)
+        Assert.Equal("Temperature,Pressure,BoilerTemp", locals)
         Assert.Equal("Over {Limit}", am.tbMessage.Text)
     End Sub
 

@@ -416,7 +416,8 @@ Public Class FindVars
 
         ' highlights is a 1-based VB Collection, so list index 0 maps to item 1. Every rebuild
         ' must add exactly one style per list item, in the same order, or the lookup goes out of
-        ' range.
+        ' range. Once the dialog shows, adding an item repaints the list at once, so each style is
+        ' added before its item.
         hs = CType(highlights.Item(idx + 1), HighlightLineStyle)
 
         Dim strformat As New StringFormat
@@ -516,16 +517,16 @@ Public Class FindVars
             highlights = New Collection
             Me.LBFindVars.Items.Clear()
             For Each keyWord In KMAttrNames
-                Me.LBFindVars.Items.Add(keyWord)
                 highlights.Add(HighlightLineStyle.AttributeLine)
+                Me.LBFindVars.Items.Add(keyWord)
             Next
             For Each keyWord In KMLocalVarNames
-                Me.LBFindVars.Items.Add(keyWord)
                 highlights.Add(HighlightLineStyle.LocalVarLine)
+                Me.LBFindVars.Items.Add(keyWord)
             Next
             If Me.LBFindVars.Items.Count = 0 Then
-                Me.LBFindVars.Items.Add(" ")
                 highlights.Add(HighlightLineStyle.LocalVarLine)
+                Me.LBFindVars.Items.Add(" ")
             End If
             Me.LBFindVars.SelectedIndex = 0
             Me.TextBox1.Text = Me.LBFindVars.Items.Item(0).ToString
@@ -542,12 +543,12 @@ Public Class FindVars
             highlights = New Collection
             Me.LBFindVars.Items.Clear()
             For Each globVar In KMGlobalVarNames
-                Me.LBFindVars.Items.Add(globVar)
                 highlights.Add(HighlightLineStyle.GlobalVarLine)
+                Me.LBFindVars.Items.Add(globVar)
             Next
             If Me.LBFindVars.Items.Count = 0 Then
-                Me.LBFindVars.Items.Add(" ")
                 highlights.Add(HighlightLineStyle.GlobalVarLine)
+                Me.LBFindVars.Items.Add(" ")
             End If
             Me.LBFindVars.SelectedIndex = 0
             Me.TextBox1.Text = Me.LBFindVars.Items.Item(0).ToString
