@@ -449,7 +449,7 @@ Public Class ValueView
         If promptforVar And keychar = "{" Then
             ' The "?" just before the caret is removed, because the "{" itself is never inserted
             ' (Handled). Example: "a?" with the caret at 2 becomes "a" with the caret at 1, then
-            ' "{{x}}" is inserted at 1.
+            ' "{{x}}" (a local) or "{x}" (a global) is inserted at 1.
             newtext = newtext.Substring(0, newselectionstart - 1) & newtext.Substring(newselectionstart)
             newselectionstart = newselectionstart - 1
             e.Handled = True
@@ -458,7 +458,7 @@ Public Class ValueView
             If tDV.selectedVar = "" Then
                 Exit Sub
             End If
-            promptstr = "{{" & tDV.selectedVar & "}}"
+            promptstr = If(canceled, "{{" & tDV.selectedVar & "}}", "{" & tDV.selectedVar & "}")
             sender.Text = newtext.Insert(newselectionstart, promptstr)
             sender.SelectionLength = 0
             If canceled Then
