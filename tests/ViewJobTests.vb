@@ -271,6 +271,22 @@ Public Class ViewJobTests
         program.Kill()
     End Sub
 
+    ' Closed with Exit (its document left open), the console opens again in Doc View, where the
+    ' close left the right side collapsed: the new document gets its tab and Undock floats it.
+    <Fact>
+    Public Sub DC8_ConsoleOpensAgainAfterItsExit()
+        Dim viewer = OpenDocument("datasheet.txt")
+        Dim program = Process.GetProcessById(Tag(viewer, 0).pid)
+        Answer = Function(f) DialogResult.No
+        viewer.btnCloseForm.PerformClick()
+        program.Kill()
+        viewer = OpenDocument("manual.txt")
+        Assert.Equal("manual.txt", viewer.tbcConsole.SelectedTab.Text)
+        viewer.cmdUndock.PerformClick()
+        Assert.False(frmPKMMain.formView.isDocked)
+        Assert.Single(Application.OpenForms.OfType(Of frmFloat))
+    End Sub
+
     ' This edition offers no Rule View and no rule or variable panels; choosing it changes nothing.
     <Fact>
     Public Sub RuleViewIsNotOfferedInThisEdition()

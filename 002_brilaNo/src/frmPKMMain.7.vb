@@ -159,7 +159,15 @@ Partial Public Class frmPKMMain
         If loadingPanels = False Then ResizePanels(pnlBottom, True)
 
         If sType = "brilaNo.frmViewer" Then
-            formView.Visible = True
+            ' Docked while the panels load into a side an earlier close left hidden and collapsed, the
+            ' side is sized first and LoadPanels shows the console after its panel: under Mono a new
+            ' console shown in the collapsed side throws in its layout (the first opening found the
+            ' side open).
+            If loadingPanels AndAlso Not dockPanel.Parent.Visible Then
+                ResizePanels(dockPanel.Parent, True)
+            Else
+                formView.Visible = True
+            End If
             ' Shown again, Mono stacks the console's tab panel over its header and buttons.
             formView.pnlButtons.BringToFront()
             formView.pnlHeader.BringToFront()
