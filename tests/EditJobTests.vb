@@ -292,7 +292,9 @@ Public Class EditJobTests
 
     <Fact>
     Public Sub A6_AddFileTakesTheFileChosen()
-        Dim doc As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".txt")
+        ' In a folder of its own: Mono's file dialog makes thumbnails of the pictures in the folder it
+        ' lists on a thread that deadlocks with the dialog's closing, and the shared temporary folder has some.
+        Dim doc As String = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName, "count.txt")
         File.WriteAllText(doc, "count sheet")
         Pick("Stock")
         frmPKMMain.frmRefFile.OpenFileDialog1.FileName = doc
