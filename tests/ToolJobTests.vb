@@ -522,26 +522,19 @@ Public Class ToolJobTests
         For Each c As Char In "?{"
             am.GetType().GetMethod("tbMessage_CharacterEntered", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(am, {am.tbMessage, New KeyPressEventArgs(c)})
         Next
-        RemoveHandler Application.ThreadException, onThrow
-        Assert.Empty(thrown)
         Assert.Equal("Temperature,Pressure,BoilerTemp", locals)
         Assert.Equal("Over {Limit}", am.tbMessage.Text)
         ' The same pick in the tree's value column inserts the global in single braces too.
         Dim raise = Sub(c As Control, name As String, e As EventArgs) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
         Dim temp As TreeNode = main.CurrentTreeDV.Nodes.Cast(Of TreeNode).SelectMany(Function(n) Flatten(n)).First(Function(n) n.Text = "Temperature")
         raise(main.TreeValueView.ValuePanel.Controls.OfType(Of Label).First(Function(l) l.Tag Is temp), "OnClick", EventArgs.Empty)
-        Answer = Function(f)
-                     Dim v As FindVars = TryCast(f, FindVars)
-                     If v Is Nothing Then Return DialogResult.Cancel
-                     v.LBFindVars.SelectedItem = v.LBFindVars.Items.Cast(Of Object).First(Function(i) i.ToString().Contains("Limit"))
-                     v.Button2.PerformClick()
-                     Return v.DialogResult
-                 End Function
         main.editCtrl.Text = "120 ?"
         DirectCast(main.editCtrl, TextBox).SelectionStart = 5
         For Each c As Char In "?{"
             raise(main.editCtrl, "OnKeyPress", New KeyPressEventArgs(c))
         Next
+        RemoveHandler Application.ThreadException, onThrow
+        Assert.Empty(thrown)
         Assert.Equal("120 {Limit}", main.editCtrl.Text)
     End Sub
 
