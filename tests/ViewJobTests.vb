@@ -287,6 +287,30 @@ Public Class ViewJobTests
         Assert.Single(Application.OpenForms.OfType(Of frmFloat))
     End Sub
 
+    ' Files panel > Open > Open in Document Viewer on a file added to Motor, in a folder whose
+    ' name has capitals (this file system tells names apart by case).
+    <Fact>
+    Public Sub DC9_FilesPanelOpensAFileFromAFolderWithCapitals()
+        Dim plan As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "Plans", "greenhouse-plan.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(plan))
+        File.WriteAllText(plan, "plan")
+        main.MMDocView.PerformClick()
+        frmPKMMain.TreeViewDataView.SelectedNode = frmPKMMain.TreeViewDataView.Nodes(0).Nodes(0)
+        Dim g As pnlGrid = frmPKMMain.frmRefFile
+        g.OpenFileDialog1.FileName = plan
+        Answer = Function(f)
+                     f.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control))).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+                     Return DialogResult.OK
+                 End Function
+        g.btnBrowseFile.PerformClick()
+        Answer = Function(f) DialogResult.Cancel
+        g.flexGrid.Row = 1
+        g.OpenInDocumentViewerToolStripMenuItem.PerformClick()
+        Wait(500)
+        Assert.DoesNotContain(Dialogs, Function(d) d.Contains("Unable to open file"))
+        Assert.Equal("**greenhouse-plan.txt", frmPKMMain.formView.tbcConsole.SelectedTab.Text)
+    End Sub
+
     ' This edition offers no Rule View and no rule or variable panels; choosing it changes nothing.
     <Fact>
     Public Sub RuleViewIsNotOfferedInThisEdition()

@@ -104,7 +104,7 @@ Partial Public Class pnlGrid
                 If (Not pathO.ToUpper.StartsWith("HTTP://") And Not pathO.ToUpper.StartsWith("WWW.") And Not _
                     pathO.ToUpper.StartsWith("HTTPS://") And Not pathO.ToUpper.StartsWith("FTP.") And Not pathO.ToUpper.StartsWith("FILE:///")) Then
                     If isFolder = False Then
-                        If Not File.Exists(pathO) Then
+                        If Not File.Exists(lfilestr) Then
                             wasResolved = tMainForm.ResolveFileLink(lrf)
 
                             If wasResolved = True Then
