@@ -59,16 +59,21 @@ Public Class ViewJobTests
     Private Function OpenDocument(ByVal name As String) As frmViewer
         If frmPKMMain.formView Is Nothing Then main.MMDocView.PerformClick()
         Dim viewer As frmViewer = frmPKMMain.formView
-        viewer.OpenFileDialog1.FileName = Path.Combine(data, name)
+        Browse(viewer.OpenFileDialog1, Path.Combine(data, name), viewer.btnBrowse)
+        Wait(500)
+        Return viewer
+    End Function
+
+    ' Clicks a button that opens a file dialog, and answers the dialog with the file and its Open button.
+    Private Shared Sub Browse(ByVal dialog As FileDialog, ByVal file As String, ByVal button As Button)
+        dialog.FileName = file
         Answer = Function(f)
                      f.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control))).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
                      Return DialogResult.OK
                  End Function
-        viewer.btnBrowse.PerformClick()
+        button.PerformClick()
         Answer = Function(f) DialogResult.Cancel
-        Wait(500)
-        Return viewer
-    End Function
+    End Sub
 
     Private Shared Function Tag(ByVal viewer As frmViewer, ByVal index As Integer) As AppDocData
         Return CType(viewer.tbcConsole.TabPages(index).Tag, AppDocData)
@@ -297,13 +302,7 @@ Public Class ViewJobTests
         main.MMDocView.PerformClick()
         frmPKMMain.TreeViewDataView.SelectedNode = frmPKMMain.TreeViewDataView.Nodes(0).Nodes(0)
         Dim g As pnlGrid = frmPKMMain.frmRefFile
-        g.OpenFileDialog1.FileName = plan
-        Answer = Function(f)
-                     f.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control))).OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
-                     Return DialogResult.OK
-                 End Function
-        g.btnBrowseFile.PerformClick()
-        Answer = Function(f) DialogResult.Cancel
+        Browse(g.OpenFileDialog1, plan, g.btnBrowseFile)
         g.flexGrid.Row = 1
         g.OpenInDocumentViewerToolStripMenuItem.PerformClick()
         Wait(500)
