@@ -296,7 +296,7 @@ Public Class BrilaNoMailManager
         End If
 
 
-        ' Finally hides the progress form on every exit, including each Exit Sub inside the
+        ' Finally closes the progress form on every exit, including each Exit Sub inside the
         ' Try. The undo snapshot is taken before any item is saved, and also on the
         ' folder-drag path where nothing is added.
         Try
@@ -425,7 +425,7 @@ Public Class BrilaNoMailManager
 
 
         Finally
-            P.Hide()
+            P.Close()
         End Try
 
     End Sub
@@ -440,7 +440,7 @@ Public Class BrilaNoMailManager
         End If
         Dim SaveFileName As String
         Dim EmlFileContents As String
-        ' Finally hides the progress form here too, including after the Exit Sub in Catch.
+        ' Finally closes the progress form here too, including after the Exit Sub in Catch.
         Try
             P = New Progress("Saving Outlook Express Message")
             P.Show(My.Forms.frmPKMMain)
@@ -449,7 +449,7 @@ Public Class BrilaNoMailManager
             'the internet message format item always contains the the message body
             'both direct from the clipboard and from an .eml file
             'read contents of the Internet Message Format Item
-            EmlFileContents = System.Text.Encoding.ASCII.GetString(Data.GetData("Internet Message (rfc822/rfc1522)").ToArray)
+            EmlFileContents = System.Text.Encoding.GetEncoding("iso-8859-1").GetString(Data.GetData("Internet Message (rfc822/rfc1522)").ToArray)
 
 
             If EmlFileContents Is Nothing Then
@@ -460,7 +460,7 @@ Public Class BrilaNoMailManager
             MsgBox("Unable to copy message: " & ex.Message, MsgBoxStyle.Critical, TextCust.GetMessageText("MessageHeader"))
             Exit Sub
         Finally
-            P.Hide()
+            P.Close()
         End Try
 
         'get a file name for the Outlook Express item
@@ -479,7 +479,7 @@ Public Class BrilaNoMailManager
 
             'create an *.eml file from the filegroupdescriptor
             Dim fileWriter As StreamWriter
-            fileWriter = New StreamWriter(SaveFileName)
+            fileWriter = New StreamWriter(SaveFileName, False, System.Text.Encoding.GetEncoding("iso-8859-1"))
             fileWriter.Write(EmlFileContents)
             fileWriter.Close()
 
@@ -545,7 +545,7 @@ Public Class BrilaNoMailManager
         If Not System.IO.Directory.Exists(defaultMessagePath) Then
             'create a "Saved email" directory
             System.IO.Directory.CreateDirectory(defaultMessagePath)
-            frmPKMMain.userProp.pathOutlookSaveLocation = defaultMessagePath
+            frmPKMMain.userProp.pathWebPageSaveLocation = defaultMessagePath
             My.Forms.frmPKMMain.saveUserProperties()
         End If
     End Sub
@@ -693,7 +693,7 @@ Public Class BrilaNoMailManager
         ' sender; for example, sent at 10:00 and received at 10:02 gives the "Recieved:" line.
         ' CStr formats dates in the current culture.
         Try
-            If SentDate > Date.Today Then
+            If SentDate >= Date.Today.AddDays(1) Then
                 Return "Sent: n/a "
             ElseIf SentDate.Equals(RecievedDate) Then
                 Return "To: " & SentTo & ControlChars.NewLine & "From: " & SentFrom
