@@ -94,7 +94,7 @@ Public Class FindGroups
             If txt.StartsWith("Group") Then
                 'Try to parse a standard name of the form Group9
                 Try
-                    maxGroupNumber = CInt(txt.Substring(5))
+                    maxGroupNumber = Math.Max(maxGroupNumber, CInt(txt.Substring(5)))
                 Catch ex As Exception
                     'nothing
                 End Try
@@ -247,6 +247,11 @@ Public Class FindGroups
                         Exit Sub
                     End If
                     frmPKMMain.CurrentPKM.renameGroup(textInTheBox, selectedGroup)
+                    frmPKMMain.CurrentPKM.ReselectAll(frmPKMMain.CurrentPKM.RootEntity.pr_SourceNode, textInTheBox, selectedGroup)
+
+                    For i As Integer = 1 To frmPKMMain.CurrentPKM.GlobalReferenceList.Length
+                        frmPKMMain.CurrentPKM.GlobalReferenceList.Item(i).reselectGroup(textInTheBox, selectedGroup)
+                    Next i
             End Select
             Me.Close()
         End If
@@ -257,6 +262,9 @@ Public Class FindGroups
         If charEntered = vbCr Then
             Dim selectedGroup As String = LBFindVars.SelectedItem.ToString
             Select Case groupsDoWhat
+                Case groupsBoxType.AddNew
+                    Button2_Click(sender, e)
+                    Exit Sub
                 Case groupsBoxType.DeleteCurrent
                     Mainform.frmTopOff()
                     Dim a As String = TextCust.GetMessageText("FindGroups_LBFindVars_CharEntered.1")
