@@ -97,7 +97,10 @@ Public Class ItemEditor
         frmPKMMain.MainForm.frmTopOff()
 
         'Shows the form as a dialog and captures returned result
-        Return Me.ShowDialog()
+        Dim result As DialogResult = Me.ShowDialog()
+        'Turn on the Top Most property of frmPKMMain
+        frmPKMMain.MainForm.frmTopOn()
+        Return result
 
     End Function
     Private Sub populateCbDataDictionary()
@@ -598,7 +601,7 @@ Public Class ItemEditor
             Me.pnlAtt.Visible = False
             Me.chkList.Visible = False
             ' ValueFormatter1 visibility follows the Format button state held in its Tag.
-            Me.ValueFormatter1.Visible = (Me.cmdFormat.Tag = 0)
+            Me.ValueFormatter1.Visible = (Me.cmdFormat.Tag = 1)
         End If
 
         Dim test
