@@ -173,12 +173,16 @@ Public Class ResolveFileDialog
     Private Function ResolveFolder(ByVal reffile As KMReferenceFile) As Boolean
         If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim origPath As String = reffile.Path
+            Dim tmpColl As New KMReferenceFileList
             'replace all instance of this path
             For Each ReferenceFile As KMReferenceFile In _UFiles
                 If ReferenceFile.Path = origPath Then
                     ResetFile(ReferenceFile, Me.FolderBrowserDialog1.SelectedPath)
-                    _UFiles.RemoveItem(ReferenceFile)
+                    tmpColl.Add(ReferenceFile)
                 End If
+            Next
+            For Each ReferenceFile As KMReferenceFile In tmpColl
+                _UFiles.RemoveItem(ReferenceFile)
             Next
 
             Return True
@@ -188,12 +192,16 @@ Public Class ResolveFileDialog
     Private Function ResolveFile(ByVal reffile As KMReferenceFile) As Boolean
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim origPath As String = reffile.Path
+            Dim tmpColl As New KMReferenceFileList
             'replace all instance of this path
             For Each ReferenceFile As KMReferenceFile In _UFiles
                 If ReferenceFile.Path = origPath Then
                     ResetFile(ReferenceFile, Me.OpenFileDialog1.FileName)
-                    _UFiles.RemoveItem(ReferenceFile)
+                    tmpColl.Add(ReferenceFile)
                 End If
+            Next
+            For Each ReferenceFile As KMReferenceFile In tmpColl
+                _UFiles.RemoveItem(ReferenceFile)
             Next
             Return True
         End If
