@@ -502,7 +502,7 @@ Partial Class TreeViewWithControls
                 If frmPKMMain.frmGlobal.flexGrid.GetData(rowCounter, 1) = CurrentNode.Tag.KMObject.Name Then
 
                     frmPKMMain.frmGlobal.flexGrid.Select(rowCounter, 1)
-                    frmPKMMain.frmGlobal.UpdateSubordinateGrids(frmPKMMain.frmAtt.flexGrid.Row)
+                    frmPKMMain.frmGlobal.UpdateSubordinateGrids(frmPKMMain.frmGlobal.flexGrid.Row)
                     frmPKMMain.MainForm.UpdateFormHeaders(KMGridType.NoGrid)
                     Exit Sub
                 End If
