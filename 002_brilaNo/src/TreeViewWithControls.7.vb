@@ -364,6 +364,7 @@ Partial Public Class TreeViewWithControls
         ' force the Attributes to be displayed on reload
         If SelectedNode Is Nothing Then
             LoadAttributes(cPKM)
+            inReloadAttributes = False
             Exit Sub
         Else
             ' The path must be read before LoadAttributes, because Nodes.Clear discards the old
@@ -555,8 +556,8 @@ Partial Public Class TreeViewWithControls
         With SelectedNode
             currentNodePath = .FullPath
         End With
-        SelectedNode = GetNodeWithPath(currentNodePath)
         loadGlobals(cPKM)
+        SelectedNode = GetNodeWithPath(currentNodePath)
         Visible = True
     End Sub
     Public Sub loadGlobals(ByVal cPKM As PKM)
