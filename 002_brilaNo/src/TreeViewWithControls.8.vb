@@ -528,7 +528,7 @@ Partial Public Class TreeViewWithControls
 
                 End If
             Else
-                fl.Add(SelectedNode.Tag.kmObject)
+                fl.Add(SelectedNode.Tag.kmObject.Copy)
             End If
             Return fl
         Catch ex As Exception
