@@ -79,10 +79,10 @@ Partial Public Class TreeViewWithControls
                 End If
             Else
                 'a single variable
-                retList.Add(SelectedNode.Tag.kmObject)
+                retList.Add(SelectedNode.Tag.kmObject.Copy)
             End If
-            ' In the single-variable case the list holds SelectedNode's kmObject itself, not a
-            ' Copy as in the range paths. With no selected node that step throws and the Catch
+            ' In the single-variable case the list holds a Copy of SelectedNode's kmObject, as in
+            ' the range paths. With no selected node that step throws and the Catch
             ' returns Nothing.
             Return retList
         Catch ex As Exception
