@@ -257,8 +257,8 @@ Partial Public Class TreeViewWithControls
                         Else
                             tempNode1 = highRangeNode
                         End If
-                        ' This clears the entities tree's range, whichever tree was clicked.
-                        frmPKMMain.TreeViewDataView.clearRange()
+                        ' This clears the range of the tree that was clicked.
+                        Me.clearRange()
                     End If
                 Else
                     tempNode1 = SelectedNode
@@ -400,7 +400,9 @@ Partial Public Class TreeViewWithControls
                     mainForm.CMInsertEntity.Enabled = False
                     mainForm.MMInsertEntity.Enabled = False
                     mainForm.CMInsertAttribute.Enabled = False
+                    mainForm.MMInsertAttribute.Enabled = False
                     mainForm.CMInsertLocalVariables.Enabled = False
+                    mainForm.MMInsertLocalRefernce.Enabled = False
 
                     ' With no selection, the first global is chosen and highlighted, or the root
                     ' if the tree is empty.
