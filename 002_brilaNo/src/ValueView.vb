@@ -19,8 +19,8 @@ Public Class ValueView
 
         ' Labels are rebuilt from scratch on every load; any open edit control in these panels is
         ' removed with them.
-        ValuePanel.Controls.Clear()
-        UomPanel.Controls.Clear()
+        ClearPanel(ValuePanel)
+        ClearPanel(UomPanel)
 
         UomPanel.Visible = ShowUom
         Splitter1.Visible = ShowUom
@@ -31,6 +31,20 @@ Public Class ValueView
             LoadValueControls(frmPKMMain.TreeViewDataViewGlobals.Nodes(0))
         End If
         Me.Enabled = True
+    End Sub
+
+    Private Sub ClearPanel(ByVal aPanel As Control)
+        Dim oldControls(aPanel.Controls.Count - 1) As Control
+        aPanel.Controls.CopyTo(oldControls, 0)
+        aPanel.Controls.Clear()
+        For Each oldControl As Control In oldControls
+            If oldControl Is frmPKMMain.MainForm.editCtrl Then Continue For
+            If Me.IsHandleCreated Then
+                Me.BeginInvoke(New MethodInvoker(AddressOf oldControl.Dispose))
+            Else
+                oldControl.Dispose()
+            End If
+        Next
     End Sub
 
     Private Sub LoadValueControls(ByVal aNode As TreeNode)
@@ -254,6 +268,9 @@ Public Class ValueView
             ' Only one value editor is kept, shared through MainForm.editCtrl; the previous one is
             ' taken out of the panel first.
             ValuePanel.Controls.Remove(frmPKMMain.MainForm.editCtrl)
+            If frmPKMMain.MainForm.editCtrl IsNot Nothing AndAlso frmPKMMain.MainForm.editCtrl.Parent Is Nothing Then
+                frmPKMMain.MainForm.editCtrl.Dispose()
+            End If
         Catch ex As Exception
 
         End Try
