@@ -54,7 +54,7 @@ Public Class WebArchive
     End Property
 
     Private Function GetUriFilePath(ByVal tUri As Uri) As String
-        Return tUri.Scheme & Uri.SchemeDelimiter & tUri.Host & tUri.LocalPath
+        Return tUri.Scheme & Uri.SchemeDelimiter & tUri.Authority & tUri.LocalPath
     End Function
 
     Public Shared Function IsEmail(ByVal URL As String) As Boolean
@@ -187,10 +187,16 @@ Public Class WebArchive
             Dim rVal As String
 
             rVal = "From: " & _From & vbCrLf & "To: " & _To & vbCrLf & "Subject: " & _Subject & vbCrLf
-            ' Skips the "Subject :" label, the subject and one separator character. For example, a
-            ' label at index 10 and the subject "Hi" give 10 + 2 + 9 + 1 = 22, where the body text
-            ' starts.
-            tIdx = doc.documentElement.innerText.IndexOf("Subject :") + _Subject.Length + "Subject :".Length + 1
+            ' Skips the subject label, the subject and one separator character. For example, a
+            ' "Subject :" label at index 10 and the subject "Hi" give 10 + 2 + 9 + 1 = 22, where the
+            ' body text starts.
+            Dim tLabel As String = "Subject :"
+            tIdx = doc.documentElement.innerText.IndexOf(tLabel, StringComparison.CurrentCultureIgnoreCase)
+            If tIdx < 0 Then
+                tLabel = "Subject:"
+                tIdx = doc.documentElement.innerText.IndexOf(tLabel, StringComparison.CurrentCultureIgnoreCase)
+            End If
+            tIdx += _Subject.Length + tLabel.Length + 1
             rVal &= doc.documentElement.innerText.Substring(tIdx).Trim
 
             Return rVal
@@ -229,9 +235,9 @@ Public Class WebArchive
                 Case "src"
                     ' Only the scheme/host/path part is replaced, so any query string stays. The
                     ' path becomes relative to _SavePath, that is "<name>_Files\file".
-                    hElem.setAttribute(updateAtt, eUri.AbsoluteUri.Replace(eSource, eDest.Replace(_SavePath & "\", "")))
+                    hElem.setAttribute(updateAtt, eUri.AbsoluteUri.Replace(eUri.GetLeftPart(UriPartial.Path), eDest.Replace(_SavePath & "\", "")))
                 Case "href"
-                    hElem.href = eUri.AbsoluteUri.Replace(eSource, eDest.Replace(_SavePath & "\", ""))
+                    hElem.href = eUri.AbsoluteUri.Replace(eUri.GetLeftPart(UriPartial.Path), eDest.Replace(_SavePath & "\", ""))
             End Select
         Catch exp As Exception
 
@@ -248,9 +254,10 @@ Public Class WebArchive
     Private af As Boolean
 
     Private Sub wb_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles wb.DocumentCompleted
-        ' Only the first DocumentCompleted saves the page and closes the dialog. Later events,
-        ' such as those from frames, turn the 30-second timer back on, and its tick closes the
-        ' dialog.
+        ' Only the first DocumentCompleted of the top document saves the page and closes the
+        ' dialog. Frame events are skipped. Later top document events turn the 30-second timer
+        ' back on, and its tick closes the dialog.
+        If Not e.Url.Equals(wb.Url) Then Exit Sub
         If Not af Then
             af = True
 
@@ -340,9 +347,10 @@ Public Class WebArchive
             ' Prompts until the name is free. An empty answer or Cancel aborts with rVal "".
             While IO.File.Exists(SavePath)
                 Dim msg As String = "episTree uses the subject within each web email item as the filename." & "The filename already exists in the save location." & vbCrLf & vbCrLf & "Enter a new filename."
-                _FileName = InputBox(msg, "File already exists", _FileName)
+                _FileName = BrilaNoMailManager.CleanMsgFileName(InputBox(msg, "File already exists", _FileName))
                 If _FileName = "" Then Exit Sub
                 SavePath = _SavePath & "\" & _FileName & FileExt
+                _CachePath = _SavePath & "\" & _FileName & "_Files"
             End While
 
             If Not TryDirectory(_CachePath) Then Exit Sub
