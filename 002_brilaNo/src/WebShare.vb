@@ -2,10 +2,6 @@ Imports System.IO
 Imports System.Security
 Imports System.Security.Permissions
 Public Class WebShare
-    ''' <summary>
-    ''' Sleep blocks the calling thread; it is used by the wait loop in PerformUnbundle.
-    ''' </summary>
-    Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Long)
     Declare Function GetLogicalDriveStrings Lib "kernel32" Alias "GetLogicalDriveStringsA" (ByVal nBufferLength As Long, ByVal lpBuffer As String) As Long
     Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByVal nDrive As String) As Long
 
@@ -25,13 +21,13 @@ Public Class WebShare
         MyCredentialCache = New System.Net.CredentialCache
         ' Digest credentials are attached only when either field has text; otherwise the request
         ' is sent without credentials.
-        If Username.Length > 0 Or Password.Length > 0 Then
-            MyCredentialCache.Add(New System.Uri(WebAddr), "Digest", _
-                         New System.Net.NetworkCredential(Username, Password))
-            WebClient1.Credentials = MyCredentialCache
-        End If
-
         Try
+            If Username.Length > 0 Or Password.Length > 0 Then
+                MyCredentialCache.Add(New System.Uri(WebAddr), "Digest", _
+                             New System.Net.NetworkCredential(Username, Password))
+                WebClient1.Credentials = MyCredentialCache
+            End If
+
             ShowStatus("Opening the connection to " & WebAddr & " ...")
             WebClient1.DownloadFile(WebAddr & "/" & kmbName & ".kmb", LocalDownload)
         Catch ex As Exception
@@ -179,11 +175,12 @@ Public Class WebShare
 
         BreakdownPath(KMBFilename, KMBPath, KMBName, KMBExtension)
 
-        If KMBExtension <> "kmb" Then
+        If KMBExtension.ToLower <> "kmb" Then
             ShowStatus("Error: The file selected, " & KMBName & "." & KMBExtension & ", does not appear to be an brilaNo bundle." & vbCrLf & _
                         "Select a file with the extension "".kmb"".")
             cmd_OK.Enabled = True
             Me.Cursor = Cursors.Default
+            RecentFiles_SetupStore()
             RecentFiles_Restore()
             Exit Sub
         End If
@@ -197,7 +194,15 @@ Public Class WebShare
             Dim TempExt As String = ""
             BreakdownPath(CheckoutFile, TempPath, TempName, TempExt)
             ' Overwrite is True because GetTempFileName has already created the empty file.
-            File.Copy(KMBPath & "\" & KMBName & ".KMC", CheckoutFile, True)
+            Try
+                File.Copy(KMBPath & "\" & KMBName & ".KMC", CheckoutFile, True)
+            Catch ex As Exception
+                File.Delete(CheckoutFile)
+                cmd_OK.Enabled = True
+                Me.Cursor = Cursors.Default
+                ShowStatus("Unable to reserve " & KMBName & " for check-out: " & ex.Message)
+                Exit Sub
+            End Try
 
             Dim CheckedOutUsername As String
             CheckedOutUsername = File.ReadAllText(CheckoutFile).Trim
@@ -209,7 +214,15 @@ Public Class WebShare
         End If
         Dim DownloadLocation As String
         ShowStatus("Downloading the knowledge base bundle...")
-        DownloadLocation = DownloadKMB(KMBPath, KMBName)
+        Try
+            DownloadLocation = DownloadKMB(KMBPath, KMBName)
+        Catch ex As Exception
+            DeleteCheckoutFile(KMBPath, KMBName)
+            cmd_OK.Enabled = True
+            Me.Cursor = Cursors.Default
+            ShowStatus("Error occurred: " & ex.Message)
+            Exit Sub
+        End Try
         If DownloadLocation.Length = 0 Then
 
             DeleteCheckoutFile(KMBPath, KMBName)
@@ -258,7 +271,7 @@ Public Class WebShare
             ' Waits in 500 ms steps until the copied bundle is visible. There is no upper limit;
             ' the loop ends only when the file appears, and the UI is blocked meanwhile.
             Do Until DoExists.Exists
-                Sleep(500)
+                System.Threading.Thread.Sleep(500)
                 NumTry += 1
                 DoExists.Refresh()
 
@@ -405,11 +418,12 @@ Public Class WebShare
         End Try
         ShowStatus("Undo Status: Verifying knowledge base bundle status...")
         BreakdownPath(KMBFilename, KMBPath, KMBName, KMBExtension)
-        If KMBExtension <> "kmb" Then
+        If KMBExtension.ToLower <> "kmb" Then
             ShowStatus("Error: The file selected, " & KMBName & "." & KMBExtension & ", does not appear to be an brilaNo bundle." & vbCrLf & _
                         "Select a file with the extension "".kmb"".")
             cmd_OK.Enabled = True
             Me.Cursor = Cursors.Default
+            RecentFiles_SetupStore()
             RecentFiles_Restore()
             Exit Sub
         End If
@@ -579,7 +593,7 @@ Public Class WebShare
             If Username <> My.User.Name Then
                 cmd_OK.Enabled = True
                 Me.Cursor = Cursors.Default
-                ShowStatus("Knowledge base " & System.IO.Path.GetFileNameWithoutExtension(frmPKMMain.CurrentPKM.URI.LocalPath) & " is already checked out by user " & Username & ".")
+                ShowStatus("Knowledge base " & KMBName & " is already checked out by user " & Username & ".")
                 Exit Sub
             End If
         End If
@@ -590,6 +604,7 @@ Public Class WebShare
         'Bundle the knowledge base in the temporary folder, then copy the files to the share.
         Dim LocalBundlePath As String = System.IO.Path.GetTempFileName
         BreakdownPath(LocalBundlePath, BundlePath, BundleName, BundleExt)
+        File.Delete(LocalBundlePath)
         ShowStatus("Bundling the knowledge base...")
         ' TopMost is cleared while bundling so message boxes and save dialogs raised there are not
         ' hidden behind this form. It is restored on both outcomes.
@@ -663,6 +678,7 @@ Public Class WebShare
             File.Delete(CheckoutFile)
             Return CheckedOutUsername
         Catch ex As Exception
+            File.Delete(CheckoutFile)
             Return ""
         End Try
 
@@ -828,7 +844,7 @@ Public Class WebShare
             ' The extension is checked only when one was typed; an address without one is
             ' accepted.
             If KMBExtension.Length > 0 Then
-                If KMBExtension <> "kmb" Then
+                If KMBExtension.ToLower <> "kmb" Then
                     ShowStatus("The extension on the filename is incorrect. Only a knowledge base bundle (.kmb) file may be shared.")
                     Exit Sub
                 End If
