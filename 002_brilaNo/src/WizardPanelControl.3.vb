@@ -213,6 +213,12 @@ Partial Public Class WizardPanelControl
     Private Sub AddMRULabels(ByVal FileNames As IEnumerable)
         Const ModuleName = "AddMRULabels"
         ' Clearing first makes repeated calls replace the list instead of appending to it.
+        For i As Integer = pnlOpen.Controls.Count - 1 To 0 Step -1
+            Dim tOld As Control = pnlOpen.Controls(i)
+            Dim tOldFont As Font = tOld.Font
+            tOld.Dispose()
+            If TypeOf tOld Is LinkLabel AndAlso tOldFont IsNot pnlOpen.Font Then tOldFont.Dispose()
+        Next
         pnlOpen.Controls.Clear()
         ' optimization 
         pnlOpen.SuspendLayout()
@@ -263,6 +269,9 @@ Partial Public Class WizardPanelControl
                         ' if model will not open this way
                         Return False
                     End Try
+                Else
+                    MsgBox("The model could not be opened.", MsgBoxStyle.Exclamation, TextCust.GetMessageText("MessageHeader"))
+                    Return False
                 End If
         End Select
         SetState(TutorState.None)
