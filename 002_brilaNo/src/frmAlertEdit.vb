@@ -39,14 +39,15 @@ Public Class frmAlertEdit
         Try
 
             ' The settings file is read from the current user's local application data folder.
-            Dim fs As New FileStream(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\brilaNo\brilaNo\userEmailConfig.xml", FileMode.Open)
+            Using fs As New FileStream(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\brilaNo\brilaNo\userEmailConfig.xml", FileMode.Open)
 
-            Dim xtr As New XmlTextReader(fs)
+                Dim xtr As New XmlTextReader(fs)
 
-            '// deserialize
-            ec = Ser.Deserialize(xtr)
+                '// deserialize
+                ec = Ser.Deserialize(xtr)
 
-            xtr.Close()
+                xtr.Close()
+            End Using
 
 
         Catch ex As Exception
@@ -66,6 +67,10 @@ Public Class frmAlertEdit
             cbNames.SelectedIndex = 0
         Else
             cbNames.ResetText()
+            tbFrom.Text = ""
+            tbTo.Text = ""
+            tbSubject.Text = ""
+            tbBody.Text = ""
         End If
 
         If cbNames.Items.Count > 0 Then
