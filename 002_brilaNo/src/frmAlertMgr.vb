@@ -246,9 +246,9 @@ Partial Public Class frmAlertMgr
 				CurrentPKM.AppendUserAlert(tname, ec.emailAddress, alert)
 			End If
 			If Not lastRow Then
-				' Every pass inserts at the same index, so the number in column 0 is only
-				' temporary until reorderCol0 renumbers rows 1..n.
-				Dim success As Boolean = Me.AddGridRow(i & vbTab & tname & vbTab & vbTab, insertRow)
+				' Each pass inserts just below the previous new row, and the number in column 0
+				' is only temporary until reorderCol0 renumbers rows 1..n.
+				Dim success As Boolean = Me.AddGridRow(i & vbTab & tname & vbTab & vbTab, insertRow + i - 1)
 			Else
 				Dim success As Boolean = Me.AddGridRow(i & vbTab & tname & vbTab & vbTab, Me.C1FlexGrid1.Rows.Count)
 			End If
@@ -283,22 +283,22 @@ Partial Public Class frmAlertMgr
 
 			End Try
 		End If
-		Dim count As Integer = 1
-		For Each xAlert As KMAlert In CurrentPKM.UserAlertList
-			If xAlert.Name.StartsWith("ALERT") Then
-				Try
-					If count <= CInt(xAlert.Name.Substring(5)) Then
-						count = CInt(xAlert.Name.Substring(5)) + 1
-					End If
-				Catch ex As Exception
-
-				End Try
-			End If
-		Next
-		tname = "ALERT" & count.ToString
 		For i As Integer = 1 To rows
+			Dim count As Integer = 1
+			For Each xAlert As KMAlert In CurrentPKM.UserAlertList
+				If xAlert.Name.StartsWith("ALERT") Then
+					Try
+						If count <= CInt(xAlert.Name.Substring(5)) Then
+							count = CInt(xAlert.Name.Substring(5)) + 1
+						End If
+					Catch ex As Exception
+
+					End Try
+				End If
+			Next
+			tname = "ALERT" & count.ToString
 			CurrentPKM.AppendUserAlert(tname, ec.emailAddress, alert)
-			Dim success As Boolean = Me.AddGridRow(i & vbTab & tname & vbTab & vbTab, insertRow)
+			Dim success As Boolean = Me.AddGridRow(i & vbTab & tname & vbTab & vbTab, insertRow + i - 1)
 		Next
 		reorderCol0()
 		Me.C1FlexGrid1.Row = insertRow
@@ -354,7 +354,7 @@ Partial Public Class frmAlertMgr
 						For Each xalert As KMAlert In CurrentPKM.UserAlertList
 							' The comparison ignores case. On a duplicate, editText is cleared,
 							' which falls through to giving the alert a generated "ALERTn" name.
-							If xalert.Name.ToUpper.Equals(editText.ToUpper) Then
+							If xalert IsNot aAlert AndAlso xalert.Name.ToUpper.Equals(editText.ToUpper) Then
 								tMainForm.frmTopOff()
 								Dim msg As String = TextCust.GetMessageText("frmAlertMgr.flexGrid_AfterEdit.1a")
 								Dim title As String = TextCust.GetMessageText("frmAlertMgr.flexGrid_AfterEdit.1b")
@@ -458,7 +458,7 @@ Partial Public Class frmAlertMgr
 		If e.KeyCode = Keys.A And e.Control Then
 			e.Handled = True
 			Dim tb As TextBox = CType(Me.C1FlexGrid1.Editor, TextBox)
-			tb.SelectAll()
+			If tb IsNot Nothing Then tb.SelectAll()
 			Exit Sub
 		End If
 		' A Shift press while the cursor is in column 0, or while several columns are selected,
@@ -667,9 +667,9 @@ Partial Public Class frmAlertMgr
 						'add to textbox at cursor position
 						If dv.selectedVar.Trim = "" Then
 							'cancel - also need to drop the previously entered "?" 
-							tempText = tempText.Substring(0, tempSel - 1)
+							tempText = tempText.Substring(0, tempSel - 1) & tempText.Substring(tempSel)
 							Me.tbMessage.Text = tempText
-							Me.tbMessage.SelectionStart = tempSel
+							Me.tbMessage.SelectionStart = tempSel - 1
 							Me.tbMessage.SelectionLength = 0
 							Exit Sub
 						Else
@@ -699,9 +699,9 @@ Partial Public Class frmAlertMgr
 						'cancel or previously defined.  drop any selected text
 						If dv.selectedVar.Trim = "" Then
 							'cancel - also need to drop the previously entered "?" 
-							tempText = tempText.Substring(0, tempSel - 1)
+							tempText = tempText.Substring(0, tempSel - 1) & tempText.Substring(tempSel)
 							Me.tbMessage.Text = tempText
-							Me.tbMessage.SelectionStart = tempSel
+							Me.tbMessage.SelectionStart = tempSel - 1
 							Me.tbMessage.SelectionLength = 0
 							Exit Sub
 						Else
@@ -767,6 +767,7 @@ Partial Public Class frmAlertMgr
 	Private Sub cmdActivateAllAlerts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdActivateAllAlerts.Click
 		ActivateAllAlerts()
 		updateGrid()
+		tMainForm.MarkModified()
 	End Sub
 
 	Public Sub ActivateAllAlerts()
