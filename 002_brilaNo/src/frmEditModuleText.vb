@@ -34,6 +34,7 @@ Public Class frmEditModuleText
         If frmPKMMain.AppType = ApplicationType.brilaNo Or frmPKMMain.AppType = ApplicationType.evmeTra Then
             ModuleTabControl.TabPages.Remove(VarDefTab)
         End If
+        Me.Show()
     End Sub
 
     ''' <summary>
@@ -454,7 +455,6 @@ Public Class frmEditModuleText
             Next
             .Cols(1).AllowEditing = False
             .Cols(3).AllowEditing = False
-            Me.Show()
         End With
     End Sub
 #End Region
