@@ -331,7 +331,7 @@ Public Class frmExprChecker
                             If expr.Substring(i + j - 1, 1) <> " " And expr.Substring(i + j - 1, 1) <> "=" Then
                                 'need this check so THENDATAIF is caught
                                 checkKeyword = True
-                            ElseIf expr.Substring(i + j + 2, 1) <> " " Then
+                            ElseIf i + j + 2 < expr.Length AndAlso expr.Substring(i + j + 2, 1) <> " " Then
                                 'need this check so dataIFelse is caught
                                 checkKeyword = True
                             End If
@@ -488,7 +488,7 @@ Public Class frmExprChecker
                                 btnText.Enabled = False
                                 btnTextAll.Enabled = False
 
-                                If (expr.Trim.ToUpper = "SIN") Or (expr.Trim.ToUpper = "COS") Or (expr.Trim.ToUpper = "TAN") Or (expr.Trim.ToUpper = "SINH") Or (expr.Trim.ToUpper = "COSH") Or (expr.Trim.ToUpper = "TANH") Then
+                                If (varName.Trim.ToUpper = "SIN") Or (varName.Trim.ToUpper = "COS") Or (varName.Trim.ToUpper = "TAN") Or (varName.Trim.ToUpper = "SINH") Or (varName.Trim.ToUpper = "COSH") Or (varName.Trim.ToUpper = "TANH") Then
                                     lblHeader.Text = "Function argument is missing.   Please edit text to correct the problem." + vbLf + varName.ToUpper + "(angle in radians) "
                                 Else
                                     lblHeader.Text = "Function argument is missing.   Please edit text to correct the problem." + vbLf + varName.ToUpper + "(number) "
@@ -896,6 +896,7 @@ Public Class frmExprChecker
             btnTextAll.Enabled = True
 
             lblHeader.Text = "Unbalanced parentheses. Please edit text to correct the problem."
+            declareUndefinedVar = True
 
         End If
 
@@ -1192,6 +1193,7 @@ Public Class frmExprChecker
                 If frmPKMMain.formAlertManager IsNot Nothing Then
                     frmPKMMain.formAlertManager.updateGrid()
                 End If
+                frmFindVars.Dispose()
 
         End Select
 
@@ -1386,7 +1388,7 @@ Public Class frmExprChecker
             Next
             If isnew Then
                 frmPKMMain.CurrentPKM.AppendUserAlert(frmFindVars.selectedVar, ec.emailAddress, Nothing)
-                If frmPKMMain.frmGlobal IsNot Nothing AndAlso frmPKMMain.formAlertManager IsNot Nothing Then
+                If frmPKMMain.formAlertManager IsNot Nothing Then
                     frmPKMMain.formAlertManager.updateGrid()
                 End If
             End If
