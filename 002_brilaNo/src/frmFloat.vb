@@ -509,7 +509,6 @@ Public Class frmFloat : Inherits System.Windows.Forms.Form
             FloatingPoint = tMainForm.PointToClient(Windows.Forms.Cursor.Position)
             DragPoint = tMainForm.PointToClient(Me.Location)
         Catch
-            tmrDock.Enabled = False
             Exit Sub
             'this handles a very rare condition. when selecting a form from a group of 'sibling' forms in the windows menu, the focus 
             'is temporarily removed, at which time pointToClient can return an error. Since the form will come into focus very shortly after,
@@ -1227,6 +1226,10 @@ Public Class frmFloat : Inherits System.Windows.Forms.Form
         If tMainForm.isGlobalBoxChecked Then
             frmPKMMain.TreeViewDataViewGlobals.clearLightHighlightCurentNodes()
         End If
+    End Sub
+
+    Private Sub frmFloat_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        g.Dispose()
     End Sub
 
 End Class
