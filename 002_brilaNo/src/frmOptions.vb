@@ -116,7 +116,8 @@ Public Class frmOptions
             cbxDisplayOutlookProps.Checked = True
             cbxDisplayWebPageProps.Checked = True
             If frmPKMMain.AppType <> ApplicationType.brilaNo And _
-                        frmPKMMain.AppType <> ApplicationType.evmeTra Then
+                        frmPKMMain.AppType <> ApplicationType.evmeTra And _
+                        frmPKMMain.CurrentPKM IsNot Nothing Then
                 Dim OptAlert As KMAlert
                 For Each OptAlert In frmPKMMain.CurrentPKM.UserAlertList
                     OptAlert.Status = "Active"
