@@ -272,7 +272,7 @@ Partial Public Class frmPKMMain
             DisplayValues()
         End If
         If isGlobalBoxChecked Then
-            If CurrentTreeDV.Name = "DVGlobals" Then performGlobalsSwitch()
+            If CurrentTreeDV IsNot Nothing AndAlso CurrentTreeDV.Name = "DVGlobals" Then performGlobalsSwitch()
             ' The globals splitter position is a stored fraction of the tab control height, e.g.
             ' 0.4 of 500 pixels is 200.
             SplitterGlobals.SplitPosition = TabControl1.Size.Height * userProp.splitterGlobalsPos
@@ -316,7 +316,7 @@ Partial Public Class frmPKMMain
                 Counter = Counter + 1
                 For Each p As System.Diagnostics.Process In Process.GetProcessesByName(processName)
                     ViewBrowser = p.MainWindowHandle.ToInt32
-                    Dim ClassName As New System.Text.StringBuilder
+                    Dim ClassName As New System.Text.StringBuilder(255)
                     If processName.ToUpper = "NETSCAPE" Then
                         GetClassNameA(ViewBrowser, ClassName, 255)
                         ' For this browser, windows with no class name or a class starting with
@@ -507,15 +507,14 @@ Partial Public Class frmPKMMain
         If File.Exists(path) Then
             ' 081609 page2: added custom version to pkm.getmemoryfromfile to return.
             Dim model = New pkm(path, False)
-            ' A model read from disk has its own local and global references resolved first and is
-            ' added to closedPKMList only afterwards, so a lookup made during that resolution does
-            ' not find it in the list.
+            ' A model read from disk is added to closedPKMList before its own local and global
+            ' references are resolved, so a lookup made during that resolution finds it in the list.
+            closedPKMList.Add(model)
             populateLocalVariablesWithSourceAttributes(model.RootEntity, model)
             populateGlobalVariablesWithSourceAttributes(model)
             ' this seems to be the first time the model is scanned for invalid GV or LVs.
             ' since there is no need to set the model as being "dirty", just set the value of the
             ' references to nothing if the file no longer contains the attribute.
-            closedPKMList.Add(model)
             Return model
         Else
             ' Returns Nothing when the file is missing, and the caller then clears the reference's
