@@ -286,7 +286,7 @@ Partial Public Class frmPKMMain
             ' View All and Hide All are always left unchecked themselves. Only the other items in
             ' the same menu change.
             If m IsNot HideAllToolStripMenuItem AndAlso m IsNot ViewAllToolStripMenuItem Then
-                m.Checked = (Not (m.Visible))
+                m.Checked = True
             Else
                 m.Checked = False
             End If
@@ -298,7 +298,7 @@ Partial Public Class frmPKMMain
         For Each m In ViewAllToolStripMenuItem.Owner.Items
             If m IsNot HideAllToolStripMenuItem AndAlso m IsNot ViewAllToolStripMenuItem Then
 
-                m.Checked = (m.Visible)
+                m.Checked = False
             Else
 
                 m.Checked = False
