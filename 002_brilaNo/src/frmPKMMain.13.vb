@@ -33,9 +33,9 @@ Partial Public Class frmPKMMain
     ''' refreshes the views and marks the document modified.
     ''' </summary>
     Private Sub deleteDataviewObject()
-        If (CurrentTree Is Nothing) And (CurrentGridType = KMGridType.KMGlobalGrid) And Not (CurrentGridType = KMGridType.NoGrid_AlertManager) Then
+        If (CurrentTree Is Nothing) And Not (CurrentGridType = KMGridType.KMGlobalGrid) And Not (CurrentGridType = KMGridType.NoGrid_AlertManager) Then
             Exit Sub
-        ElseIf (CurrentTree.SelectedNode Is Nothing) And Not ((CurrentGridType = KMGridType.KMGlobalGrid)) And Not (CurrentGridType = KMGridType.NoGrid_AlertManager) Then
+        ElseIf Not (CurrentTree Is Nothing) AndAlso (CurrentTree.SelectedNode Is Nothing) And Not ((CurrentGridType = KMGridType.KMGlobalGrid)) And Not (CurrentGridType = KMGridType.NoGrid_AlertManager) Then
             Exit Sub
         End If
         ' This is a snapshot taken before anything is deleted or reselected. The local-reference
@@ -116,7 +116,7 @@ Partial Public Class frmPKMMain
                     Exit Sub
 
                 End If
-                ' Any exception in the tree branch is swallowed here. Execution then falls through
+                ' Any exception in the tree branch is reported here. Execution then falls through
                 ' to MarkModified, even if only part of a range was removed.
                 Try
                     Dim currentNode As TreeNode
@@ -259,7 +259,7 @@ Partial Public Class frmPKMMain
                                 If lastEntity Then
                                     TreeViewDataView.SelectedNode = parentEntityNode.LastNode
                                 Else
-                                    TreeViewDataView.SelectedNode = parentEntityNode.Nodes(currentEntityOrigPosition)
+                                    TreeViewDataView.SelectedNode = TreeViewDataView.findTreeNode(parentEntityNode, parentEntity.SubEntityList.Item(currentEntityOrigPosition + 1))
                                 End If
                             End If
                             TreeViewDataView.Focus()
@@ -573,6 +573,9 @@ Partial Public Class frmPKMMain
                     End Select
 
                 Catch ex As Exception
+                    Me.frmTopOff()
+                    MsgBox(ex.Message, MsgBoxStyle.OkOnly, TextCust.GetMessageText("MessageHeader"))
+                    Me.frmTopOn()
                 End Try
             Case KMGridType.NoGrid_AlertManager
                 ' A whole-row delete happens when the selection spans more than one column or the
@@ -768,7 +771,7 @@ Partial Public Class frmPKMMain
 
         End Select
         ' This runs on every path that does not Exit Sub. That includes a cell delete that changed
-        ' nothing and a tree branch that ended in a swallowed exception. The early exits (guards,
+        ' nothing and a tree branch that ended in a reported exception. The early exits (guards,
         ' beeps, label edit) leave the document unmarked.
         MarkModified()
 
