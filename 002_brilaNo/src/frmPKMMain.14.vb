@@ -198,6 +198,7 @@ Partial Public Class frmPKMMain
                             ' value stays Nothing from the reset above.
                             CurrentCopiedEntity = CType(CurrentEntity.Copy, KMEntity)
                         Catch ex As Exception
+                            WarnOf("MMCopy_Click Error:" & vbCrLf & ex.ToString)
 
                         End Try
 
