@@ -222,7 +222,7 @@ Partial Public Class frmPKMMain
 
                 Case KMGridType.NoGrid_View
                     ' NoGrid_View pastes plain text into the active control of formView, cast as a
-                    ' TextBox. Any exception here ends in the empty Catch below.
+                    ' TextBox. Any exception here ends in the Catch below.
                     Dim dob As Object = Clipboard.GetDataObject()
                     If dob.getDataPresent(DataFormats.Text) Then
                         Dim tb As Windows.Forms.Control = formView.ActiveControl
@@ -365,7 +365,7 @@ Partial Public Class frmPKMMain
                             Exit Sub
                         End If
 
-                        ' Column 2 is never pasted into. The thrown exception lands in the empty
+                        ' Column 2 is never pasted into. The thrown exception is ignored by the
                         ' Catch below, so nothing changes and MarkModified and DisplayValues are
                         ' skipped. The Finally block still runs.
                         If frmRefFile.flexGrid.Col = 2 Then
@@ -447,7 +447,7 @@ Partial Public Class frmPKMMain
                     ' In data view, the item is pasted at the node using RowSel as the position,
                     ' and the cursor is then put back on its earlier row.
                     If isDataView Then
-                        If ItemType = "New" Then
+                        If ItemType = "New" OrElse ItemType = "NewKMCommentGrid" Then
                             ItemType = "NewKMCommentGrid"
                             Dim r As Integer = frmComments.flexGrid.Row
                             ' Plain text is passed on with the cell contents.
@@ -793,7 +793,11 @@ Partial Public Class frmPKMMain
             Call MarkModified()
             Call DisplayValues()
 
-        Catch
+        Catch ex As System.Exception
+            If Not (TypeOf ex Is ApplicationException AndAlso ex.Message = "") Then
+                Call MarkModified()
+                MsgBox(ex.Message(), MsgBoxStyle.Exclamation)
+            End If
         Finally
             ' Finally runs on every exit from the Try, Exit Sub included, but not for the returns
             ' above the Try. The working-set change is skipped when the OS name contains "Vista".
