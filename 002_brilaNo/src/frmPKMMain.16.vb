@@ -39,7 +39,7 @@ Partial Public Class frmPKMMain
                     Case "KMComment", "KMCommentGrid"
                         ' Create XML from text
                         If ClipCollection Is Nothing Then
-                            commentString = "<Comment-List>" & "<Comment>" & ClipText & "</Comment>" & "</Comment-List>"
+                            commentString = "<Comment-List>" & "<Comment>" & ElbeVik.PKM.parseStringForXML(ClipText) & "</Comment>" & "</Comment-List>"
                         Else
                             commentString = "<Comment-List>" & "<Comment>"
                             Dim lineSoFar As Integer = 0
