@@ -147,7 +147,9 @@ Partial Public Class frmPKMMain
                 ' expression without a reference position.
                 pRule.ExpressionList(RuleNumber).AppendComment(True, cCom.pr_SourceNode.InnerXml, ReferencePosition)
             Next
-            frmComments.DisplayPKMData()
+            If frmComments IsNot Nothing Then
+                frmComments.DisplayPKMData()
+            End If
             ' Re-enabler
             PasteErrorFlag = False
         Catch ex As Exception
@@ -168,7 +170,9 @@ Partial Public Class frmPKMMain
             For Each cCom In cComs
                 pVar.AppendComment(True, cCom.pr_SourceNode.InnerXml, ReferencePosition)
             Next
-            frmComments.DisplayPKMData()
+            If frmComments IsNot Nothing Then
+                frmComments.DisplayPKMData()
+            End If
 
             ' Re-enabler
             PasteErrorFlag = False
