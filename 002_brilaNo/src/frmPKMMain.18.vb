@@ -121,8 +121,8 @@ Partial Public Class frmPKMMain
                     Dim tVal As Integer = 1
                     ' tVal starts at 1, so with no existing copies the first duplicate is "Copy 1
                     ' of X"; otherwise it is one more than the highest counter found.
-                    For Each pa As ObjectLibrary.KMEntAttribute In pAtt.LocalReferenceList
-                        Dim u As Integer = pa.Name.IndexOf(CurrentCopiedAttribute.Name)
+                    For Each pa As ObjectLibrary.KMReference In pAtt.LocalReferenceList
+                        Dim u As Integer = pa.name.IndexOf(cVar.name)
                         ' u > 0 means the original name follows some prefix. Only prefixes
                         ' starting with "Copy" count, so the original itself (u = 0) adds nothing.
                         If u > 0 Then
@@ -498,12 +498,14 @@ Partial Public Class frmPKMMain
             Dim nT As Object = New nTag
 
             Dim newRef As ObjectLibrary.KMReference = cVar.Copy()
+            ' Set on the node: the UID property would also rename the original's uses in its model.
+            newRef.pr_SourceNode.SetAttribute("UID", "G" & Name)
             CurrentPKM.AppendGlobalReference(newRef, Nothing)
 
 
             nT.kmObject = newRef
             tN.Tag = nT
-            tN.ForeColor = MainForm.localVarColor
+            tN.ForeColor = MainForm.globalVarColor
             CurrentTreeDV.SelectedNode.Expand()
             If Not frmGlobal Is Nothing Then frmGlobal.DisplayPKMData()
 
