@@ -22,10 +22,6 @@ Partial Public Class frmPKMMain
         Dim targetIndex As Integer
         Dim currentIndex As Integer
 
-        'in order to have an undo, first save this node in the undo stack
-
-        saveInUndoStack()
-
         If isGlobalsTree = True Then
             Beep()
             Exit Sub
@@ -68,6 +64,10 @@ Partial Public Class frmPKMMain
 
         End Try
 
+        'in order to have an undo, first save this node in the undo stack
+
+        saveInUndoStack()
+
         If TreeViewDataView.isRangeSelected = True Then
             ' find the lowest node in the range selected that the parent is the same
             Dim KMEObj As KMEntity
@@ -107,8 +107,13 @@ Partial Public Class frmPKMMain
 
                 ' Each pass takes the node at the same index, because once a node moves under the
                 ' sibling above, the next node of the range slides into its slot. A refused move
-                ' exits mid-loop and leaves the earlier nodes already moved.
-                If Not TreeViewDataView.MoveEntityNode(sourceParentNode.Nodes(currentIndex), xDirection.Right) Then Beep() : Exit Sub
+                ' ends the loop, and the range is narrowed to the nodes already moved.
+                If Not TreeViewDataView.MoveEntityNode(sourceParentNode.Nodes(currentIndex), xDirection.Right) Then
+                    Beep()
+                    If targetIndex = 0 Then Exit Sub
+                    currentIndex2 = targetIndex
+                    Exit For
+                End If
 
             Next
 
