@@ -34,8 +34,8 @@ Partial Public Class frmPKMMain
             ' path that beeps clears it again.
             inMovingUpDown = True
             If isGlobalsTree Then
-                If TreeViewDataViewGlobals Is Nothing Then Exit Sub
-                If TreeViewDataViewGlobals.SelectedNode Is Nothing Then Exit Sub
+                If TreeViewDataViewGlobals Is Nothing Then inMovingUpDown = False : Exit Sub
+                If TreeViewDataViewGlobals.SelectedNode Is Nothing Then inMovingUpDown = False : Exit Sub
                 Dim sourceNode As TreeNode = TreeViewDataViewGlobals.SelectedNode
                 If sourceNode.Parent IsNot Nothing Then
                     sourceParentNode = sourceNode.Parent
@@ -131,8 +131,8 @@ Partial Public Class frmPKMMain
                                     Dim newIndex As Integer = TreeViewDataViewGlobals.SelectedNode.Index
                                     sourceParentNode.Nodes.Insert(newIndex + 1, prevNode)
                                     MainForm.DisplayValues()
-                                    If TreeViewDataView.SelectedNode IsNot Nothing Then
-                                        TreeViewDataView.highlightNode()
+                                    If TreeViewDataViewGlobals.SelectedNode IsNot Nothing Then
+                                        TreeViewDataViewGlobals.highlightNode()
                                     End If
                                 End If
                                 'The following line of code updates the GridDisplay
@@ -148,8 +148,8 @@ Partial Public Class frmPKMMain
                     End Select
                 End If
             Else
-                If TreeViewDataView Is Nothing Then Exit Sub
-                If TreeViewDataView.SelectedNode Is Nothing Then Exit Sub
+                If TreeViewDataView Is Nothing Then inMovingUpDown = False : Exit Sub
+                If TreeViewDataView.SelectedNode Is Nothing Then inMovingUpDown = False : Exit Sub
                 If TreeViewDataView.SelectedNode.Parent IsNot Nothing Then
                     sourceParentNode = TreeViewDataView.SelectedNode.Parent
                 End If
