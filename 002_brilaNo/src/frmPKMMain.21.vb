@@ -39,8 +39,8 @@ Partial Public Class frmPKMMain
             Me.inMovingUpDown = True
 
             If isGlobalsTree Then
-                If TreeViewDataViewGlobals Is Nothing Then Return
-                If TreeViewDataViewGlobals.SelectedNode Is Nothing Then Return
+                If TreeViewDataViewGlobals Is Nothing Then Me.inMovingUpDown = False : Return
+                If TreeViewDataViewGlobals.SelectedNode Is Nothing Then Me.inMovingUpDown = False : Return
                 Dim tmrSelectedNode = TreeViewDataViewGlobals.SelectedNode
                 If Not tmrSelectedNode.Parent Is Nothing Then
                     oldParent = tmrSelectedNode.Parent
@@ -191,6 +191,8 @@ getOnOutOfIt:
                                 ' if you do this you should make a formLoad for the grid if the user 
                                 ' doesn't want to change the order.
 
+                                MarkModified()
+
                                 If Not frmGlobal Is Nothing Then
                                     ' The global reference grid shows GlobalReferenceList, which
                                     ' MoveUp and MoveDown have just reordered, so it is redrawn.
@@ -204,8 +206,8 @@ getOnOutOfIt:
                 End If
 
             Else
-                If TreeViewDataView Is Nothing Then Return
-                If TreeViewDataView.SelectedNode Is Nothing Then Return
+                If TreeViewDataView Is Nothing Then Me.inMovingUpDown = False : Return
+                If TreeViewDataView.SelectedNode Is Nothing Then Me.inMovingUpDown = False : Return
                 If Not TreeViewDataView.SelectedNode.Parent Is Nothing Then
                     oldParent = TreeViewDataView.SelectedNode.Parent
                 End If
