@@ -86,6 +86,7 @@ Partial Public Class frmPKMMain
                     ' InputBox returns "" on Cancel as well as on an empty entry; in both cases
                     ' nothing is added.
                     If sInput = "" Then
+                        inInsert = False
                         Exit Sub
                     End If
 
@@ -165,13 +166,13 @@ Partial Public Class frmPKMMain
         Else
             ' Outside the data view, inserting is a grid operation and only runs while the global
             ' grid is shown.
-            If MMViewGlobalVars.Checked = False Then Exit Sub
+            If MMViewGlobalVars.Checked = False Then inInsert = False : Exit Sub
 
             ' The node is coloured by hand because focus moves to the grid next.
             Me.CurrentTree.SelectedNode.BackColor = System.Drawing.SystemColors.Highlight
             Me.CurrentTree.SelectedNode.ForeColor = System.Drawing.SystemColors.Window
 
-            If frmGlobal Is Nothing Then Exit Sub
+            If frmGlobal Is Nothing Then inInsert = False : Exit Sub
             CurrentGridType = KMGridType.KMGlobalGrid
             ' Insert new row.
             frmGlobal.AddPKMDataAfter()
@@ -243,7 +244,7 @@ Partial Public Class frmPKMMain
                     formView.tmrCheckTabs1.Start()
                 End If
 
-                If sInput = "" Then Exit Sub
+                If sInput = "" Then inInsert = False : Exit Sub
 
                 Dim varTempKMRef As KMReference
                 Dim varNTagRefList As ElbeVik.KMReference
@@ -331,12 +332,12 @@ Partial Public Class frmPKMMain
             End If
 
         Else
-            If MMViewLocalVars.Checked = False Then Exit Sub
+            If MMViewLocalVars.Checked = False Then inInsert = False : Exit Sub
 
             Me.CurrentTree.SelectedNode.BackColor = System.Drawing.SystemColors.Highlight
             Me.CurrentTree.SelectedNode.ForeColor = System.Drawing.SystemColors.Window
 
-            If frmLocal Is Nothing Then Exit Sub
+            If frmLocal Is Nothing Then inInsert = False : Exit Sub
             CurrentGridType = KMGridType.KMLocalGrid
             ' Insert new row.
             frmLocal.AddPKMDataAfter()
@@ -383,6 +384,7 @@ Partial Public Class frmPKMMain
             Dim frmAdmin As New AdminEdit(CType(TreeViewDataView.SelectedNode.Tag.kmobject, ElbeVik.KMSystemDef))
             frmAdmin.Location = TreeViewDataView.PointToScreen(TreeViewDataView.SelectedNode.Bounds.Location)
             frmAdmin.ShowDialog()
+            frmAdmin.Dispose()
             ' Apply system defined value
             If TreeViewDataView.SelectedNode.Tag.kmobject.sysdef AndAlso ViewFixedItemsToolStripMenuItem.Checked = False Then
                 TreeViewDataView.SelectedNode.Remove()
@@ -663,7 +665,7 @@ Partial Public Class frmPKMMain
                 ' Files under the model's folder keep their relative subfolder. For example, base
                 ' C:\M and file C:\M\docs\a.pdf give BundlePath\docs\. A file directly in C:\M
                 ' yields "\" and goes to <name>_files\<name>_subfolderfiles\.
-                If varPathNode.InnerText.StartsWith(varBasePath) Then
+                If varPathNode.InnerText.StartsWith(varBasePath.TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar) Then
                     varFileName = System.IO.Path.GetDirectoryName(varPathNode.InnerText.Substring(varBasePath.Length)).Replace("/", "\")
 
                     If Not varFileName.StartsWith("\") Then varFileName = "\" & varFileName
@@ -741,14 +743,14 @@ Partial Public Class frmPKMMain
 
         Dim varFilename As String = ""
 
-        Try
-            For Each files As FileInfo In sourceRoot.GetFiles
-                varFilename = target & "\" & files.Name
+        For Each files As FileInfo In sourceRoot.GetFiles
+            varFilename = target & "\" & files.Name
+            Try
                 files.CopyTo(varFilename)
-                Windows.Forms.Application.DoEvents()
-            Next
-        Catch ex2 As IO.IOException When ex2.Message.ToLower = ("The file '" & varFilename & "' already exists.").ToLower()
-        End Try
+            Catch ex2 As IO.IOException When ex2.Message.ToLower = ("The file '" & varFilename & "' already exists.").ToLower()
+            End Try
+            Windows.Forms.Application.DoEvents()
+        Next
 
         ' Copies all the sub directories
         For Each dirs As DirectoryInfo In sourceRoot.GetDirectories
