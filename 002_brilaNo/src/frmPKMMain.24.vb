@@ -181,6 +181,8 @@ Partial Public Class frmPKMMain
                         If lastBrack > -1 Then
                             Dim t As String = myXML.Substring(firstBrack, (lastBrack - firstBrack) + 2)
                             myXML = myXML.Replace(t, "")
+                        Else
+                            stripBrack = False
                         End If
                     Else
                         stripBrack = False
@@ -497,7 +499,7 @@ Partial Public Class frmPKMMain
             End If
         End If
 
-        If CurrentTreeDV.Name = "DVGlobals" Then
+        If Not CurrentTreeDV Is Nothing AndAlso CurrentTreeDV.Name = "DVGlobals" Then
             MainForm.performGlobalsSwitch()
         End If
 
