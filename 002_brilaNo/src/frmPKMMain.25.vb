@@ -313,11 +313,15 @@ notDxfEtc:
                 isCanceledFileOpen = False
                 isSavedPageindex = False
             End If
+            Dim priorPKM As PKM = CurrentPKM
+            Dim openedBefore As PKM = findOpenedPKM(OpenFileDialog1.FileName)
             OpenPKM(OpenFileDialog1.FileName)
             SetNewPathforFiles(OpenFileDialog1.FileName)
-            ' This is reached even when OpenPKM returned without loading (missing file, wrong
-            ' extension, duplicate kept), because OpenPKM reports no result.
-            MarkSaved()
+            ' OpenPKM reports no result, so a load is recognised by a new current model that is
+            ' not the copy that was already open.
+            If CurrentPKM IsNot priorPKM AndAlso CurrentPKM IsNot openedBefore Then
+                MarkSaved()
+            End If
         Catch ex As Exception
             frmTopOff()
             MsgBox(TextCust.GetMessageText("frmPKMMain.MMOpen_Click.1"), MsgBoxStyle.OkOnly, TextCust.GetMessageText("MessageHeader"))
@@ -428,7 +432,7 @@ notDxfEtc:
             Exit Sub
         End If
         'New code to file with extensions other than ".kmm"
-        If myFile.Extension <> ".kmm" Then
+        If Not String.Equals(myFile.Extension, ".kmm", StringComparison.OrdinalIgnoreCase) Then
             MsgBox("File selection error: " & myFile.Name & " does not appear to be an episTree file." & vbCrLf & "Select a file with the extension " & Chr(34) & ".kmm" & Chr(34) & " when performing Open.")
             Exit Sub
         End If
