@@ -560,7 +560,9 @@ Partial Public Class frmPKMMain
                                     Dim frmAlert As New frmFloat(Me, KMGridType.NoGrid_AlertManager)
                                     AddToDock(frmAlert, pnlTmp)
                                     formAlertManager.isDocked = True
-                                    MMinsertAlert.Checked = True
+                                    MMAlertManager.Checked = True
+                                    CMInsertAlerts.Enabled = True
+                                    MMinsertAlert.Enabled = True
                                 Else
                                     formAlertManager.initializeAlerts()
                                 End If
