@@ -414,6 +414,14 @@ Partial Public Class frmPKMMain
 
                 CurrentPKM.AppVersion = My.Application.Info.Version
 
+                ' Unlike Save, the streams are left closed here and are not reopened.
+                If CurrentPKM.fs IsNot Nothing Then
+                    CurrentPKM.fs.Close()
+                End If
+                If pkmFileStream IsNot Nothing Then
+                    pkmFileStream.Close()
+                End If
+                StoreTemplates()
                 CurrentPKM.Save(SaveFileDialog1.FileName)
                 ' The recent-file slots must all exist before RearrangeFileList runs.
                 If sRecentFile1 Is Nothing Or sRecentFile2 Is Nothing Or sRecentFile3 Is Nothing Or sRecentFile4 Is Nothing Then
@@ -441,14 +449,6 @@ Partial Public Class frmPKMMain
                 End If
 
                 setTabContextMenu()
-                ' Unlike Save, the streams are left closed here and are not reopened.
-                If CurrentPKM.fs IsNot Nothing Then
-                    CurrentPKM.fs.Close()
-                    StoreTemplates()
-                End If
-                If pkmFileStream IsNot Nothing Then
-                    pkmFileStream.Close()
-                End If
                 MarkSaved()
 
                 ' Refreshing shows the renamed root in the tree.
@@ -665,7 +665,7 @@ Partial Public Class frmPKMMain
             Dim pkmFilePath As String = CurrentPKM.PropertyList(1).Value
 
             If pkmFilePath.Substring(0, 3) <> "KMM" Then
-                CurrentPKM.RootEntity.Name = pkmFilePath.Substring(0, pkmFilePath.IndexOf(".kmm"))
+                CurrentPKM.RootEntity.Name = pkmFilePath.Substring(0, pkmFilePath.IndexOf(".kmm", StringComparison.OrdinalIgnoreCase))
 
                 TreeViewDataView.Nodes(0).Name = CurrentPKM.RootEntity.Name
                 updatedRootEntityName = True
@@ -695,7 +695,7 @@ Partial Public Class frmPKMMain
         '-------------------------------------------------
         result = SaveFileDialog1.ShowDialog()
 
-        frmTopOff()
+        frmTopOn()
         '-------------------------------------------------
         Try
 
