@@ -590,7 +590,8 @@ Partial Public Class frmPKMMain
     End Sub
 
     ''' <summary>
-    ''' Menu items are only enabled and shown for non-empty slots. This method never hides them.
+    ''' Menu items are only enabled and shown for non-empty slots. Items for empty slots are hidden
+    ''' and their captions cleared.
     ''' </summary>
     Public Sub SetRecentFilesMenu()
         Dim filesWereMoved As Boolean = False
@@ -600,24 +601,36 @@ Partial Public Class frmPKMMain
             Me.MMRFile4.Text = sRecentFile4
             Me.MMRFile4.Visible = True
             Me.MMRecentFiles.Enabled = True
+        Else
+            Me.MMRFile4.Text = ""
+            Me.MMRFile4.Visible = False
         End If
         If sRecentFile3.Length > 0 Then
             Me.MMRFile3.Enabled = True
             Me.MMRFile3.Text = sRecentFile3
             Me.MMRFile3.Visible = True
             Me.MMRecentFiles.Enabled = True
+        Else
+            Me.MMRFile3.Text = ""
+            Me.MMRFile3.Visible = False
         End If
         If sRecentFile2.Length > 0 Then
             Me.MMRFile2.Enabled = True
             Me.MMRFile2.Text = sRecentFile2
             Me.MMRFile2.Visible = True
             Me.MMRecentFiles.Enabled = True
+        Else
+            Me.MMRFile2.Text = ""
+            Me.MMRFile2.Visible = False
         End If
         If sRecentFile1.Length > 0 Then
             Me.MMRFile1.Enabled = True
             Me.MMRFile1.Text = sRecentFile1
             Me.MMRFile1.Visible = True
             Me.MMRecentFiles.Enabled = True
+        Else
+            Me.MMRFile1.Text = ""
+            Me.MMRFile1.Visible = False
         End If
 
         ' A single & in a menu caption marks a mnemonic. Doubling it makes paths show the
