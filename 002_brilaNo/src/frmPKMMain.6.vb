@@ -452,7 +452,10 @@ Partial Public Class frmPKMMain
         ' At most one ReportBuilderPanel stays in the task pane. The old one is removed before the
         ' new one fills the pane.
         If Not ReportBuilderPanel() Is Nothing Then
-            pnlTaskPane.Controls.Remove(ReportBuilderPanel)
+            Dim ReportBuilderPanelOld As ReportBuilder.ReportBuilderPanel = ReportBuilderPanel()
+            RemoveHandler ReportBuilderPanelOld.ReportGenerationStatusChanged, AddressOf ShowReportProgress
+            pnlTaskPane.Controls.Remove(ReportBuilderPanelOld)
+            ReportBuilderPanelOld.Dispose()
         End If
 
         pnlTaskPane.Controls.Add(ReportBuilderPanelNew)
@@ -565,11 +568,13 @@ Partial Public Class frmPKMMain
             frmRectDisplay.Hide()
             firstTimeDrawingRectangle = False
         Else
-            Dim hb As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LightDownwardDiagonal, Color.Red, Color.Black)
-            ' A 10 px pen is centred on the border line, so about 5 px of hatched band shows
-            ' inside the form.
-            Dim pn As New Pen(hb, 10)
-            e.Graphics.DrawRectangle(pn, New Rectangle(0, 0, frmRectDisplay.Width, frmRectDisplay.Height))
+            Using hb As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LightDownwardDiagonal, Color.Red, Color.Black)
+                ' A 10 px pen is centred on the border line, so about 5 px of hatched band shows
+                ' inside the form.
+                Using pn As New Pen(hb, 10)
+                    e.Graphics.DrawRectangle(pn, New Rectangle(0, 0, frmRectDisplay.Width, frmRectDisplay.Height))
+                End Using
+            End Using
         End If
     End Sub
 
