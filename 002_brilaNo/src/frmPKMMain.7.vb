@@ -41,6 +41,16 @@ Partial Public Class frmPKMMain
 
         sType = CType(ctl, Object).GetType.ToString
 
+        frmRectDisplay.Hide()
+
+        ' Exits after the drop rectangle is hidden but before anything is moved, so the float
+        ' stays open.
+        If CurrentPKM Is Nothing OrElse CurrentTree Is Nothing Then
+            AddingToDockFlag = False
+            frmF.tmrDock.Start()
+            Exit Sub
+        End If
+
         If sType <> "KmDxfLib.DxfView" Then
             frm.TopLevel = False
         ElseIf formView IsNot Nothing Then
@@ -48,13 +58,6 @@ Partial Public Class frmPKMMain
                 frm.TopLevel = False
             End If
         End If
-
-        frmRectDisplay.Hide()
-
-        ' Exits after the drop rectangle is hidden but before anything is moved, so the float
-        ' stays open.
-        If CurrentPKM Is Nothing Then Exit Sub
-        If CurrentTree Is Nothing Then Exit Sub
 
         If sType = "brilaNo.frmSearch" Then
             Dim sForm As frmSearch = ctl
@@ -222,7 +225,7 @@ Partial Public Class frmPKMMain
             Case "pnlTopRightUpper"
                 Call SetPanelContentsPropValue(source, 119)
             Case "pnlTopRightMid"
-                Call SetPanelContentsPropValue(source, PANELTOPLOWERHEIGHT)
+                Call SetPanelContentsPropValue(source, 120)
             Case "pnlTopRightLower"
                 Call SetPanelContentsPropValue(source, 121)
             Case "pnlBottomLeft"
