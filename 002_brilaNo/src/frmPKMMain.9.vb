@@ -413,10 +413,10 @@ Partial Public Class frmPKMMain
                         'Change the Tab Text so as to remove the '*' prefix that indicates an unsaved file
                         Dim j As Integer
                         Dim fnd As Boolean = False
-                        ' Finds the tab by the name captured before savePKM ran. This assumes a
-                        ' tab with that exact text exists, because the loop has no upper bound.
+                        ' Finds the tab by the name captured before savePKM ran. The loop stops
+                        ' after the last tab when no tab has that exact text.
                         j = 0
-                        Do Until fnd
+                        Do Until fnd Or j >= TabControl1.TabPages.Count
                             If fl = TabControl1.TabPages.Item(j).Text Then
                                 fnd = True
                                 Exit Do
@@ -425,7 +425,7 @@ Partial Public Class frmPKMMain
                         Loop
                         ' The new tab text is the file name without the extension, so "Plant.kmm"
                         ' becomes "Plant".
-                        TabControl1.TabPages.Item(j).Text = tPKM.PropertyList.Item(1).Value.Replace(".kmm", "")
+                        If fnd Then TabControl1.TabPages.Item(j).Text = tPKM.PropertyList.Item(1).Value.Replace(".kmm", "")
                         ' The recent-file slots must all exist before RearrangeFileList reorders
                         ' them.
                         If sRecentFile1 Is Nothing Or sRecentFile2 Is Nothing Or sRecentFile3 Is Nothing Or sRecentFile4 Is Nothing Then
