@@ -283,8 +283,8 @@ Partial Public Class frmSearch
                     If NotEpisTreeAndU Then
                         Me.UpdateBackcolor()
                         bGlobalType = True
+                        Me.SelectGlobal(MatchParent, True)
                         If Not frmPKMMain.frmGlobal Is Nothing Then
-                            Me.SelectGlobal(MatchParent, True)
                             frmPKMMain.frmGlobal.flexGrid.Col = 3
                             frmPKMMain.frmGlobal.flexGrid.Select(frmPKMMain.frmGlobal.flexGrid.Row, frmPKMMain.frmGlobal.flexGrid.Col)
                             Me.HighlightSelectedText(frmPKMMain.frmGlobal)
