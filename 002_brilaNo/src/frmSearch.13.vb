@@ -160,10 +160,10 @@ Partial Public Class frmSearch
 				MatchFound = False
 				Dim TestString As String
 				Dim res As Object
-				' Scan suffixes from shortest to longest. For a term of two or more characters,
-				' the first suffix that contains it starts at the last occurrence. Example: text
+				' Scan suffixes from shortest to longest. The first suffix that contains the term
+				' starts at its last occurrence. Example: text
 				' "abcab" and term "ab" match at kk = 2, so res = 3 and MatchPosition = 4.
-				For kk = 2 To MatchSubString.Length
+				For kk = 1 To MatchSubString.Length
 					TestString = MatchText.Substring(MatchSubString.Length - kk, kk)
 					res = InStr(TestString, cboFTFindWhat.Text, CompareMethod.Text)
 					If res > 0 Then
