@@ -174,6 +174,10 @@ NextInList:
                 ' section applies them for itself.
                 tAtt = frmPKMMain.CurrentAttribute
 
+                If tAtt Is Nothing Then
+                    GoTo SkipCurrentAtt2
+                End If
+
                 If tAtt.SysDef = True Then
                     If flgSrchSysDef = False Then
                         GoTo SkipCurrentAtt2
@@ -382,6 +386,10 @@ NextInList2:
             If (flgSrchGV Or flgSrchAtt) And NotEpisTreeAndU Then
                 If tEnt Is Nothing Then
                     tAtt = frmPKMMain.CurrentAttribute
+
+                    If tAtt Is Nothing Then
+                        GoTo SkipCurrentAtt3
+                    End If
 
                     If tAtt.SysDef = True Then
                         If flgSrchSysDef = False Then
@@ -732,11 +740,10 @@ nextinlist5:
                 End If
             End If
 
-            ' VB's Or evaluates both sides, and Not tEnt Is Nothing reads Not (tEnt Is Nothing),
-            ' so sub-entities are walked whenever an entity is given. Recursion passes doGlobal
+            ' Sub-entities are walked whenever an entity is given. Recursion passes doGlobal
             ' False, so global variables are searched once, from the top-level call. Each
             ' sub-entity's hits are appended after its parent's.
-            If Me.flgSrchEntities Or Not tEnt Is Nothing Then
+            If Not tEnt Is Nothing Then
 
                 Dim entx As KMEntity
                 For Each entx In tEnt.SubEntityList
