@@ -109,7 +109,7 @@ Partial Public Class frmSearch
 
         'Quick check: you just change the case amd call it a day. 
         If Char.IsUpper(firstChar) Then
-            wH = Replace(where, what, byWhat)
+            wH = Replace(where, what, byWhat, Compare:=CompareMethod.Text)
         Else
             While found
                 index = 0
