@@ -21,6 +21,7 @@ Partial Public Class frmSearch
         ' change.
         If individualUncheck Then
             individualUncheck = False
+            CurrentPKM.PropertyList(4).Value = "False"
             Exit Sub
         End If
         LIListItemsClear()
