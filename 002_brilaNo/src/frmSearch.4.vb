@@ -29,7 +29,9 @@ Partial Public Class frmSearch
         ' VB And does not short-circuit, so the file check runs even when the name starts with
         ' "KMM". A missing file falls back to the current model's name, which is also written into
         ' the stored path.
-        If Not CurrentPKM.PropertyList(2).Value.startswith("KMM") And Not System.IO.File.Exists(CurrentPKM.PropertyList(47).Value) Then
+        If CurrentPKM Is Nothing Then
+            ' No document is open, so the name and the browsed flag keep their values.
+        ElseIf Not CurrentPKM.PropertyList(2).Value.startswith("KMM") And Not System.IO.File.Exists(CurrentPKM.PropertyList(47).Value) Then
 
             Mainform.frmTopOff()
             Dim msg As String = TextCust.GetMessageText("frmSearch.1")
@@ -39,9 +41,9 @@ Partial Public Class frmSearch
             Mainform.frmTopOn()
 
             Me.txtLIKMName.Text = CurrentPKM.PropertyList(2).Value
-            ' After this the two properties are equal, but flgBrowsedList is not set on this path
-            ' and keeps its previous value.
+            ' After this the two properties are equal, so the list is not a browsed one.
             CurrentPKM.PropertyList(47).Value = CurrentPKM.PropertyList(2).Value
+            flgBrowsedList = False
 
         Else
 
