@@ -29,7 +29,7 @@ Partial Public Class frmSearch
                 FindPKMforLT()
             Catch ex As Exception
                 Mainform.frmTopOff()
-                MsgBox(TextCust.GetMessageText("frmSearch.1") & txtLIKMName.Text & TextCust.GetMessageText("frmSearch_btnLIListItems_Click.1"), MsgBoxStyle.Information, TextCust.GetMessageText("MessageHeader"))
+                MsgBox(TextCust.GetMessageText("frmSearch.1") & txtLTKMName.Text & TextCust.GetMessageText("frmSearch_btnLIListItems_Click.1"), MsgBoxStyle.Information, TextCust.GetMessageText("MessageHeader"))
                 Mainform.frmTopOn()
                 ' If the model fails to load, the user is told, SearchGoToFlag is cleared and
                 ' nothing else happens.
@@ -256,6 +256,7 @@ Partial Public Class frmSearch
         ' setting. So it must not clear the other boxes.
         If individualUncheck Then
             individualUncheck = False
+            fromAllItems = False
             Exit Sub
         End If
         If flgNew Then Exit Sub
