@@ -12,7 +12,9 @@ Partial Public Class frmSearch
         ' When the model name does not start with "KMM" and the file path in property 48 does not
         ' exist, the user is told, and property 48 is reset to the model name. The next click then
         ' takes the other branch with both properties equal.
-        If Not Me.CurrentPKM.PropertyList(2).Value.startswith("KMM") And Not IO.File.Exists(Me.CurrentPKM.PropertyList(48).Value) Then
+        If Me.CurrentPKM Is Nothing Then
+            ' No model is open, so the name and the browsed flag keep their values.
+        ElseIf Not Me.CurrentPKM.PropertyList(2).Value.startswith("KMM") And Not IO.File.Exists(Me.CurrentPKM.PropertyList(48).Value) Then
             Mainform.frmTopOff()
             Dim msgString1 As String = TextCust.GetMessageText("frmSearch.1")
             Dim msgString2 As String = TextCust.GetMessageText("frmSearch_InitializeCheckBoxes.2")
@@ -22,6 +24,7 @@ Partial Public Class frmSearch
             Me.txtLTKMName.Text = Me.CurrentPKM.PropertyList(2).Value
 
             Me.CurrentPKM.PropertyList(48).Value = Me.CurrentPKM.PropertyList(2).Value
+            Me.flgBrowsedText = False
         Else
 
             Me.txtLTKMName.Text = Me.CurrentPKM.PropertyList(48).Value
@@ -139,7 +142,6 @@ Partial Public Class frmSearch
             Dim allChecked As Boolean = True
 
             For commentNum As Integer = 1 To Me.commentText.Count
-                Me.fgLTListDisplay.Rows.Add()
                 k += 1
                 Me.fgLTListDisplay.Rows.Add()
                 Me.fgLTListDisplay.SetData(k, 1, "   " & Me.commentText(commentNum).CommentText)
@@ -171,7 +173,6 @@ Partial Public Class frmSearch
             Dim allChecked As Boolean = True
 
             For derivNum As Integer = 1 To Me.dervexpText.Count
-                Me.fgLTListDisplay.Rows.Add()
                 k += 1
                 Me.fgLTListDisplay.Rows.Add()
                 Me.fgLTListDisplay.SetData(k, 1, "   " & Me.dervexpText(derivNum).DerivationExpressionText)
@@ -360,16 +361,14 @@ Partial Public Class frmSearch
         ' parse entity narrative, attribute narrative strings. 
         ' Attribute defining text?
         Dim k As Integer
-        ' Nothing is added when there is no current model.
-        If Me.CurrentPKM Is Nothing Then
+        ' Nothing is added when there is no model to list.
+        If Me.LTPKM Is Nothing Then
 
         Else
 
-            Me.LIPKM = CurrentPKM
-
             k = 0
             Dim var As KMReference
-            Dim varList As KMReferenceList = Me.LIPKM.GlobalReferenceList
+            Dim varList As KMReferenceList = Me.LTPKM.GlobalReferenceList
 
             Dim dervExp As KMDExp
             Dim dervExpList As KMAttDerivationExpressionList
