@@ -67,7 +67,7 @@ Partial Public Class frmSearch
     Private Sub SelectKMEntity(ByVal tKMEntity As KMEntity)
         ' this cannot be entered if current tree node is a homeless node
         CurrentTree = frmPKMMain.TreeViewDataView
-        If tKMEntity.SysDef Then
+        If tKMEntity IsNot Nothing AndAlso tKMEntity.SysDef Then
             If Not Mainform.ViewFixedItemsToolStripMenuItem.Checked Then Mainform.ViewFixedItemsToolStripMenuItem.Checked = True
         End If
         Try
@@ -114,7 +114,7 @@ Partial Public Class frmSearch
         CurrentTree = frmPKMMain.TreeViewDataView
 
         ' These view options are switched on before the tree search runs.
-        If pEnt.SysDef Or sAtt.SysDef Then
+        If (pEnt IsNot Nothing AndAlso pEnt.SysDef) Or sAtt.SysDef Then
             If Not Mainform.ViewFixedItemsToolStripMenuItem.Checked Then Mainform.ViewFixedItemsToolStripMenuItem.Checked = True
         End If
         If sAtt.ValueEdit = False And Not Mainform.ViewFixedValuesToolStripMenuItem.Checked Then
@@ -219,9 +219,11 @@ Partial Public Class frmSearch
                     Mainform.DisplayValues()
                 End If
                 If Not frmPKMMain.frmGlobal Is Nothing Then
-                    CurrentTree.previousLightHighlightedNode = CurrentTree.SelectedNode
-                    CurrentPKM.currentNodeTagObject = CurrentTree.previousLightHighlightedNode.Tag.kmObject
-                    Me.CurrentTree.SelectedNode.BackColor = System.Drawing.SystemColors.InactiveBorder
+                    If Mainform.isGlobalBoxChecked Then
+                        CurrentTree.previousLightHighlightedNode = CurrentTree.SelectedNode
+                        CurrentPKM.currentNodeTagObject = CurrentTree.previousLightHighlightedNode.Tag.kmObject
+                        Me.CurrentTree.SelectedNode.BackColor = System.Drawing.SystemColors.InactiveBorder
+                    End If
                     Mainform.DisplayValues()
                     ' Row equals list position, so the third global selects row 3. This holds only
                     ' while the grid lists globals in the same order, starting at row 1.
