@@ -69,8 +69,8 @@ Partial Public Class frmSearch
                     Else
                         aNameTxtBox = CType(xCTL, System.Windows.Forms.TextBox)
                     End If
-                    ' replace from the current position so text at the start of the string is found too
-                    If InStr(aNameTxtBox.Text, cboFTFindWhat.Text, CompareMethod.Text) > 0 Then
+                    ' replace from the current position; a match only before it is not used
+                    If InStr(CType(NextStart, Integer) + 1, aNameTxtBox.Text, cboFTFindWhat.Text, CompareMethod.Text) > 0 Then
                         ' Zero-based index of the first match at or after NextStart; InStr is
                         ' 1-based, hence the -1. For example, with "abcabc", "bc" and NextStart 2,
                         ' InStr on "cabc" gives 3, so iStart = 2 + 3 - 1 = 4.
@@ -84,6 +84,9 @@ Partial Public Class frmSearch
                         Dim msg3 As String = TextCust.GetMessageText("MessageHeader")
                         MsgBox(msg & cboFTFindWhat.Text & msg2, MsgBoxStyle.Information, msg3)
                         Mainform.frmTopOn()
+                        tmrSearchFlag.Interval = 5000
+                        tmrSearchFlag.Enabled = True
+                        Me.Cursor = System.Windows.Forms.Cursors.Arrow
                         Exit Sub
                     End If
                     If MatchType = KMTextType.Comment Then
@@ -286,11 +289,14 @@ Partial Public Class frmSearch
                 End If
             Catch ex As Exception
             End Try
-            ' Grid and value replacements leave here through Find Next, so the tree-node rename,
-            ' the search-flag timer and the replace history below run only when the first block
-            ' did nothing.
+            ' Grid and value replacements leave here through Find Next, so the tree-node rename
+            ' and the replace history below run only when the first block did nothing.
             If bAdvance = True Then
+                Mainform.MarkModified()
                 btnFTFindNext.PerformClick()
+                tmrSearchFlag.Interval = 5000
+                tmrSearchFlag.Enabled = True
+                Me.Cursor = System.Windows.Forms.Cursors.Arrow
                 Exit Sub
             End If
 
