@@ -7,6 +7,8 @@ Public Class frmTip
   Private NumberOfDisplaySets As Integer = 15
 
   Private Sub frmTip_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    frmPKMMain.userProp.skipTip = chkSkipTip.Checked
+    frmPKMMain.saveUserProperties()
     frmPKMMain.formTips = Nothing
   End Sub
 
