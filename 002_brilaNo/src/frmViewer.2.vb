@@ -549,19 +549,25 @@ Partial Public Class frmViewer
                 Return "null"
             End If
         Catch ex As Exception
+            If Not (rootkey Is Nothing) Then rootkey.Close()
             Return "null"
         End Try
         If Not (subkey Is Nothing) Then
             myCommand = subkey.GetValue("").ToString
+            subkey.Close()
+            rootkey.Close()
             ' Assumes the command text starts with a quote: characters from index 1 up to and
             ' including "exe" are kept, e.g. "\"C:\A.exe\" %1" has ".exe" at 5, so Substring(1, 8)
             ' gives "C:\A.exe".
             myCommand = myCommand.Substring(1, myCommand.ToLower.IndexOf(".exe") + 3)
         Else    'get secondary AcrobatAppName
             ' Falls back to the "Read" verb when the type has no "open" command.
-            rootkey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(rootkey.GetValue("").ToString & "\shell\Read\command", False)
+            Dim progId As String = rootkey.GetValue("").ToString
+            rootkey.Close()
+            rootkey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(progId & "\shell\Read\command", False)
             If Not (rootkey Is Nothing) Then
                 myCommand = rootkey.GetValue("").ToString
+                rootkey.Close()
                 myCommand = myCommand.Substring(1, myCommand.ToLower.IndexOf(".exe") + 3)
             Else
                 Return "null"
@@ -623,8 +629,8 @@ Partial Public Class frmViewer
         End If
 
         Dim startposition As Integer
-        ' The match is case-sensitive, so a path with ".EXE" gives "null".
-        startposition = FileFound.IndexOf(".exe")
+        ' The match ignores case, so a path with ".EXE" is found as well.
+        startposition = FileFound.IndexOf(".exe", StringComparison.OrdinalIgnoreCase)
         If startposition > -1 Then
             s = FileFound.Substring(0, startposition + 4)
         Else
