@@ -519,6 +519,8 @@ Partial Public Class frmViewer
                     ShowWindow(mainWindowOf(myProcess).ToInt32, 1)
                     SwitchToThisWindow(mainWindowOf(myProcess).ToInt32, False)
 
+                Catch ex As System.ComponentModel.Win32Exception
+                    MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Catch ex As Exception
                 End Try
                 If newProcess = True Then
@@ -560,6 +562,7 @@ Partial Public Class frmViewer
             Dim myTitle As String
             'First check if the CAD has been opened before
             For Each tbpTabPage As TabPage In Me.tbcConsole.TabPages
+                i = Me.tbcConsole.TabPages.IndexOf(tbpTabPage)
                 myTitle = tbpTabPage.Text
                 If myTitle.StartsWith("**") = True Then
                     myTitle = myTitle.Substring(2)
