@@ -233,7 +233,7 @@ Partial Public Class frmViewer
             If myPage.Name.ToUpper().IndexOf("OUTLOOK") > -1 Then procName = OutlookAppName
             Dim p As TabPage
             For Each p In tbcConsole.TabPages
-                If myPage.Text <> p.Text Then
+                If myPage.Text <> p.Text And Not p.Tag Is Nothing Then
                     If p.Tag.applicationName = procName Then
                         Dim a As New AppDocData
                         a.mainWindow = p.Tag.mainWindow
@@ -321,11 +321,8 @@ Partial Public Class frmViewer
                     ' duplicate; Exit For below then leaves appWindow at 0.
                     If appName = WordAppName And Me.tbcConsole.TabCount > 1 Then
                         Dim p As TabPage
-                        Dim runningName As String
                         For Each p In tbcConsole.TabPages
-                            runningName = p.Text
-                            If runningName.StartsWith("**") Then runningName = runningName.Substring(2)
-                            If (runningName <> myPage.Text _
+                            If (Not p Is myPage _
                                   And thisWindow = p.Tag.mainWindow) Then appDup = True
                         Next
 
@@ -415,8 +412,8 @@ Partial Public Class frmViewer
             Else
                 ' Docked placement is 5 px in from the left, 50 px down, 10 px narrower and 110 px
                 ' shorter than the console. An 800 x 600 console gives a 790 x 490 window.
-                SetWindowPos(appWindow, HWND_TOPMOST, Me.PointToScreen(Me.Location).X + 5, _
-                    Me.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_SHOWWINDOW)
+                SetWindowPos(appWindow, HWND_TOPMOST, Me.Parent.PointToScreen(Me.Location).X + 5, _
+                    Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_SHOWWINDOW)
             End If
         Catch ex As Exception
 
@@ -439,8 +436,8 @@ Partial Public Class frmViewer
                                 getRectBottom(appWindow) - getRectTop(appWindow), SWP_NOACTIVATE)
 
                 Else
-                    SetWindowPos(appWindow, 1, Me.PointToScreen(Me.Location).X + 5, _
-                    Me.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
+                    SetWindowPos(appWindow, 1, Me.Parent.PointToScreen(Me.Location).X + 5, _
+                    Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
                 End If
             End If
         Catch ex As Exception
@@ -466,10 +463,10 @@ Partial Public Class frmViewer
                                 getRectBottom(docWindow) - getRectTop(docWindow), SWP_NOACTIVATE)
 
                 Else
-                    SetWindowPos(appWindow, 1, Me.PointToScreen(Me.Location).X + 5, _
-                    Me.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
-                    SetWindowPos(docWindow, 1, Me.PointToScreen(Me.Location).X + 5, _
-                    Me.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
+                    SetWindowPos(appWindow, 1, Me.Parent.PointToScreen(Me.Location).X + 5, _
+                    Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
+                    SetWindowPos(docWindow, 1, Me.Parent.PointToScreen(Me.Location).X + 5, _
+                    Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
 
 
                 End If
@@ -536,8 +533,8 @@ Partial Public Class frmViewer
                                 getRectBottom(appWindow) - getRectTop(appWindow), SWP_NOACTIVATE)
 
                 Else
-                    SetWindowPos(appWindow, fgWindow, Me.PointToScreen(Me.Location).X + 5, _
-                    Me.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
+                    SetWindowPos(appWindow, fgWindow, Me.Parent.PointToScreen(Me.Location).X + 5, _
+                    Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
                 End If
 
                 keepDocumentConsoleWindowsTogether()
@@ -566,8 +563,8 @@ Partial Public Class frmViewer
                 ' isNewDoc is cleared after the first call.
                 If Not isMaxChecked And (isNewDoc Or Not isZoomedState) Then
                     ShowWindow(appWindow, 1)
-                    SetWindowPos(appWindow, HWND_TOPMOST, Me.PointToScreen(Me.Location).X + 5, _
-                    Me.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_SHOWWINDOW)
+                    SetWindowPos(appWindow, HWND_TOPMOST, Me.Parent.PointToScreen(Me.Location).X + 5, _
+                    Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_SHOWWINDOW)
                 End If
             End If
             isNewDoc = False
