@@ -114,8 +114,7 @@ Partial Public Class frmViewer
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
 
-        If Me.tbcConsole IsNot Nothing Then
-            If Me.tbcConsole.SelectedTab IsNot Nothing Then
+        If Me.tbcConsole IsNot Nothing AndAlso Me.tbcConsole.SelectedTab IsNot Nothing Then
                 WindowCheckCounter = 100
                 tMainForm.inExit = False
                 tMainForm.closeApplication = False
@@ -162,7 +161,6 @@ Partial Public Class frmViewer
                 tMainForm.cboLayout.SelectedItem = " Custom View"
 
                 tMainForm.lastLayoutSelection = " Custom View"
-            End If
         Else
             ' With no selected tab the panel closes without asking.
             CloseDockedForms(Me)
@@ -276,8 +274,8 @@ Partial Public Class frmViewer
                             ' Fits the window into the panel: 5 px in, 50 px down, width minus 10,
                             ' height minus 110. An 800x600 panel gives a 790x490 window.
                             SetWindowPos(docWindow, HWND_TOPMOST,
-                          Me.PointToScreen(Me.Location).X + 5,
-                          (Me.PointToScreen(Me.Location)).Y + 50,
+                          Me.Parent.PointToScreen(Me.Location).X + 5,
+                          (Me.Parent.PointToScreen(Me.Location)).Y + 50,
                           Me.Width - 10, Me.Height - 110,
                           SWP_SHOWWINDOW)
                         End If
@@ -313,8 +311,8 @@ Partial Public Class frmViewer
 
                                     ShowWindow(appWindow, 1)
                                     SetWindowPos(appWindow, HWND_TOPMOST,
-                                                 Me.PointToScreen(Me.Location).X + 5,
-                                                 (Me.PointToScreen(Me.Location)).Y + 50,
+                                                 Me.Parent.PointToScreen(Me.Location).X + 5,
+                                                 (Me.Parent.PointToScreen(Me.Location)).Y + 50,
                                                  Me.Width - 10, Me.Height - 110,
                                                  SWP_SHOWWINDOW)
 
@@ -398,8 +396,8 @@ Partial Public Class frmViewer
             ' 16 is SWP_NOACTIVATE: the document window goes to the bottom of the z-order without
             ' being activated while the message box is up.
             SetWindowPos(docWindow, HWND_BOTTOM,
-                            Me.PointToScreen(Me.Location).X + 5,
-                            (Me.PointToScreen(Me.Location)).Y + 50,
+                            Me.Parent.PointToScreen(Me.Location).X + 5,
+                            (Me.Parent.PointToScreen(Me.Location)).Y + 50,
                             Me.Width - 10, Me.Height - 110,
                             16)
 
