@@ -32,8 +32,8 @@ Partial Public Class frmViewer
         End If
 
         ' The timer is stopped for the rest of the tick so the SendMessage and Sleep calls
-        ' below cannot overlap with a later tick. Only the end of the method restarts it, so
-        ' every early return after this line leaves the timer stopped.
+        ' below cannot overlap with a later tick. The end of the method and the early returns
+        ' for a missing parent restart it; the other early returns leave the timer stopped.
         tmrCheckTabs1.Stop()
 
         If (Not myPage Is Nothing) Then
@@ -44,9 +44,15 @@ Partial Public Class frmViewer
 
                 ' The panel must sit two parents deep. parentForm3 is needed for the
                 ' foreground check below.
-                If (parentForm1 Is Nothing) Then Exit Sub
+                If (parentForm1 Is Nothing) Then
+                    tmrCheckTabs1.Start()
+                    Exit Sub
+                End If
                 parentForm3 = Me.Parent.Parent
-                If (parentForm3 Is Nothing) Then Exit Sub
+                If (parentForm3 Is Nothing) Then
+                    tmrCheckTabs1.Start()
+                    Exit Sub
+                End If
 
                 currentWindowStyleLong = GetWindowLong(GetForegroundWindow(), -8)
 
@@ -191,7 +197,7 @@ Partial Public Class frmViewer
             ' GetProcessById throwing ArgumentException once the hosted process has exited.
             Try
                 Dim AppDoc1 As AppDocData = CType(myPage.Tag, AppDocData)
-                Dim ExtProcess1 As Process = Process.GetProcessById(AppDoc1.pid)
+                Using ExtProcess1 As Process = Process.GetProcessById(AppDoc1.pid)
                 Dim appDD As New AppDocData
                 If WindowCheckCounter > 0 Then
                     WindowCheckCounter -= 1
@@ -223,9 +229,13 @@ Partial Public Class frmViewer
                                     appDD.docWindow = mainWindowOf(myProcess).ToInt32
                                     appDD.mainWindow = mainWindowOf(myProcess).ToInt32
                                     appDD.applicationName = myProcess.ProcessName
+                                    myProcess.Dispose()
                                     Exit For
                                 End If
                             Next intCounter
+                            For Each listedProcess As Process In myProcessArray
+                                listedProcess.Dispose()
+                            Next
                         End If
                         If (Not (myPage.Name = "Started")) And (tMainForm.isSavedPageindex = False) And (cbxAnchor.Checked) Then
                             ' Outlook and Internet Explorer are excluded by process name. The
@@ -441,6 +451,7 @@ Partial Public Class frmViewer
                         End If
                     End If
                 End If
+                End Using
             Catch ex As Exception
             End Try
 
