@@ -225,13 +225,13 @@ Partial Public Class frmViewer
         Dim textLength As Integer
         Dim maskedStyle As Integer
         Dim textBuffer As String
-        ' If the process cannot be opened, for example because it has already exited, returning
-        ' False stops EnumWindows and no later window is examined.
+        ' If the process cannot be opened, for example because it has already exited, the window
+        ' is skipped and EnumWindows goes on to the next one.
         Try
             windowProcess = Process.GetProcessById(processId)
             processName = windowProcess.ProcessName
         Catch ex As Exception
-            Return False
+            Return True
         End Try
         ' Process.ProcessName has no extension, and this comparison is case-sensitive.
         If processName = applicationName Then
