@@ -146,7 +146,8 @@ Public Class KMLocalVar
                     'Prefered method of finding the source attribute
 
                     If A Is Nothing Then
-                        A = brilaNo.GUIModules.FindAttributeFromUID(SourcePKM.RootEntity, SourceUID)
+                        Dim tMod As ElbeVik.PKM = SourcePKM
+                        If Not tMod Is Nothing Then A = brilaNo.GUIModules.FindAttributeFromUID(tMod.RootEntity, SourceUID)
                     End If
 
                     ' When no attribute is found the result stays Nothing.
@@ -156,7 +157,8 @@ Public Class KMLocalVar
 
                 ElseIf SourceUID.Substring(0, 1) = "E" Or SourceUID.Substring(0, 1) = "0" Then
 
-                    SourceEntity = brilaNo.GUIModules.FindEntFromUID(SourcePKM.RootEntity, SourceUID)
+                    Dim tMod As ElbeVik.PKM = SourcePKM
+                    If Not tMod Is Nothing Then SourceEntity = brilaNo.GUIModules.FindEntFromUID(tMod.RootEntity, SourceUID)
 
                 End If
 
