@@ -380,7 +380,8 @@ Partial Public Class pnlGrid
                         GUIModules.RemoveAllRows(Me.frmDerivation.flexgrid)
                     End If
                 End If
-                If frmPKMMain.TreeViewDataView.previousLightHighlightedNode.Tag.kmObject.GetType.ToString.EndsWith("KMReference") Then
+                If frmPKMMain.TreeViewDataView.previousLightHighlightedNode Is Nothing Then
+                ElseIf frmPKMMain.TreeViewDataView.previousLightHighlightedNode.Tag.kmObject.GetType.ToString.EndsWith("KMReference") Then
                     Dim j As Integer
                     If selectedrows = 1 Then
                         If frmPKMMain.TreeViewDataView.previousLightHighlightedNode IsNot Nothing Then
@@ -452,7 +453,8 @@ Partial Public Class pnlGrid
                 tMainForm.DisplayValues()
             ElseIf tKMGT = KMGridType.KMGlobalGrid Then
                 If Me.tMainForm.isGlobalBoxChecked Then
-                    If frmPKMMain.TreeViewDataViewGlobals.previousLightHighlightedNode.Tag.kmObject.GetType.ToString.EndsWith("KMReference") Then
+                    If frmPKMMain.TreeViewDataViewGlobals.previousLightHighlightedNode Is Nothing Then
+                    ElseIf frmPKMMain.TreeViewDataViewGlobals.previousLightHighlightedNode.Tag.kmObject.GetType.ToString.EndsWith("KMReference") Then
                         Dim j As Integer
                         If selectedrows = 1 Then
                             If frmPKMMain.TreeViewDataViewGlobals.previousLightHighlightedNode IsNot Nothing Then
