@@ -20,7 +20,7 @@ Partial Public Class pnlGrid
             Case KMGridType.KMCommentGrid
                 Exit Select
             Case KMGridType.KMDerivationGrid
-                CurrentDExpression = CurrentDerivation.ExpressionList(flexGrid.Row)
+                CurrentDExpression = CurrentDerivation.ExpressionList(RowNum)
                 Dim DExp As KMDExp = CType(CurrentDExpression, KMDExp)
                 flexGrid.SetData(RowNum, 1, DExp.DExpression, True)
                 Exit Select
@@ -341,8 +341,9 @@ Partial Public Class pnlGrid
                         End If
                 End Select
             End If
-            MoveFromToolBar = False
         Catch ex As Exception
+        Finally
+            MoveFromToolBar = False
         End Try
 
     End Sub
@@ -432,8 +433,10 @@ Partial Public Class pnlGrid
                     Exit Sub
             End Select
             ' Get rid of the "?" from the text.  Note: curInsertionPoint points AFTER ? was inserted
-            curText = curText.Substring(0, curInsertionPoint - 1) & curText.Substring(curInsertionPoint)
-            curInsertionPoint -= 1
+            If curInsertionPoint > 0 AndAlso curText.Chars(curInsertionPoint - 1) = "?"c Then
+                curText = curText.Substring(0, curInsertionPoint - 1) & curText.Substring(curInsertionPoint)
+                curInsertionPoint -= 1
+            End If
             e.Handled = True
 
             Dim findVarsForm As New FindVars(Me.tMainForm, "", False, False, False)
@@ -473,43 +476,46 @@ Partial Public Class pnlGrid
         End If
         If Me.isQuestionCharPressed And myChar = "[" Then
             ' Get rid of the "?" from the text.  Note: curInsertionPoint points AFTER ? was inserted
-            curText = curText.Substring(0, curInsertionPoint - 1) & curText.Substring(curInsertionPoint)
-            curInsertionPoint -= 1
+            If curInsertionPoint > 0 AndAlso curText.Chars(curInsertionPoint - 1) = "?"c Then
+                curText = curText.Substring(0, curInsertionPoint - 1) & curText.Substring(curInsertionPoint)
+                curInsertionPoint -= 1
+            End If
             e.Handled = True
 
-            Dim findVarsForm As New FindVars(Me.tMainForm, "", False, True, False)
-            Me.tMainForm.frmTopOff()
-            findVarsForm.ShowDialog(Me.currentGridTextBox)
-            Me.tMainForm.frmTopOn()
-            ' The dialog position is stored as "X,Y" and saved right away, before the result is
-            ' used, so it persists even when nothing is selected.
-            frmPKMMain.userProp.frmFindVariables = findVarsForm.Location.X.ToString & "," & findVarsForm.Location.Y.ToString
-            tMainForm.saveUserProperties()
+            Using findVarsForm As New FindVars(Me.tMainForm, "", False, True, False)
+                Me.tMainForm.frmTopOff()
+                findVarsForm.ShowDialog(Me.currentGridTextBox)
+                Me.tMainForm.frmTopOn()
+                ' The dialog position is stored as "X,Y" and saved right away, before the result is
+                ' used, so it persists even when nothing is selected.
+                frmPKMMain.userProp.frmFindVariables = findVarsForm.Location.X.ToString & "," & findVarsForm.Location.Y.ToString
+                tMainForm.saveUserProperties()
 
-            If findVarsForm.selectedVar = "" Then Exit Sub
+                If findVarsForm.selectedVar = "" Then Exit Sub
 
-            Dim newVar As String = "[" & findVarsForm.selectedVar & "]"
-            Me.currentGridTextBox.Text = curText.Insert(curInsertionPoint, newVar)
-            Me.currentGridTextBox.SelectionStart = curInsertionPoint + findVarsForm.selectedVar.Length + 2
-            Me.currentGridTextBox.SelectionLength = 0
+                Dim newVar As String = "[" & findVarsForm.selectedVar & "]"
+                Me.currentGridTextBox.Text = curText.Insert(curInsertionPoint, newVar)
+                Me.currentGridTextBox.SelectionStart = curInsertionPoint + findVarsForm.selectedVar.Length + 2
+                Me.currentGridTextBox.SelectionLength = 0
 
-            Me.currentGridTextBox.Focus()
+                Me.currentGridTextBox.Focus()
 
-            'Check for user defined alerts.  If user defined alert does not exist then add a generically defined user defined alert
-            Dim tFound As Boolean = True
-            For Each UA As KMAlert In frmPKMMain.CurrentPKM.UserAlertList
-                If UA.Name.ToUpper = findVarsForm.selectedVar.ToUpper Then
-                    tFound = False
-                    Exit For
+                'Check for user defined alerts.  If user defined alert does not exist then add a generically defined user defined alert
+                Dim tFound As Boolean = True
+                For Each UA As KMAlert In frmPKMMain.CurrentPKM.UserAlertList
+                    If UA.Name.ToUpper = findVarsForm.selectedVar.ToUpper Then
+                        tFound = False
+                        Exit For
+                    End If
+                Next
+                If tFound Then
+                    frmPKMMain.CurrentPKM.AppendUserAlert(findVarsForm.selectedVar, Me.ec.emailAddress, Nothing)
+                    If frmPKMMain.formAlertManager IsNot Nothing Then
+                        ' this will display the appropriate list of alerts.
+                        frmPKMMain.formAlertManager.updateGrid()
+                    End If
                 End If
-            Next
-            If tFound Then
-                frmPKMMain.CurrentPKM.AppendUserAlert(findVarsForm.selectedVar, Me.ec.emailAddress, Nothing)
-                If frmPKMMain.formAlertManager IsNot Nothing Then
-                    ' this will display the appropriate list of alerts.
-                    frmPKMMain.formAlertManager.updateGrid()
-                End If
-            End If
+            End Using
 
         End If
         ' Any character other than "?" clears the flag. The "{" or "[" must therefore be the very
