@@ -484,6 +484,10 @@ Partial Public Class pnlGrid
                                     attFound = vAttribute
                                 End If
                             Next
+                            If attFound Is Nothing Then
+                                flexGrid.SetData(flexGrid.Row, 2, "")
+                                Exit Sub
+                            End If
                             If Not tMainForm.inDisplayPKMDataFlag Then
                                 lv.DirectSourceAttribute = attFound
                                 lv.SourceUID = attFound.UID
@@ -908,6 +912,10 @@ Partial Public Class pnlGrid
                                     Exit For
                                 End If
                             Next
+                            If attFound Is Nothing Then
+                                flexGrid.SetData(flexGrid.Row, 2, "")
+                                Exit Sub
+                            End If
                             If Not tMainForm.inDisplayPKMDataFlag Then
                                 gv.DirectSourceAttribute = attFound
                                 gv.SourceUID = attFound.UID
