@@ -164,7 +164,7 @@ Partial Public Class pnlGrid
 
             Catch ex As Exception
 
-                If Not (valStr.StartsWith(Chr(34)) And valStr.StartsWith(Chr(34))) Then
+                If Not (valStr.StartsWith(Chr(34)) And valStr.EndsWith(Chr(34))) Then
                     valStr = Chr(34) + valStr + Chr(34)
                 End If
 
@@ -195,11 +195,12 @@ Partial Public Class pnlGrid
                 If pipedAttributeList <> "" Then
                     ' A value already contained in the list is only a selection from it: no
                     ' expression is appended and the derivation grid is not reloaded.
-                    If pipedAttributeList.IndexOf(valStr.Trim) < 0 Then
+                    If Not isPipedListMember(pipedAttributeList, valStr) Then
                         If pipedAttributeList.EndsWith("|") Then
                             selectionFromTheList = True
                             ' The value is appended to the existing piped expression with a
                             ' closing pipe, e.g. =|1|2| with value 3 becomes =|1|2|3|.
+                            Dim newItem As String = valStr.Trim
                             If existingExpression.EndsWith("|") Then
                                 'the variable is piped
                                 Try
@@ -220,7 +221,7 @@ Partial Public Class pnlGrid
                                 If getList(pipedAttributeListVariable.embeddedDescription).EndsWith("|") Then
                                     'The piped list has been already copied into the variable embeddedDescription
 
-                                    assignList(pipedAttributeListVariable.embeddedDescription, pipedAttributeList & valStr.Trim & "|")
+                                    assignList(pipedAttributeListVariable.embeddedDescription, pipedAttributeList & newItem & "|")
                                     ' assignList above always leaves an empty selection, so the
                                     ' variable's embedded value is written back as the selection
                                     ' right after it; swapping these two calls would lose it.
@@ -234,13 +235,13 @@ Partial Public Class pnlGrid
                                         'UPDATE DERIVATION FOR THE EMBEDDED VARIABLE
                                         '''''''''''''''''''''''''''''''''''''''''''''''''
                                         Try
-                                            val = CType(valStr, Double)
+                                            val = CType(newItem, Double)
                                             'type the new value in the variable derivation as NOT enclosed in double-quotes
-                                            strNewValue = pipedAttributeList & valStr.Trim & "|"
+                                            strNewValue = pipedAttributeList & newItem & "|"
                                         Catch expt As Exception
                                             'type the new value in the variable derivation
                                             'enclosed in double-quotes
-                                            strNewValue = encloseInQuotes(pipedAttributeList) + Chr(34) + valStr.Trim + Chr(34) + "|"
+                                            strNewValue = encloseInQuotes(pipedAttributeList) + Chr(34) + newItem + Chr(34) + "|"
                                         End Try
 
                                         ' The quoted form of the old list inside the variable's
@@ -401,7 +402,7 @@ Partial Public Class pnlGrid
 
                 'last entry is a variable
                 If pipedAttributeList <> "" Then
-                    If pipedAttributeList.IndexOf(valStr.Trim) < 0 Then
+                    If Not isPipedListMember(pipedAttributeList, valStr) Then
 
                         If Not pipedAttributeListVariable Is Nothing Then
                             ' The selection is stored on the list's variable, or else on the saved
@@ -460,6 +461,7 @@ Partial Public Class pnlGrid
                                     If res = MsgBoxResult.No Then
                                         ' Answering No leaves the derivations untouched; the
                                         ' selection assigned above has already been stored.
+                                        updatingDerivationAfterAttrChange = False
                                         Exit Sub
                                     End If
                                 End If
@@ -657,6 +659,7 @@ Partial Public Class pnlGrid
             If startIndex > -1 Then
                 FNCCReferencedPKMs.Add(fncc.Substring(0, startIndex))
                 referencedPKMFilePaths = fncc.Substring(startIndex)
+                startIndex = 0
             Else
                 FNCCReferencedPKMs.Add(fncc)
             End If
