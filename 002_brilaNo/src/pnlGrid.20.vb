@@ -110,7 +110,7 @@ Partial Public Class pnlGrid
                 End If
             Next
             For Each tPKM As PKM In referencingPKMList
-                CurrentPKM.referencedPKModels = ""
+                tPKM.referencedPKModels = ""
                 closedPKMList = New KMPKMList
             Next
 
@@ -261,7 +261,13 @@ Partial Public Class pnlGrid
                                 ' SmtpServer is a shared setting on SmtpMail, so it is set again
                                 ' before every send.
                                 System.Web.Mail.SmtpMail.SmtpServer = userEmailConfig.smtpServer
-                                System.Web.Mail.SmtpMail.Send(tMsg)
+                                If userEmailConfig.requiresAuth Then
+                                    Dim tClient As New System.Net.Mail.SmtpClient(userEmailConfig.smtpServer)
+                                    tClient.Credentials = New System.Net.NetworkCredential(userEmailConfig.userName, userEmailConfig.userPasswd)
+                                    tClient.Send(tMsg.From, tMsg.To.Replace(";", ","), tMsg.Subject, tMsg.Body)
+                                Else
+                                    System.Web.Mail.SmtpMail.Send(tMsg)
+                                End If
                                 Exit For
                             End If
                         Next
