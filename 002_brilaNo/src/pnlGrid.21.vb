@@ -421,6 +421,8 @@ Partial Public Class pnlGrid
                     ' the value below when the entry is not in the list.
                     If q > 0 Then
                         pipedList = placeHolderStr.Substring(0, q)
+                    ElseIf r < 0 Then
+                        pipedList = placeHolderStr.Substring(q + 1)
                     Else
                         pipedList = placeHolderStr.Substring(q + 1, r - q)
                     End If
@@ -484,7 +486,8 @@ Partial Public Class pnlGrid
                         End If
 
                         If display Then
-                            If (exprTarget = "" Or exprTarget.ToUpper.Equals(attr.Name.ToUpper)) AndAlso attr.Name = "EmbededAttribute" Then
+                            If (exprTarget = "" Or exprTarget.ToUpper.Equals(attr.Name.ToUpper)) AndAlso attr.Name = "EmbededAttribute" _
+                                    AndAlso (CurrentVariable IsNot Nothing Or CurrentVariableSaved IsNot Nothing) Then
                                 If CurrentVariable IsNot Nothing Then
                                     varRef = CurrentVariable
                                 Else
