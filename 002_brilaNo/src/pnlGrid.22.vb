@@ -96,6 +96,7 @@ Partial Public Class pnlGrid
             ' Only the empty-source errors raised above are passed on. Any other exception from
             ' the search or the update is swallowed, and the method returns normally. The rethrow
             ' keeps the message but not the original stack trace.
+            tMainForm.AssigningToTargetAttribute = False
             If isLocal Then
                 Throw New Exception(ex.Message)
             End If
@@ -166,9 +167,10 @@ Partial Public Class pnlGrid
         End If
         ' Only the three spellings shown count as negation. Everything after the first three
         ' characters is evaluated recursively, so "NOT NOT x" nests.
-        If cond.StartsWith("Not") _
+        If (cond.StartsWith("Not") _
         Or cond.StartsWith("NOT") _
-        Or cond.StartsWith("not") Then
+        Or cond.StartsWith("not")) _
+        AndAlso (cond.Length = 3 OrElse Not (Char.IsLetterOrDigit(cond(3)) Or cond(3) = "_"c)) Then
             Return Not checkElementaryCondition(pkmModel, ent, attr, cond.Substring(3).Trim)
         End If
 
@@ -296,7 +298,7 @@ Partial Public Class pnlGrid
                 operand1Numeric = CDbl(operand1)
                 operand1NumericFound = True
             End If
-            If Not operand2IsString Then
+            If Not operand2IsString And Not operand1IsString Then
                 operand2Numeric = CDbl(operand2)
                 operand2NumericFound = True
             End If
