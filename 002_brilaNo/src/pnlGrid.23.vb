@@ -157,6 +157,7 @@ Partial Public Class pnlGrid
                     Next
 
                 Catch ex
+                    Throw
                 End Try
 
                 Return tstr1.Substring(1)
@@ -685,6 +686,7 @@ Partial Public Class pnlGrid
 
 
         Dim firstResolved As Boolean = False
+        Dim secResolved As Boolean
         Dim tmpstr As String
         Dim tmpnum As Integer
         Dim str1 As String
@@ -755,8 +757,10 @@ Partial Public Class pnlGrid
 
             Catch exc1 As System.Exception
                 valueString1 = findAttributeValue(pkmModel, ent, attr, mathStack(3).mtitem.trim)
+                secResolved = False
                 Try
                     v2 = CType(valueString1, Double)
+                    secResolved = True
                     If firstResolved = False Then
                         If isErrorChecking Then
                             Dim expS As String = decodeStrings(expr)
@@ -767,7 +771,7 @@ Partial Public Class pnlGrid
                         End If
 
                     End If
-                Catch ex As System.Exception
+                Catch ex As System.Exception When Not secResolved
                     a = valueString1
                     If a.Equals("NotResolved") Then
                         Try
@@ -779,11 +783,11 @@ Partial Public Class pnlGrid
                     Try
                         Dim d As Double = CType(a, Double)
                         v2 = CType(a, Double)
-                        firstResolved = True
+                        secResolved = True
                     Catch expr1 As System.Exception
-                        firstResolved = False
+                        secResolved = False
                     End Try
-                    If firstResolved = False Then
+                    If secResolved = False Then
                         ' Right operand unresolved: this throws when isErrorChecking is set;
                         ' otherwise the whole result is "0".
                         If isErrorChecking Then
@@ -795,6 +799,7 @@ Partial Public Class pnlGrid
                         End If
 
                     End If
+                    If firstResolved = False Then a = expr
                 End Try
             End Try
             If firstResolved Then
