@@ -223,9 +223,8 @@ Partial Public Class pnlGrid
 #Region "Event Procedures"
 
     Public Sub highlightTextSaved()
-        ' The saved index, length and style are applied to the current cell, not to savedRow and
-        ' savedCol.
-        flexGrid.Select(flexGrid.Row, flexGrid.Col)
+        ' The saved index, length and style are applied to the cell at savedRow and savedCol.
+        flexGrid.Select(savedRow, savedCol)
         highlightTextInRowCell(savedFirstIndex, savedNumberofChars, savedHighlight)
     End Sub
 
@@ -244,12 +243,13 @@ Partial Public Class pnlGrid
         inAutoEditing = True
         flexGrid.StartEditing()
         Dim gE As Control = flexGrid.Editor
+        Dim g As Graphics = Nothing
 
         Try
             ' If the editor is not a TextBox, this cast throws and the catch below ignores it, so
             ' nothing is highlighted.
             Dim txtBox As TextBox = CType(gE, TextBox)
-            Dim g As Graphics = txtBox.CreateGraphics
+            g = txtBox.CreateGraphics
             Dim s1 As String = New String(txtBox.Text)
             ' The range must fit the cell text: with 10 characters, index 8 and count 3 give 11,
             ' so nothing is saved or selected and the last saved values stay as they were.
@@ -282,11 +282,12 @@ Partial Public Class pnlGrid
                 Case Else
 
             End Select
-            g.Dispose()
         Catch ex As Exception
 
+        Finally
+            If g IsNot Nothing Then g.Dispose()
+            inAutoEditing = False
         End Try
-        inAutoEditing = False
 
     End Sub
 
