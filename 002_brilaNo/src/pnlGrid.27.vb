@@ -216,7 +216,7 @@ Partial Public Class pnlGrid
                         Catch ex As Exception 'if the application is already running
                             Dim pList2() As Process
                             pList2 = Process.GetProcessesByName(lAppName)
-                            If pList.Length > 0 Then appProc = pList2(0)
+                            If pList2.Length > 0 Then appProc = pList2(0)
 
                             ' The first process in the new list whose Id was not in the earlier
                             ' snapshot is taken as the launched instance.
