@@ -394,9 +394,10 @@ Partial Public Class pnlGrid
                 draggedInRow = 0
             End If
 
-            ' The reference window is redisplayed on every tick. If frmRefFile is Nothing the call
-            ' throws and the Catch reports it through WarnOf.
-            frmPKMMain.frmRefFile.DisplayPKMData()
+            ' The reference window is redisplayed on every tick while it is open.
+            If Not frmPKMMain.frmRefFile Is Nothing Then
+                frmPKMMain.frmRefFile.DisplayPKMData()
+            End If
         Catch x As Exception
             WarnOf("tmrUpdateForms_Tick:" & ControlChars.CrLf & x.ToString)
         End Try
