@@ -287,12 +287,12 @@ Partial Class pnlGrid
                                 ' as %2A is decoded, and "%2a" stays as it is.
                                 selectionPathFromOutlook = selectionPathFromOutlook.Replace("%25", "%")
                                 selectionPathFromOutlook = selectionPathFromOutlook.Replace("%26", "&")
-                                selectionPathFromOutlook = selectionPathFromOutlook.Replace("%27", "`")
+                                selectionPathFromOutlook = selectionPathFromOutlook.Replace("%27", "'")
                                 selectionPathFromOutlook = selectionPathFromOutlook.Replace("%28", "(")
                                 selectionPathFromOutlook = selectionPathFromOutlook.Replace("%29", ")")
                                 selectionPathFromOutlook = selectionPathFromOutlook.Replace("%2A", "*")
                                 selectionPathFromOutlook = selectionPathFromOutlook.Replace("%2B", "+")
-                                selectionPathFromOutlook = selectionPathFromOutlook.Replace("%2C", "'")
+                                selectionPathFromOutlook = selectionPathFromOutlook.Replace("%2C", ",")
                                 selectionPathFromOutlook = selectionPathFromOutlook.Replace("%2D", "-")
                                 selectionPathFromOutlook = selectionPathFromOutlook.Replace("%2E", ".") '<- inelegant/sloopy. perhaps should check for scheme before replacing "."
                                 selectionPathFromOutlook = selectionPathFromOutlook.Replace("%2F", "/") '<- inelegant/sloopy. perhaps should check for scheme before replacing "/"
