@@ -154,6 +154,7 @@ Partial Public Class pnlGrid
         bDefineSource.Show()
 
         flexGrid.Cols.Count = 7
+        flexGrid.Cols(2).Visible = True
         Dim sCap As String = TextCust.GetControlText("pnlGrid.fgCol1Cap.LocalVar.Text")
         If sCap.Length > 0 Then
             flexGrid.Cols(1).Caption = sCap
@@ -221,6 +222,7 @@ Partial Public Class pnlGrid
         bDefineSource.Show()
 
         flexGrid.Cols.Count = 7
+        flexGrid.Cols(2).Visible = True
         Dim sCap As String = TextCust.GetControlText("pnlGrid.fgCol1Cap.GlobalVar.Text")
         If sCap.Length > 0 Then
             flexGrid.Cols(1).Caption = sCap
