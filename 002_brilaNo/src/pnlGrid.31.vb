@@ -46,8 +46,6 @@ Partial Public Class pnlGrid
                     Exit Sub
                 End If
 
-                frmPKMMain.CurrentRefFileList(droppedRow).ipLink = "-1"
-
                 Dim numRows As Integer = frmPKMMain.CurrentRefFileList.Length()
                 ' Valid rows are 1 to numRows. For example, with 3 entries, rows 1, 2 and 3 map to
                 ' CurrentRefFileList(1) through (3).
@@ -125,13 +123,13 @@ Partial Public Class pnlGrid
                 End If
                 Dim bDupReferenceExists As Boolean = False
                 Dim counter As Integer = 0
-                ' counter is the 1-based position of refFile. The entry at the grid's current row
+                ' counter is the 1-based position of refFile. The entry at the dropped row
                 ' is skipped so that the row being replaced is not reported as its own duplicate.
-                ' For example, with paths A, B, A and current row 3, dropping "a" still matches
+                ' For example, with paths A, B, A and dropped row 3, dropping "a" still matches
                 ' entry 1.
                 For Each refFile As ElbeVik.KMReferenceFile In frmPKMMain.CurrentRefFileList
                     counter = counter + 1
-                    If (refFile.Path.ToUpper = filepathFromExplorer.ToUpper) And (counter <> Me.flexGrid.Row) Then
+                    If (refFile.Path.ToUpper = filepathFromExplorer.ToUpper) And (counter <> droppedRow) Then
                         bDupReferenceExists = True
                     End If
                 Next
@@ -164,6 +162,7 @@ Partial Public Class pnlGrid
                 filepathFromExplorer = frmPKMMain.translateDriveLetter(filepathFromExplorer)
                 ' The duplicate checks above compared the path as dropped. Only the translated
                 ' path is stored, here and in the grid cells below.
+                frmPKMMain.CurrentRefFileList(droppedRow).ipLink = "-1"
                 locationCriterion.Path = filepathFromExplorer
 
                 ' Column 4 gets the full path and column 2 the bare file name. AutoSizeRow is
@@ -277,6 +276,7 @@ Partial Public Class pnlGrid
                     tMainForm.frmTopOff()
                     If MsgBox(msg4, MsgBoxStyle.YesNo, default4) = MsgBoxResult.No Then
                         tMainForm.frmTopOn()
+                        tMainForm.DCtabDragFlag = False
                         Exit Sub
                     Else
                         tMainForm.frmTopOn()
@@ -489,7 +489,7 @@ Partial Public Class pnlGrid
                         ' References for a variable are kept on its EmbAttribute, not on the
                         ' reference itself, so the check and the append both use EmbAttribute.
                         For Each locat As ElbeVik.KMReferenceFile In locationCriterion.EmbAttribute.ReferenceFileList
-                            If locat.Path = filepathFromExplorer Then
+                            If locat.Path.ToUpper = filepathFromExplorer.ToUpper Then
                                 bReferenceExists = True
                             End If
                         Next
