@@ -405,7 +405,7 @@ Partial Public Class pnlGrid
                             Dim notIfFlag As Boolean = False
 
                             ' IF counts only when preceded by a space or "=" and followed by a
-                            ' space, so the IF inside DIFF is ignored and the next keyword is
+                            ' space or the end of the text, so the IF inside DIFF is ignored and the next keyword is
                             ' taken. At the very start of the expression IF always counts, and the
                             ' character after it is not tested.
                             If varName = "IF" And index + index1 > 0 Then
@@ -413,7 +413,8 @@ Partial Public Class pnlGrid
                                    expr.Substring(index + index1 - 1, 1) <> "=" Then
                                     notIfFlag = True
                                 Else
-                                    If expr.Substring(index + index1 + 2, 1) <> " " Then
+                                    If index + index1 + 2 < expr.Length AndAlso _
+                                       expr.Substring(index + index1 + 2, 1) <> " " Then
                                         notIfFlag = True
                                     End If
                                 End If
