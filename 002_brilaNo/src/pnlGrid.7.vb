@@ -46,9 +46,10 @@ Partial Public Class pnlGrid
             ' as "LOG x", is never wrapped.
             expr1 = currFunct & "("  'currFunction (LOG, not LOG10, or whatever)
 
-            ' VB evaluates For bounds once, so this loop keeps the length taken before any
-            ' insertion; exprLen is refreshed for the next function's pass.
-            For findLoc = copyStartLoc To exprLen - 1
+            ' The loop bound is read again on each step, so text shifted by an insertion is
+            ' still scanned; exprLen is refreshed after each insertion.
+            findLoc = copyStartLoc
+            Do While findLoc <= exprLen - 1
                 'Store each current character in rolling search string
                 searchStr &= expr.Substring(findLoc, 1)
 
@@ -59,7 +60,7 @@ Partial Public Class pnlGrid
                     ' Counts the "(" just matched, because the scan below starts after it; the
                     ' count reaching zero marks its closing parenthesis. If none is found, nothing
                     ' is inserted.
-                    openParenCount += 1
+                    openParenCount = 1
                     ' findLoc sits on the "(", so the name begins Length-1 characters back; for
                     ' "LOG(" matched at 5, the call starts at 2.
                     insertBeginLoc = findLoc - (expr1.Length - 1)
@@ -96,7 +97,7 @@ Partial Public Class pnlGrid
                     ' When partOfFunctionName returns True, the text is left as is and the rolling
                     ' string keeps growing.
                     If Not partOfFunctionName(currFunct) Then
-                        openParenCount += 1
+                        openParenCount = 1
                         'Need to know location of beginning of found name
                         insertBeginLoc = findLoc - (expr1.Length - 1)
                         copyStartLoc = findLoc + 1
@@ -125,7 +126,8 @@ Partial Public Class pnlGrid
                     End If
 
                 End If
-            Next
+                findLoc += 1
+            Loop
             ' Each function's pass starts again at position 0 with an empty rolling string.
             searchStr = ""
             copyStartLoc = 0
