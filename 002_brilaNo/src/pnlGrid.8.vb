@@ -296,7 +296,9 @@ Partial Public Class pnlGrid
                         tMainForm.frmTopOn()
 
                         variableCheckCalledExprChecker = True
-                        Return expressionCheck.txtExpression.Text
+                        expr = expressionCheck.txtExpression.Text
+                        expressionCheck.Dispose()
+                        Return expr
 
                     End If
                     startIndex = startIndex + index + length + 2
@@ -309,7 +311,9 @@ Partial Public Class pnlGrid
                         tMainForm.frmTopOn()
 
                         variableCheckCalledExprChecker = True
-                        Return expressionCheck.txtExpression.Text
+                        expr = expressionCheck.txtExpression.Text
+                        expressionCheck.Dispose()
+                        Return expr
 
                     End If
                     ' For a single brace the skip is index + length + 1. Example: "{Rate}" has
@@ -340,7 +344,9 @@ Partial Public Class pnlGrid
                     expressionCheck.ShowDialog(currentGridTextBox)
                     tMainForm.frmTopOn()
                     variableCheckCalledExprChecker = True
-                    Return expressionCheck.txtExpression.Text
+                    expr = expressionCheck.txtExpression.Text
+                    expressionCheck.Dispose()
+                    Return expr
 
                 End If
                 startIndex = startIndex + index + length + 1
@@ -560,7 +566,9 @@ Handles flexGrid.BeforeRowColChange
         image = CType(GetCommentImage(tcm.Text, flexGrid.Cols(1).Width, tcm.SelStart, tcm.SelLength, True), Bitmap)
         ' The row's UserData holds its comment image. Invalidate makes the grid repaint the row
         ' with the new image.
+        Dim oldImage As Bitmap = TryCast(flexGrid.Rows(tCommentIndex).UserData, Bitmap)
         flexGrid.Rows(tCommentIndex).UserData = CType(image, Bitmap)
+        If oldImage IsNot Nothing AndAlso oldImage IsNot image Then oldImage.Dispose()
         flexGrid.Rows(tCommentIndex).Invalidate()
     End Sub
 
