@@ -46,8 +46,8 @@ Partial Public Class pnlGrid
 
 		'if it is FTP or web address use default icon
 		If PathAndFilename.ToLower.StartsWith("ftp://") _
-		 OrElse PathAndFilename.Substring(0, 7) = "http://" _
-		 OrElse PathAndFilename.Substring(0, 8) = "https://" Then
+		 OrElse PathAndFilename.StartsWith("http://", StringComparison.Ordinal) _
+		 OrElse PathAndFilename.StartsWith("https://", StringComparison.Ordinal) Then
 			Dim fileURI As New Uri(PathAndFilename)
 			FileExtension = System.IO.Path.GetExtension(fileURI.AbsolutePath)
 			If FileExtension.Length = 0 Or FileExtension.Length > 5 Then FileExtension = ".htm"
@@ -228,6 +228,7 @@ Partial Public Class pnlGrid
 
 		'This handles the set text highlights for all grids
 		Try
+			e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
 			Dim isHighlight As Boolean = False
 			For Each o In hdCommand.highlights
 				Dim hd As HighlightDisplay = CType(o, HighlightDisplay)
@@ -268,24 +269,30 @@ Partial Public Class pnlGrid
 								' text line rather than over it.
 								r.Y = CSng(e.Bounds.Y + r.Y + flexGrid.Font.Height)
 								r.Height = 2
-								gr.FillRectangle(New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.Trellis, _
-								  Color.Red, Color.White), Rectangle.Round(r))
+								Using hb As New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.Trellis, _
+								  Color.Red, Color.White)
+									gr.FillRectangle(hb, Rectangle.Round(r))
+								End Using
 							Next
 						Case TextHighlightStyle.GreenJaggedLine 'Greenjaggedline
 							For Each r As RectangleF In recf
 								r.X = CSng(e.Bounds.X + r.X + e.Style.Margins.Left)
 								r.Y = CSng(e.Bounds.Y + r.Y + flexGrid.Font.Height)
 								r.Height = 2
-								gr.FillRectangle(New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.Trellis, _
-								  Color.LimeGreen, Color.White), Rectangle.Round(r))
+								Using hb As New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.Trellis, _
+								  Color.LimeGreen, Color.White)
+									gr.FillRectangle(hb, Rectangle.Round(r))
+								End Using
 							Next
 						Case TextHighlightStyle.BlueJaggedLine 'Bluejaggedline
 							For Each r As RectangleF In recf
 								r.X = CSng(e.Bounds.X + r.X + e.Style.Margins.Left)
 								r.Y = CSng(e.Bounds.Y + r.Y + flexGrid.Font.Height)
 								r.Height = 2
-								gr.FillRectangle(New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.Trellis, _
-								  Color.Blue, Color.White), Rectangle.Round(r))
+								Using hb As New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.Trellis, _
+								  Color.Blue, Color.White)
+									gr.FillRectangle(hb, Rectangle.Round(r))
+								End Using
 							Next
 						Case TextHighlightStyle.Underline1 'underline 
 							' If the range's bounding box is taller than the cell, it is marked
@@ -308,12 +315,16 @@ Partial Public Class pnlGrid
 								For Each r As RectangleF In recf
 									r.X = CSng(e.Bounds.X + r.X + e.Style.Margins.Left)
 									r.Y = CSng(e.Bounds.Y + r.Y)
-									gr.DrawRectangle(New Pen(Color.Red, 1), Rectangle.Round(r))
+									Using p As New Pen(Color.Red, 1)
+										gr.DrawRectangle(p, Rectangle.Round(r))
+									End Using
 								Next
 							Else
 								rect.X = CSng(e.Bounds.X + rect.X + e.Style.Margins.Left)
 								rect.Y = CSng(e.Bounds.Y + rect.Y)
-								gr.DrawRectangle(New Pen(Color.Red, 1), Rectangle.Round(rect))
+								Using p As New Pen(Color.Red, 1)
+									gr.DrawRectangle(p, Rectangle.Round(rect))
+								End Using
 							End If
 						Case TextHighlightStyle.FullHighlight1 'light blue highlight
 							For Each r As RectangleF In recf
@@ -336,7 +347,7 @@ Partial Public Class pnlGrid
 					End Select
 				End If
 			Next
-			e.DrawCell()
+			e.DrawCell(DrawCellFlags.Content)
 			e.Handled = True
 		Catch ex As Exception
 			tMainForm.frmTopOff()
