@@ -11,6 +11,7 @@ Public Class FormatStructure
         Dim Format, Arg, Value As String
 
         For Each Format In FormatArray
+            If Format.IndexOf("=") < 0 Then Continue For
             Arg = Format.Split("=")(0)
             Value = Format.Split("=")(1)
             Select Case Arg
@@ -117,8 +118,8 @@ Public Class PhoneFormatter
 
         If format1.StartsWith("P") Then
             format1 = format1.Trim("P")
-            If Not IsNumeric(arg) Then Return arg.ToString
-            value = arg.ToCharArray
+            If Not IsNumeric(arg) Then Return String.Format("{0}", arg)
+            value = arg.ToString.ToCharArray
             mask = format1.ToCharArray
             returnValue = ""
             For Each c In value
