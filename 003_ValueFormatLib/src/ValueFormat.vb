@@ -211,7 +211,7 @@ Public Class FormatTable
             Return pr_SourceNode.SelectSingleNode("@defaultCulture").InnerText
         End Get
         Set(ByVal value As String)
-            pr_SourceNode.SelectSingleNode("@defaultCulture").InnerText = value
+            CType(pr_SourceNode, XmlElement).SetAttribute("defaultCulture", value)
         End Set
     End Property
     Public Property Name() As String
