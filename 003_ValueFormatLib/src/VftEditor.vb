@@ -272,7 +272,11 @@ Public Class VftEditor
 
         Dim sName As String = GetName("Enter the template name", "Save Template As")
         If (sName <> "") Then
-            Dim defaultTemplate As XmlElement = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & TemplateComboBox.SelectedItem.Name & "']").CloneNode(True)
+            If TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(sName) & "]") IsNot Nothing Then
+                MsgBox("Selected template name is in use, please select another name.", MsgBoxStyle.Exclamation, "")
+                Return
+            End If
+            Dim defaultTemplate As XmlElement = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(TemplateComboBox.SelectedItem.Name) & "]").CloneNode(True)
             defaultTemplate.SelectSingleNode("@name").InnerText = sName
             TablesDoc.SelectSingleNode("Format-Tables").AppendChild(defaultTemplate)
             ' LoadTables reselects the first template; setting Text on the drop-down list then
@@ -296,7 +300,7 @@ Public Class VftEditor
 
             ' Empty input, which InputBox also returns on Cancel, ends without adding; a taken
             ' name prompts again.
-            If TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & sName & "']") Is Nothing Then
+            If TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(sName) & "]") Is Nothing Then
                 Exit While
             Else
                 MsgBox("Selected template name is in use, please select another name.", MsgBoxStyle.Exclamation, "")
@@ -320,7 +324,7 @@ Public Class VftEditor
 
         If (TemplateName <> "") Then
             ' LoadTables then selects the first remaining template.
-            TablesDoc.SelectSingleNode("Format-Tables").RemoveChild(TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & TemplateName & "']"))
+            TablesDoc.SelectSingleNode("Format-Tables").RemoveChild(TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(TemplateName) & "]"))
             Me.LoadTables()
         End If
     End Sub
@@ -330,6 +334,15 @@ Public Class VftEditor
     ''' </summary>
     Private Function GetName(ByVal Prompt As String, Optional ByVal Title As String = "") As String
         Return InputBox(Prompt, Title)
+    End Function
+
+    ''' <summary>
+    ''' Returns the supplied text as an XPath string literal
+    ''' </summary>
+    Friend Shared Function XPathLiteral(ByVal value As String) As String
+        If Not value.Contains("'") Then Return "'" & value & "'"
+        If Not value.Contains("""") Then Return """" & value & """"
+        Return "concat('" & value.Replace("'", "',""'"",'") & "')"
     End Function
 
     Private Sub FormatComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FormatComboBox.SelectedIndexChanged
@@ -349,7 +362,7 @@ Public Class VftEditor
         If Not newCat Is Nothing Then
             If newCat.Length = 0 Then Exit Sub
             If TablesDoc Is Nothing Then Exit Sub
-            Dim tval As XmlNode = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & Template.Name & "']")
+            Dim tval As XmlNode = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(Template.Name) & "]")
             Dim nCat As XmlNode
             For Each c As FormatCategoryType In newCat
                 ' Each added category is a deep copy of the same category in the Default template,
@@ -376,7 +389,7 @@ Public Class VftEditor
         If template Is Nothing Then Exit Sub
         ' Removes the whole Value-Format, with all its enumerations, for the selected template and
         ' numeric category type.
-        Dim theElement As XmlNode = template.SelectSingleNode("Format-Tables/Format-Table[@name='" & CStr(TemplateComboBox.SelectedItem.name) & "']/Value-Format[@category='" & CStr(Int(CategoryComboBox.SelectedItem.categorytype)) & "']")
+        Dim theElement As XmlNode = template.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(CStr(TemplateComboBox.SelectedItem.name)) & "]/Value-Format[@category='" & CStr(Int(CategoryComboBox.SelectedItem.categorytype)) & "']")
         theElement.ParentNode.RemoveChild(theElement)
         LoadCategories()
     End Sub
@@ -396,14 +409,14 @@ Public Class VftEditor
             sName = GetName("Enter the enumeration name", "Add Enumeration")
             If (sName = "") Then Return
             ' Names need only be unique within this template and category.
-            tnum = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & Me.CurrentTemplate.Name & "']/Value-Format[@category='" & Int(Category.CategoryType) & "']/VF-Enum[@name='" & sName & "']")
+            tnum = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(Me.CurrentTemplate.Name) & "]/Value-Format[@category='" & Int(Category.CategoryType) & "']/VF-Enum[@name='" & sName & "']")
             If tnum Is Nothing Then
                 Exit While
             Else
                 MsgBox("Selected enumeration name is in use, please select another name.", MsgBoxStyle.Exclamation, "")
             End If
         End While
-        cNode = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & Me.CurrentTemplate.Name & "']/Value-Format[@category='" & Int(Category.CategoryType) & "']")
+        cNode = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(Me.CurrentTemplate.Name) & "]/Value-Format[@category='" & Int(Category.CategoryType) & "']")
         ' A new enumeration is copied from the Default template's VF-Enum with an empty name
         ' attribute in the same category; that entry is the blank pattern and must exist for every
         ' category enumerations are added to.
@@ -411,6 +424,7 @@ Public Class VftEditor
         nenum.SelectSingleNode("@name").InnerText = sName
         cNode.AppendChild(nenum)
         LoadEnums()
+        EnumerationComboBox.Text = sName
         CultureComboBox.SelectedItem = CultureInfo.GetCultureInfo(Me.CurrentTemplate.DefaultCulture)
 
     End Sub
@@ -423,7 +437,7 @@ Public Class VftEditor
         If TablesDoc Is Nothing Then Exit Sub
 
         Dim theElement As XmlElement
-        theElement = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & TemplateComboBox.SelectedItem.name & "']/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & Enumeration.Name & "']")
+        theElement = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(TemplateComboBox.SelectedItem.name) & "]/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & Enumeration.Name & "']")
         theElement.ParentNode.RemoveChild(theElement)
         LoadEnums()
     End Sub
@@ -433,7 +447,7 @@ Public Class VftEditor
     End Sub
 
     Private Sub AddUom()
-        If TablesDoc Is Nothing Then Exit Sub
+        If TablesDoc Is Nothing OrElse CurrentEnumeration Is Nothing Then Exit Sub
 
         Dim sName As String
         Dim nUOM As XmlElement
@@ -443,23 +457,23 @@ Public Class VftEditor
             sName = GetName("Enter the symbol for the new unit of measure", "Add unit of measure")
             If (sName = "") Then Return
             ' UOM names need only be unique within the current enumeration.
-            tUOM = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & Me.CurrentTemplate.Name & "']/Value-Format[@category='" & CType(Me.CurrentCategory.CategoryType, Integer) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']/Format-Selection[@name='" & sName & "']")
+            tUOM = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(Me.CurrentTemplate.Name) & "]/Value-Format[@category='" & CType(Me.CurrentCategory.CategoryType, Integer) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']/Format-Selection[@name='" & sName & "']")
             If tUOM Is Nothing Then
                 Exit While
             Else
                 MsgBox("Selected UOM symbol name is in use, please select symbol name.", MsgBoxStyle.Exclamation, "")
             End If
         End While
-        mUOM = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & Me.CurrentTemplate.Name & "']/Value-Format[@category='" & CType(Me.CurrentCategory.CategoryType, Integer) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']")
+        mUOM = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(Me.CurrentTemplate.Name) & "]/Value-Format[@category='" & CType(Me.CurrentCategory.CategoryType, Integer) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']")
         ' An enumeration without a UOM format gets one here, with an empty value, before its first
         ' selection is added.
         If mUOM Is Nothing Then
-            mUOM = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & TemplateComboBox.SelectedItem.name & "']/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']").AppendChild(TablesDoc.CreateElement("VF-Enum-Format"))
+            mUOM = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(TemplateComboBox.SelectedItem.name) & "]/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']").AppendChild(TablesDoc.CreateElement("VF-Enum-Format"))
             mUOM.Attributes.Append(TablesDoc.CreateAttribute("name")).Value = "UOM"
             mUOM.Attributes.Append(TablesDoc.CreateAttribute("value"))
-            TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & TemplateComboBox.SelectedItem.name & "']/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']").AppendChild(mUOM)
+            TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(TemplateComboBox.SelectedItem.name) & "]/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']").AppendChild(mUOM)
         End If
-        nUOM = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & TemplateComboBox.SelectedItem.name & "']/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']").AppendChild(TablesDoc.CreateElement("Format-Selection"))
+        nUOM = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(TemplateComboBox.SelectedItem.name) & "]/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & Me.CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']").AppendChild(TablesDoc.CreateElement("Format-Selection"))
         nUOM.Attributes.Append(TablesDoc.CreateAttribute("name")).Value = sName
         ' The entered text serves as both name and symbol; RemoveUom finds selections by symbol.
         nUOM.Attributes.Append(TablesDoc.CreateAttribute("symbol")).Value = sName
@@ -473,15 +487,15 @@ Public Class VftEditor
     Private Sub RemoveUom()
         If TablesDoc Is Nothing Then Exit Sub
 
-        Dim enumName As String = ""
+        Dim enumName As String = CurrentEnumeration.Name
         If UomComboBox.SelectedItem IsNot Nothing Then
             enumName = CurrentEnumeration.Name
             Dim theElement As XmlElement
-            theElement = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & TemplateComboBox.SelectedItem.name & "']/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']/Format-Selection[@symbol='" & UomComboBox.SelectedItem.symbol & "']")
+            theElement = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(TemplateComboBox.SelectedItem.name) & "]/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']/Format-Selection[@symbol='" & UomComboBox.SelectedItem.symbol & "']")
             theElement.ParentNode.RemoveChild(theElement)
         End If
         Dim theElementR As XmlElement
-        theElementR = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name='" & TemplateComboBox.SelectedItem.name & "']/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']")
+        theElementR = TablesDoc.SelectSingleNode("Format-Tables/Format-Table[@name=" & XPathLiteral(TemplateComboBox.SelectedItem.name) & "]/Value-Format[@category='" & Int(CategoryComboBox.SelectedItem.CategoryType) & "']/VF-Enum[@name='" & CurrentEnumeration.Name & "']/VF-Enum-Format[@name='UOM']")
         ' The UOM format is dropped with its last selection, so ReBindUoms then finds none and
         ' keeps the panel hidden.
         If theElementR IsNot Nothing AndAlso theElementR.SelectNodes("Format-Selection").Count = 0 Then theElementR.ParentNode.RemoveChild(theElementR)
