@@ -24,6 +24,7 @@ Public Class BuilderReport
                 ' Word opens the saved HTML and converts it when saving as a .doc file.
                 Document = wapp.Documents.Open(HtPath)
                 Document.SaveAs(SavePath, Microsoft.Office.Interop.Word.WdSaveFormat.wdFormatDocument)
+                System.IO.File.Delete(HtPath)
                 wapp.Visible = True
             Else
                 doc.Save(SavePath)
@@ -93,9 +94,9 @@ Public Class BuilderReport
         NoteNode = Body.OwnerDocument.CreateElement("span")
         Try
             NoteNode.InnerXml = html
-            Head = NoteNode.SelectSingleNode("head")
-            If Not Head Is Nothing Then NoteNode.RemoveChild(Head)
-            Body1 = NoteNode.SelectSingleNode("body")
+            Head = NoteNode.SelectSingleNode("head|html/head")
+            If Not Head Is Nothing Then Head.ParentNode.RemoveChild(Head)
+            Body1 = NoteNode.SelectSingleNode("body|html/body")
             ' When the note is a whole HTML page, only the content of its body is kept.
             If Not Body1 Is Nothing Then NoteNode.InnerXml = Body1.InnerXml
 
