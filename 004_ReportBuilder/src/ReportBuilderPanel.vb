@@ -862,7 +862,10 @@ Public Class ReportBuilderPanel
         Dim DraftItem As Object = KMDraftItem.FindItem(item.UID, CPKM.RootEntity)
         ' The draft item is looked up by UID in the tree. The children added further down are
         ' still enumerated from the dropped object itself.
-        If DraftItem Is Nothing Then Return
+        If DraftItem Is Nothing Then
+            Position -= 1
+            Return
+        End If
         If DraftItem.GetType Is GetType(KMEntAttribute) Then
             ' An attribute that is not editable is skipped unless read-only items are included in
             ' the report.
@@ -947,6 +950,7 @@ Public Class ReportBuilderPanel
     Private Sub lstDrafts_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles lstDrafts.AfterLabelEdit
 
         'rename the tag object
+        If e.Label Is Nothing Then Return
         lstDrafts.SelectedItems(0).Tag.Name = e.Label
 
     End Sub
