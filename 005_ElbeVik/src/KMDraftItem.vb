@@ -82,10 +82,10 @@ Public Class KMDraftItem
 
     <PropertyStore(StoreType:=PropertyStoreType.Element)> Public Property IndentLevel() As Integer
         Get
-            Return CInt(pr_SourceNode.SelectSingleNode("HeadingLevel").InnerText)
+            Return CInt(pr_SourceNode.SelectSingleNode("IndentLevel").InnerText)
         End Get
         Set(ByVal Value As Integer)
-            pr_SourceNode.SelectSingleNode("HeadingLevel").InnerText = Value
+            pr_SourceNode.SelectSingleNode("IndentLevel").InnerText = Value
         End Set
     End Property
 
