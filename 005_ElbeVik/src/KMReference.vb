@@ -65,13 +65,13 @@ Public Class KMReference
 
                 ' Both the old and new UIDs must start with "G". If the kinds are mixed, no uses
                 ' are rewritten.
-                If oldVarName.Substring(0, 1) = "G" And newVarName.Substring(0, 1) = "G" Then 'this means global references...
+                If oldVarName.Substring(0, 1) = "G" AndAlso newVarName.Length > 0 AndAlso newVarName.Substring(0, 1) = "G" Then 'this means global references...
 
                     oldVarName = oldVarName.Substring(1)
                     newVarName = newVarName.Substring(1)
                     updateGlobalReferences(PKM.getRootEntity(pr_SourceNode.OwnerDocument), oldVarName, newVarName)
 
-                ElseIf oldVarName.Length > 37 And newVarName.Length > 37 And newVarName.Substring(0, 1) = "L" Then
+                ElseIf oldVarName.Length > 37 AndAlso newVarName.Length > 37 AndAlso oldVarName.Substring(0, 1) <> "G" AndAlso newVarName.Substring(0, 1) = "L" Then
 
                     Dim tAtt As XmlElement
                     ' Keeps the name between the prefix and the suffix. For example, a
