@@ -74,18 +74,18 @@ Public Class KMReferenceFile
             End If
         End Get
         Set(ByVal Value As String)
-            Dim fileUri As New Uri(Path)
-            If fileUri.IsFile Then
-                Dim dirName As String = IO.Path.GetDirectoryName(Path)
+            Dim fileUri As Uri = Nothing
+            If Not Uri.TryCreate(Path, UriKind.Absolute, fileUri) OrElse fileUri.IsFile Then
+                Dim dirName As String = If(String.IsNullOrEmpty(Path), "", IO.Path.GetDirectoryName(Path))
                 If dirName <> "" AndAlso Not dirName.EndsWith(IO.Path.DirectorySeparatorChar) Then dirName &= IO.Path.DirectorySeparatorChar
                 Path = dirName & Value
             Else
                 Dim hp As Int16
-                Dim iPath As String = fileUri.Scheme & Uri.SchemeDelimiter & fileUri.Host
+                Dim iPath As String = fileUri.GetLeftPart(UriPartial.Authority)
                 For hp = 0 To fileUri.Segments.Length - 2
                     iPath &= fileUri.Segments(hp)
                 Next
-                iPath &= Value
+                iPath &= Value & fileUri.Query & fileUri.Fragment
                 Path = iPath
             End If
         End Set
