@@ -33,13 +33,14 @@ Public Class PKM
     Private referencedPKMs As String
     Private _UID As String = ""
     ''' <summary>
-    ''' Returns the stored ID only when one was passed to the rebuilding constructor. Otherwise each
-    ''' read makes a new GUID.
+    ''' Returns the stored ID when one was passed to the rebuilding constructor. Otherwise the first
+    ''' read makes a new GUID, which is kept for later reads.
     ''' </summary>
     ReadOnly Property UID() As String
         Get
             If _UID = "" Then
-                Return Guid.NewGuid.ToString
+                _UID = Guid.NewGuid.ToString
+                Return _UID
             Else
                 Return _UID
             End If
@@ -75,6 +76,7 @@ Public Class PKM
             ' reading and writing. A plain Load would fail if another writer already holds it.
             Dim currentFs As New System.IO.FileStream(SourcePath, System.IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
             pr_SourceDOC.Load(currentFs)
+            fs = currentFs
         Else
             pr_SourceDOC.Load(SourcePath)
         End If
@@ -87,7 +89,7 @@ Public Class PKM
         ' default group, inserted before Property-List. If Property-List is missing too,
         ' InsertBefore with no reference node adds the group list at the end.
         If Not pr_SourceNode.SelectSingleNode("Group-Names") Is Nothing Then
-            currentGroup = pr_SourceNode.SelectSingleNode("Group-Names").FirstChild.InnerText
+            currentGroup = If(pr_SourceNode.SelectSingleNode("Group-Names").FirstChild Is Nothing, "", pr_SourceNode.SelectSingleNode("Group-Names").FirstChild.InnerText)
         Else
             Dim groupNames As Xml.XmlElement = pr_SourceDOC.CreateElement("Group-Names")
             Dim tgroupName As Xml.XmlElement = pr_SourceDOC.CreateElement("Group-Name")
@@ -155,9 +157,9 @@ Public Class PKM
         referencedPKModels = ""
 
         FillProperties()
-        PropertyList(3).Value = savedStatus
+        If PropertyList.Length > 3 Then PropertyList(3).Value = savedStatus
         If Not pr_SourceNode.SelectSingleNode("Group-Names") Is Nothing Then
-            currentGroup = pr_SourceNode.SelectSingleNode("Group-Names").FirstChild.InnerText
+            currentGroup = If(pr_SourceNode.SelectSingleNode("Group-Names").FirstChild Is Nothing, "", pr_SourceNode.SelectSingleNode("Group-Names").FirstChild.InnerText)
         Else
             Dim groupNames As Xml.XmlElement = pr_SourceDOC.CreateElement("Group-Names")
             Dim tgroupName As Xml.XmlElement = pr_SourceDOC.CreateElement("Group-Name")
@@ -167,7 +169,7 @@ Public Class PKM
             currentGroup = "Group1"
         End If
         If PropertyList.Length > 2 Then PropertyList(2).Value = SourcePath
-        If PropertyList.Length > 3 Then PropertyList(3).Value = "Saved"
+        If PropertyList.Length > 3 Then PropertyList(3).Value = savedStatus
         FillReferences()
         FillSystemAlerts()
         FillUserAlerts()
@@ -231,9 +233,9 @@ Public Class PKM
     Sub RenameAll(ByVal SourceNode As Xml.XmlElement, ByVal oldGroupname As String, ByVal newGroupname As String)
        
         ' The Groups attribute is a list of group names joined by pipes, e.g. "|G1|G2|". Renaming
-        ' G1 to X only rewrites "G1|", so this gives "|X|G2|".
+        ' G1 to X only rewrites "|G1|", so this gives "|X|G2|".
         Dim viewingGroup As String = SourceNode.GetAttribute("Groups")
-        If viewingGroup <> "" Then SourceNode.SetAttribute("Groups", viewingGroup.Replace(oldGroupname & "|", newGroupname & "|"))
+        If viewingGroup <> "" Then SourceNode.SetAttribute("Groups", viewingGroup.Replace("|" & oldGroupname & "|", "|" & newGroupname & "|"))
         ' A value left as just a pipe lists no groups, so the attribute is removed instead of
         ' being kept empty.
         If SourceNode.GetAttribute("Groups") = "|" Then
@@ -568,13 +570,13 @@ Public Class PKM
 
     ''' <summary>
     ''' Adds a property to the XML and to pr_Properties at the same position, keeping both in the
-    ''' same order. The value is escaped first. The name is put into the markup as given.
+    ''' same order. The value and the name are escaped first.
     ''' </summary>
     Public Sub AppendProperty(ByVal PropertyName As String, ByVal PropertyValue As String, Optional ByVal Before As ElbeVik.KMProperty = Nothing)
         Dim node As Xml.XmlElement = pr_SourceDOC.CreateElement("Property")
         Dim properNode As String = PropertyValue
         properNode = parseStringForXML(properNode)
-        node.InnerXml = "<Name>" & PropertyName & "</Name>" & "<Value>" & properNode & "</Value>"
+        node.InnerXml = "<Name>" & parseStringForXML(PropertyName) & "</Name>" & "<Value>" & properNode & "</Value>"
         Dim Index As Integer
         If Not Before Is Nothing Then
             Index = pr_Properties.Index(Before)
@@ -895,7 +897,7 @@ Public Class PKM
     ''' </summary>
     Public Shared Function parseStringForXML(ByVal str As String) As String
         str = str.Replace("&", "&amp;")
-        str = str.Replace("''", "&apos;")
+        str = str.Replace("'", "&apos;")
         str = str.Replace(">", "&gt;")
         str = str.Replace("<", "&lt;")
         str = str.Replace(Chr(34), "&quot;")
