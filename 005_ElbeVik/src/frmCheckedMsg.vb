@@ -130,6 +130,19 @@ Public Class frmCheckedMsg
                     Btn3Left = Me.Button3.Left
                     FormHeight = Me.Label1.Bottom + Me.Button3.Height + Margin
                     FormWidth = Me.Button3.Right + Margin
+                Case MsgBoxStyle.AbortRetryIgnore
+                    Me.Label1.Size = Me.Label1.GetPreferredSize(New Size(339, Me.Label1.MaximumSize.Height))
+                    ButtonSet(Button1, "Abort", Microsoft.VisualBasic.MsgBoxResult.Abort)
+                    ButtonSet(Button2, "Retry", Microsoft.VisualBasic.MsgBoxResult.Retry)
+                    ButtonSet(Button3, "Ignore", Microsoft.VisualBasic.MsgBoxResult.Ignore)
+                    Me.Button1.Left = Me.chkSuppress.Right + Margin
+                    Me.Button2.Left = Me.Button1.Right + Margin
+                    Me.Button3.Left = Me.Button2.Right + Margin
+                    Btn1Left = Me.Button1.Left
+                    Btn2Left = Me.Button2.Left
+                    Btn3Left = Me.Button3.Left
+                    FormHeight = Me.Label1.Bottom + Me.Button3.Height + Margin
+                    FormWidth = Me.Button3.Right + Margin
                 Case MsgBoxStyle.RetryCancel
                     Me.Label1.Size = Me.Label1.GetPreferredSize(New Size(270, Me.Label1.MaximumSize.Height))
                     ButtonSet(Button1, "Retry", Microsoft.VisualBasic.MsgBoxResult.Retry)
@@ -210,13 +223,14 @@ Public Class frmCheckedMsg
         ' Only this exact text opens help. Any other link text does nothing on click.
         If Me.LinkLabel1.Text = "Learn More..." Then
 
-            Dim p As New Process
+            Dim p As Process
             p = New Process
             ' Process.Start hands the ms-its: address to the shell, which opens the topic in the
             ' help file beside the executable.
             Dim URL As String = "ms-its:file:\\" & My.Application.Info.DirectoryPath & "\episTree.chm::/Webmail.htm"
             p.StartInfo.FileName = URL
             p.Start()
+            p.Dispose()
 
         End If
 
