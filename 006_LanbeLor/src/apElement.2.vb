@@ -139,7 +139,7 @@ Public Class generalComponentData
             ' In VB a String compared with Nothing is compared as "", so an empty pointer is
             ' skipped too.
             If dxfConnector.pr_Connected_to_Pointer <> Nothing Then
-                ConnectConnector(dxfConnector.pr_UID, dxfConnector.pr_Connected_to_Pointer)
+                ConnectConnector(CType(connectorList(connectorList.Count - 1), generalConnectorData).pr_connector_id, dxfConnector.pr_Connected_to_Pointer)
             End If
 
         Next
@@ -234,18 +234,18 @@ Public Class generalConnectorData
         Dim estr As String = ""
 
         estr = "<Connector>"
-        estr = estr & "<connector_id>" & connector_id & "</connector_id>"
-        estr = estr & "<connector_type>" & connector_type & "</connector_type>"
+        estr = estr & "<connector_id>" & System.Security.SecurityElement.Escape(connector_id) & "</connector_id>"
+        estr = estr & "<connector_type>" & System.Security.SecurityElement.Escape(connector_type) & "</connector_type>"
         ' Stays empty until ConnectConnector sets it, because an unset String concatenates as
         ' "".
-        estr = estr & "<associated_connector_id>" & associated_connector_id & "</associated_connector_id>"
-        estr = estr & "<connector_label>" & connector_label & "</connector_label>"
+        estr = estr & "<associated_connector_id>" & System.Security.SecurityElement.Escape(associated_connector_id) & "</associated_connector_id>"
+        estr = estr & "<connector_label>" & System.Security.SecurityElement.Escape(connector_label) & "</connector_label>"
         estr = estr & "<ConnectionPoint>"
-        ' The concatenation turns the Double values into text using the current culture's
+        ' The Double values are turned into text using the invariant culture's
         ' number format.
-        estr = estr & "<cp_x>" & connect_point_x & "</cp_x>"
-        estr = estr & "<cp_y>" & connect_point_y & "</cp_y>"
-        estr = estr & "<cp_z>" & connect_point_z & "</cp_z>"
+        estr = estr & "<cp_x>" & Microsoft.VisualBasic.CompilerServices.Conversions.ToString(connect_point_x, System.Globalization.NumberFormatInfo.InvariantInfo) & "</cp_x>"
+        estr = estr & "<cp_y>" & Microsoft.VisualBasic.CompilerServices.Conversions.ToString(connect_point_y, System.Globalization.NumberFormatInfo.InvariantInfo) & "</cp_y>"
+        estr = estr & "<cp_z>" & Microsoft.VisualBasic.CompilerServices.Conversions.ToString(connect_point_z, System.Globalization.NumberFormatInfo.InvariantInfo) & "</cp_z>"
         estr = estr & "</ConnectionPoint>"
         estr = estr & "</Connector>"
 
