@@ -126,6 +126,8 @@ Public Class dxfEquipmentBlock
                         tempConnector.pr_ConnectionPoint = temConnectorPoint
                         'increase the leftPoint y by the ConnectorsVerticalSpacing which is determined after the number of connectors on each side
                         leftPoint.pr_y = leftPoint.pr_y + ConnectorsVerticalSpacing
+                    Case Else
+                        Continue For
                 End Select
                 temInsertionPoint = New CartesianPoint(tempX, tempY)
                 tempConnector.pr_InsertionPoint = temInsertionPoint
@@ -215,7 +217,7 @@ Public Class dxfEquipmentBlock
         'check if there are more or less than 2 connectors
 
         'For Now do not deal with more than 2
-        If ConnectorsList.Count = 2 Then
+        If ConnectorsList Is Nothing = False AndAlso ConnectorsList.Count = 2 Then
             'If the first connection x is less than the second one, then assign the left plug 
             'to the first connector, otherwise assign the right plug to the first connector
             If ConnectorsList(0).pr_ConnectionPoint.pr_x < ConnectorsList(1).pr_ConnectionPoint.pr_x Then
