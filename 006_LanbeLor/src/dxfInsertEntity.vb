@@ -44,13 +44,13 @@ Public Class dxfInsertEntity
         groupData += "<value>" & blockname & "</value>"
 
         groupData += "<code>10</code>"
-        groupData += "<value>" & CType(x, String) & "</value>"
+        groupData += "<value>" & x.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</value>"
 
         groupData += "<code>20</code>"
-        groupData += "<value>" & CType(y, String) & "</value>"
+        groupData += "<value>" & y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</value>"
 
         groupData += "<code>30</code>"
-        groupData += "<value>" & CType(z, String) & "</value>"
+        groupData += "<value>" & z.ToString(System.Globalization.CultureInfo.InvariantCulture) & "</value>"
 
         groupData += "</InsertEntity>"
 
