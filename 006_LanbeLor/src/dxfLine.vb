@@ -13,6 +13,8 @@ Public Class dxfLine
         'Start Date: June 13, 2005
         'End Date:   June 20, 2005
         'Assigns created values and calls on the function that builds the line definition
+        Me.handle = handle
+        Me.ownerHandle = ownerHandle
         insertionPoint1 = insert1
         insertionPoint2 = insert2
 
