@@ -15,11 +15,15 @@ Public Class dxfMText
         'End Date:   June 20, 2005
         'Assigns created values and calls on the function that builds the text definition
         insertionPoint = insert
+        Me.handle = handle
+        Me.ownerHandle = ownerHandle
+        Me.label = label
+        Me.fontSize = fontSize
 
-        Call writeMTextDefinitionToArrayList(handle, ownerHandle, insertionPoint.pr_x, insertionPoint.pr_y, label, fontSize)
+        Call writeMTextDefinitionToArrayList(handle, ownerHandle, insertionPoint.pr_x, insertionPoint.pr_y, label, fontSize.ToString(System.Globalization.CultureInfo.InvariantCulture))
     End Sub
     ''' <summary>
-    ''' fontSize arrives as a Double and is converted to text by this call, so group 40 holds its
+    ''' fontSize arrives as text converted with the invariant culture, so group 40 holds its
     ''' string form, "0.25" by default.
     ''' </summary>
     Private Function writeMTextDefinitionToArrayList(ByVal handle As String, ByVal ownerHandle As String, ByVal x As Double, ByVal y As Double, _
