@@ -409,6 +409,8 @@ Public Class dxfCircle
             ByVal insert As CartesianPoint)
         rowValues = New ArrayList
 
+        Me.handle = handle
+        Me.ownerHandle = ownerHandle
         Me.insertionPoint = insert
         writeCircleDefinitionToArrayList(handle, ownerHandle, _
                             insertionPoint.pr_x, insertionPoint.pr_y)
