@@ -141,6 +141,7 @@ Public Class dxfTablesBlockRecordEntry
             rowValues.Add("1")
             rowValues.Add("1002")
             rowValues.Add("}")
+            Return True
 
         Catch ex As Exception
             MsgBox("Error in writeBlockRecordToArraylist()" & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Error")
@@ -165,9 +166,13 @@ Public Class dxfText
     Private label As String
     Sub New(ByVal handle As String, ByVal ownerHandle As String, ByVal insert As CartesianPoint, ByVal label As String, Optional ByVal fontSize As Double = 0.15)
         insertionPoint = insert
+        Me.handle = handle
+        Me.ownerHandle = ownerHandle
+        Me.label = label
+        Me.fontSize = fontSize
         ' insert must not be Nothing. The row list is built only here; the properties below do
         ' not rebuild it.
-        writeTextDefinitionToArrayList(handle, ownerHandle, insertionPoint.pr_x, insertionPoint.pr_y, label, fontSize)
+        writeTextDefinitionToArrayList(handle, ownerHandle, insertionPoint.pr_x, insertionPoint.pr_y, label, fontSize.ToString(System.Globalization.CultureInfo.InvariantCulture))
     End Sub
 
     Private Function writeTextDefinitionToArrayList(ByVal handle As String, ByVal ownerHandle As String, ByVal x As Double, ByVal y As Double, ByVal label As String, ByVal fontSize As String)
