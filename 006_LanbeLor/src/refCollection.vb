@@ -16,9 +16,10 @@ Public Class refCollection
 
     ''' <summary>
     ''' Returns the index of the first reference whose name matches exactly, case included. With no
-    ''' match it returns 0, the same value as a match in the first position.
+    ''' match it returns -1.
     ''' </summary>
     Public Function findReference(ByVal refName As String) As Integer
+        findReference = -1
         For Each myRef As apReference In List
             If myRef.pr_Name.Equals(refName) Then
                 findReference = List.IndexOf(myRef)
@@ -31,6 +32,7 @@ Public Class refCollection
     ''' Works like findReference but matches on pr_ObjectGUID.
     ''' </summary>
     Public Function findReferenceGUID(ByVal refGUID As String) As Integer
+        findReferenceGUID = -1
         For Each myRef As apReference In List
             If myRef.pr_ObjectGUID.Equals(refGUID) Then
                 findReferenceGUID = List.IndexOf(myRef)
