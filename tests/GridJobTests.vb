@@ -166,6 +166,14 @@ Public Class GridJobTests
         Assert.Contains(Dialogs, Function(d) d.StartsWith("Expression Checker") AndAlso d.Contains("Unbalanced parentheses"))
     End Sub
 
+    ' A rule whose last word is IF, as while typing a condition, goes to the checker.
+    <Fact>
+    Public Sub RuleEndingInIfOpensTheExpressionChecker()
+        Pick("Total")
+        Edit(frmPKMMain.frmDerivation, 1, 1, "=IF")
+        Assert.Contains(Dialogs, Function(d) d.StartsWith("Expression Checker") AndAlso d.Contains("""THEN"" is missing"))
+    End Sub
+
     <Fact>
     Public Sub G6_AddAttachesTheChosenFile()
         Dim g As pnlGrid = frmPKMMain.frmRefFile
@@ -311,6 +319,15 @@ Public Class GridJobTests
         Edit(g, 1, 1, "paid")
         Assert.Equal("""paid""", Attr("Total").Derivation.ExpressionList(1).DExpression)
         Assert.Equal("paid", Attr("Total").Value)
+    End Sub
+
+    ' A source name that no attribute of the source item has is refused without an error.
+    <Fact>
+    Public Sub UnknownSourceNameOfALocalIsRefused()
+        main.MMViewLocalVars.PerformClick()
+        Pick("Total")
+        Edit(frmPKMMain.frmLocal, 1, 2, "Nope")
+        Assert.DoesNotContain(Dialogs, Function(d) d.Contains("could not be saved"))
     End Sub
 
     <Fact>
