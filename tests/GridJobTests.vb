@@ -246,6 +246,16 @@ Public Class GridJobTests
         Assert.Contains(Dialogs, Function(d) d.Contains("Do you want to replace existing reference?"))
     End Sub
 
+    ' A file dropped again on its own row, while another row is selected, is no duplicate.
+    <Fact>
+    Public Sub FileDroppedOnItsOwnRowIsNoDuplicate()
+        Dim g As pnlGrid = frmPKMMain.frmRefFile
+        Click(g, 2, 1)
+        Drop(g, 1, New DataObject(DataFormats.FileDrop, New String() {Path.Combine(dir, "spec.txt")}))
+        WaitFor(Function() Not g.tmrHandleDropFromExplorer.Enabled)
+        Assert.DoesNotContain(Dialogs, Function(d) d.Contains("already exists"))
+    End Sub
+
     <Fact>
     Public Sub G12_VerifyFilesMarksTheMissingFile()
         Dim g As pnlGrid = frmPKMMain.frmRefFile
@@ -328,6 +338,21 @@ Public Class GridJobTests
         Pick("Total")
         Edit(frmPKMMain.frmLocal, 1, 2, "Nope")
         Assert.DoesNotContain(Dialogs, Function(d) d.Contains("could not be saved"))
+    End Sub
+
+    ' A quoted text is compared with a number as text, so it never equals 0.
+    <Fact>
+    Public Sub TextIsNotEqualToZero()
+        Pick("Total")
+        Edit(frmPKMMain.frmDerivation, 1, 1, "=IF ""paid"" = 0 THEN 1 ELSE 2")
+        Assert.Equal("2", Attr("Total").Value)
+    End Sub
+
+    <Fact>
+    Public Sub OneItemChoiceListGivesItsItem()
+        Pick("Total")
+        Edit(frmPKMMain.frmDerivation, 1, 1, "=|7")
+        Assert.Equal("7", Attr("Total").Value)
     End Sub
 
     <Fact>
