@@ -165,6 +165,28 @@ Public Class EditJobTests
         Assert.Equal("Price=10,Tax=2|", Shown("Store"))
     End Sub
 
+    ' With attributes shown in the tree, Delete selects the next entity, not an attribute.
+    <Fact>
+    Public Sub E5_DeleteSelectsTheNextEntity()
+        Pick("Stock")
+        Click(main.MMRight)
+        main.MMTreeViewAttributes.PerformClick()
+        Pick("Shelf")
+        Click(main.MMDelete)
+        Assert.Equal("Price=10,Tax=2|Stock", Shown("Store"))
+        Assert.Equal("Stock", main.TreeViewDataView.SelectedNode.Text)
+    End Sub
+
+    ' Plain text pasted on the notes panel becomes a note of the item, as copied.
+    <Fact>
+    Public Sub E3_PasteTextAddsANote()
+        Clipboard.SetText("Salt & pepper")
+        Pick("Stock")
+        ClickRow(frmPKMMain.frmComments, 9)
+        Click(main.MMPaste)
+        Assert.Equal("Salt & pepper", Ent("Stock").CommentList.Item(1).uText)
+    End Sub
+
     <Fact>
     Public Sub E6_UndoBringsBackTheModelBeforeTheEdit()
         Pick("Shelf")
