@@ -222,6 +222,7 @@ Public Class FileJobTests
         main.MMRFile1.PerformClick()
         Assert.Equal(0, main.TabControl1.TabCount)
         Assert.DoesNotContain(b, File.ReadAllText(main.localAppDir & "\recentFilesDOC.xml"))
+        Assert.Equal("", main.MMRFile4.Text)
         main.MMRFile1.PerformClick()
         Assert.Equal("a", main.TabControl1.SelectedTab.Text)
     End Sub
