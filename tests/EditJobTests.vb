@@ -205,6 +205,15 @@ Public Class EditJobTests
         Assert.Equal("|Store,Stock", Shown(""))
     End Sub
 
+    ' Up with nothing selected leaves the next selection to fill the panels.
+    <Fact>
+    Public Sub E7_UpWithNothingSelectedLeavesSelectingWorking()
+        main.TreeViewDataView.SelectedNode = Nothing
+        Click(main.MMUp)
+        Pick("Store")
+        Assert.Equal("Entity: Store", main.StatusBar1.Panels(StatusBarIndex.STKEntity).Text)
+    End Sub
+
     ' Attributes are hidden in the tree (the view's default) while the moved item has some.
     <Fact>
     Public Sub E8_RightAndLeftMoveAnItemAndLeaveTheRootInPlace()

@@ -123,6 +123,17 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
+    Public Sub F2_DecliningToReloadAnOpenModelKeepsItUnsaved()
+        Dim p = SavedModel("open.kmm", "Pump")
+        Change("Valve")
+        Picking(p)
+        Dim pick = Answer
+        Answer = Function(f) If(TextOf(f).Contains("is already open"), DialogResult.No, pick(f))
+        main.MMOpen.PerformClick()
+        Assert.Equal("Save", frmPKMMain.CurrentPKM.PropertyList(3).Value)
+    End Sub
+
+    <Fact>
     Public Sub F3_CloseAsksToSaveAndTheLastCloseTurnsTheMenusOff()
         Dim p = SavedModel("close.kmm", "Pump")
         Change("Valve")
@@ -162,6 +173,16 @@ Public Class FileJobTests
         Assert.Equal("Pumps", frmPKMMain.CurrentPKM.RootEntity.Name)
         Assert.Equal(p, frmPKMMain.CurrentPKM.PropertyList(2).Value)
         Assert.Contains(Dialogs, Function(d) d.Contains("trial period has expired"))
+    End Sub
+
+    ' Save holds the file open; Save As onto that file still writes it.
+    <Fact>
+    Public Sub F5_SaveAsOntoTheFileThatSaveHolds()
+        Dim p = SavedModel("held.kmm", "Pump")
+        Change("Valve")
+        main.MMSave.PerformClick()
+        SavedModel("held.kmm", "Tank")
+        Assert.Contains("Tank", File.ReadAllText(p))
     End Sub
 
     <Fact>
