@@ -249,6 +249,15 @@ Public Class ToolJobTests
         Assert.Equal("Pump", frmPKMMain.CurrentEntity.Name)
     End Sub
 
+    ' Unchecking one kind of note text under Select All is a change to the model.
+    <Fact>
+    Public Sub SR4_UncheckingOneKindMarksTheModelModified()
+        Dim s As frmSearch = OpenSearch("")
+        Assert.True(s.cbxLTSelectAll.Checked)
+        s.cbxLTComments.Checked = False
+        Assert.Equal("Modified", frmPKMMain.CurrentPKM.PropertyList(3).Value)
+    End Sub
+
     <Fact>
     Public Sub SR6_CloseSearchPanel()
         OpenSearch("").btnFTCancel.PerformClick()
