@@ -117,6 +117,19 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
+    Public Sub AL1b_ShiftInsertNamesEachNewAlert()
+        Dim am As frmAlertMgr = OpenAlertManager()
+        Key(am.C1FlexGrid1, Keys.Insert)
+        am.C1FlexGrid1.Row = 1 : am.C1FlexGrid1.RowSel = 2
+        Key(am.C1FlexGrid1, Keys.ShiftKey Or Keys.Shift)
+        Key(am.C1FlexGrid1, Keys.Insert Or Keys.Shift)
+        Dim alerts As ElbeVik.KMAlertList = frmPKMMain.CurrentPKM.UserAlertList
+        ' Two new alerts above ALERT1, each with its own name, in the grid as in the model.
+        Assert.Equal({"HighTemp", "ALERT2", "ALERT3", "ALERT1"}, Enumerable.Range(1, alerts.Length).Select(Function(i) alerts.Item(i).Name))
+        Assert.Equal({"HighTemp", "ALERT2", "ALERT3", "ALERT1"}, Enumerable.Range(1, 4).Select(Function(r) CStr(am.C1FlexGrid1.GetData(r, 1))))
+    End Sub
+
+    <Fact>
     Public Sub AL2_ActivateAllAlerts()
         Dim am As frmAlertMgr = OpenAlertManager()
         am.C1FlexGrid1.Select(1, 4)
@@ -493,6 +506,19 @@ Public Class ToolJobTests
                                 End Sub)
         Assert.Equal("Limit", frmPKMMain.CurrentPKM.GlobalReferenceList.Item(1).name)
         Assert.Equal("={Limit} * 2", frmPKMMain.CurrentAttribute.Derivation.ExpressionList(1).DExpression)
+    End Sub
+
+    <Fact>
+    Public Sub EX2b_CheckerKeepsAnUnbalancedRuleOpen()
+        Dim header As String = Nothing
+        CheckRule("=(Limit * 2", Sub(x)
+                                     x.btnCreateGlobal.PerformClick()
+                                     AddHandler x.FormClosing, Sub(o, e) header = If(header, "closed")
+                                     x.btnOK.PerformClick()
+                                     header = If(header, x.lblHeader.Text)
+                                     x.DialogResult = DialogResult.Cancel
+                                 End Sub)
+        Assert.StartsWith("Unbalanced parentheses", header)
     End Sub
 
     <Fact>
