@@ -207,6 +207,28 @@ Public Class ItemJobTests
         Assert.Contains("Serviced in May", notes(1).Text)
     End Sub
 
+    ' An Outlook Express message dropped on an item is saved byte for byte, and one sent today
+    ' gets its To/From note.
+    <Fact>
+    Public Sub TR5_MailDroppedOnItemIsSavedWhole()
+        Dim main = Open(False)
+        Dim pump As KMEntity = Node(main, "Pump").Tag.kmobject
+        frmPKMMain.userProp.pathOutlookSaveLocation = Path.GetTempPath()
+        frmPKMMain.userProp.skipPromptforOutlookLocation = True
+        Dim sent As String = CStr(Date.Today.AddSeconds(1))
+        Dim mail() As Byte = Text.Encoding.GetEncoding("iso-8859-1").GetBytes("Sent: " & sent & vbCrLf & "Recieved: " & sent & vbCrLf &
+            "To: ann@x" & vbCrLf & "From: bob@x" & vbCrLf & "Subject: Caf" & ChrW(233) & vbCrLf & vbCrLf & "Cr" & ChrW(232) & "me" & vbCrLf)
+        Dim name(100) As Byte
+        Text.Encoding.ASCII.GetBytes(Path.GetRandomFileName() & ".eml").CopyTo(name, 76)
+        Dim data As New DataObject()
+        data.SetData("Internet Message (rfc822/rfc1522)", New MemoryStream(mail))
+        data.SetData("FileGroupDescriptor", New MemoryStream(name))
+        BrilaNoMailManager.GetOutlookExpressMessages(data, pump)
+        Dim ref As KMReferenceFile = pump.ReferenceFileList(pump.ReferenceFileList.Length)
+        Assert.Equal(mail, File.ReadAllBytes(ref.Path))
+        Assert.Equal("To: ann@x" & vbCrLf & "From: bob@x", ref.Notes)
+    End Sub
+
     <Fact>
     Public Sub TR6_CollapseIsKeptInModel()
         Dim main = Open(False)
