@@ -164,6 +164,33 @@ Public Class ItemJobTests
         Assert.NotNull(saved.SelectSingleNode("Format-Tables/Format-Table[@name='Site']/Value-Format[@category='4']/VF-Enum[@name='Length']"))
     End Sub
 
+    ' Add unit on a new template that has no categories yet leaves the editor working.
+    <Fact>
+    Public Sub I3_AddUnitOnANewTemplateIsHarmless()
+        Dim main = Open()
+        main.CurrentTreeDV.SelectedNode = Node(main, "Pump", "Length")
+        Dim failure As Exception = Nothing
+        Answer = Function(f)
+                     If TypeOf f Is ItemEditor Then Return Later(f, Sub()
+                                                                        Click(DirectCast(f, ItemEditor).EditTemplatesLinkLabel)
+                                                                        f.Close()
+                                                                    End Sub)
+                     If f.Name = "VftEditor" Then Return Later(f, Sub()
+                                                                      Try
+                                                                          CType(Member(f, "AddTemplateToolStripButton"), ToolStripButton).PerformClick()
+                                                                          CType(Member(f, "AddUOMToolStripButton"), ToolStripButton).PerformClick()
+                                                                      Catch ex As Exception
+                                                                          failure = ex
+                                                                      End Try
+                                                                      CType(Member(f, "Button6"), Button).PerformClick()
+                                                                  End Sub)
+                     Descendants(f).OfType(Of TextBox).First().Text = "Site"
+                     Return DialogResult.OK
+                 End Function
+        main.MMEditItem.PerformClick()
+        Assert.Null(failure)
+    End Sub
+
     <Fact>
     Public Sub V8_ValueColumnShowsUnits()
         Dim main = Open()
