@@ -71,6 +71,22 @@ Public Class LibraryTests
         File.Delete(report)
     End Sub
 
+    ' A note that is a whole HTML page gives the report only its body's content.
+    <Fact>
+    Public Sub RB_NoteThatIsAWholePageGivesItsBody()
+        Dim pkm As New PKM("Model", "E1")
+        Dim ent As KMEntity = pkm.RootEntity.AppendSubEntity("Pump", "E2")
+        ent.AppendComment("<html><head><title>Memo</title></head><body><p>Serviced</p></body></html>")
+        Dim draft As KMDraft = pkm.AppendDraft()
+        draft.AppendItem(ent, DraftItemHeadingLevel.H1, 0)
+        Dim report As String = Path.GetTempFileName
+        Call New BuilderReport().ProduceReport(draft, report, DraftOutputType.Doc, New Drawing.Font("Arial", 10), New Microsoft.Office.Interop.Word.Application)
+        Dim html As String = File.ReadAllText(report)
+        File.Delete(report)
+        Assert.Contains(">Serviced</p>", html)
+        Assert.DoesNotContain("Memo", html)
+    End Sub
+
     <Fact>
     Public Sub EV_RootCannotBeDeletedButItemsCanThroughSystemDef()
         Dim pkm As New PKM("Model", "E1")
