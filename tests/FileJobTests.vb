@@ -134,6 +134,18 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
+    Public Sub F2_AModelWhoseGroupsWereAllDeletedOpens()
+        Dim p As String = Path.Combine(dir, "nogroups.kmm")
+        File.WriteAllText(p, "<PKM UID='P1'><Group-Names/><Property-List/><Global-Reference-List/><System-Alert-List/><User-Alert-List/>" &
+            "<KM-Entity UID='E1' Expanded='True'><Ent-Name>Plant</Ent-Name><Sub-Entity-List><KM-Entity UID='E2' Expanded='True'><Ent-Name>Pump</Ent-Name>" &
+            "<Sub-Entity-List/><Attribute-List/><Reference-File-List/><Comment-List/></KM-Entity></Sub-Entity-List>" &
+            "<Attribute-List/><Reference-File-List/><Comment-List/></KM-Entity></PKM>")
+        main.OpenPKM(p)
+        Assert.Equal("nogroups", main.TabControl1.SelectedTab.Text)
+        Assert.Equal("Pump", frmPKMMain.CurrentTreeDV.Nodes(0).Nodes(0).Text)
+    End Sub
+
+    <Fact>
     Public Sub F3_CloseAsksToSaveAndTheLastCloseTurnsTheMenusOff()
         Dim p = SavedModel("close.kmm", "Pump")
         Change("Valve")

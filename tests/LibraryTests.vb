@@ -111,6 +111,19 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
+    Public Sub EV11_RenamingAGroupLeavesAGroupEndingInItsName()
+        Dim pkm As New PKM("Model", "E1")
+        pkm.addGroup("Pumps", "")
+        pkm.addGroup("Old Pumps", "")
+        Dim ent As KMEntity = pkm.RootEntity.AppendSubEntity("Pump", "E2")
+        ent.includeInGroup("Pumps")
+        ent.includeInGroup("Old Pumps")
+        pkm.renameGroup("Valves", "Pumps")
+        Assert.True(ent.isInGroup("Valves"))
+        Assert.True(ent.isInGroup("Old Pumps"))
+    End Sub
+
+    <Fact>
     Public Sub EV6_RemovedRuleStaysRemovedAfterReload()
         Dim kmm As String = WriteModel()
         Dim pkm As New PKM(kmm)
