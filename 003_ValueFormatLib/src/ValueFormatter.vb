@@ -143,7 +143,7 @@ Public Class ValueFormatter
             Try
                 ' Any failure while querying or reading a missing @symbol stops the loop. The
                 ' caller then gets whatever UOMs were already collected.
-                For Each FormatSelection As XmlNode In TablesDoc.SelectNodes("Format-Tables/Format-Table[@name='" & FormatStruct.Table & "']/Value-Format[@category='" & FormatStruct.Category & "']/VF-Enum[@name='" & FormatStruct.Enumeration & "']/VF-Enum-Format[@name='UOM']/Format-Selection")
+                For Each FormatSelection As XmlNode In TablesDoc.SelectNodes("Format-Tables/Format-Table[@name=" & VftEditor.XPathLiteral(FormatStruct.Table) & "]/Value-Format[@category='" & FormatStruct.Category & "']/VF-Enum[@name='" & FormatStruct.Enumeration & "']/VF-Enum-Format[@name='UOM']/Format-Selection")
                     Uoms.Add(FormatSelection.SelectSingleNode("@symbol").InnerText)
                 Next
             Catch ex As Exception
