@@ -65,21 +65,21 @@ Public MustInherit Class KMListItem
         If currGroups = "" Then
             pr_SourceNode.Attributes.Append(pr_SourceNode.OwnerDocument.CreateAttribute("Groups")).Value = "|" & groupName & "|"
         Else
-            If currGroups.IndexOf(groupName) < 0 Then
+            If currGroups.IndexOf("|" & groupName & "|") < 0 Then
                 pr_SourceNode.Attributes("Groups").Value = currGroups & groupName & "|"
             End If
         End If
     End Sub
 
     ''' <summary>
-    ''' Removes "name|" from the list. For example, "|A|B|" without B becomes "|A|". The attribute
+    ''' Removes "|name|", leaving one bar, from the list. For example, "|A|B|" without B becomes "|A|". The attribute
     ''' is dropped when only "|" is left.
     ''' </summary>
     Public Sub deleteFromGroup(ByVal groupName As String)
         'Removes the node from the group
         Dim currGroups As String = pr_SourceNode.GetAttribute("Groups")
         If currGroups <> "" Then
-            pr_SourceNode.Attributes("Groups").Value = currGroups.Replace(groupName & "|", "")
+            pr_SourceNode.Attributes("Groups").Value = currGroups.Replace("|" & groupName & "|", "|")
         End If
 
         If pr_SourceNode.GetAttribute("Groups") = "|" Then
