@@ -44,7 +44,7 @@ Public Class SVGElements
             ' y is negated because SVG's y axis points down. x = 1, y = 2, h = 3, w = 4 gives
             ' "<rect x = '1' y = '-2' width = '4' height = '3' />".
             Dim ny As Double = -y
-            groupData = "<rect x = '" & x & "' y = '" & ny & "' width = '" & w & "' height = '" & h & "' />"
+            groupData = "<rect x = '" & Microsoft.VisualBasic.CompilerServices.Conversions.ToString(x, System.Globalization.NumberFormatInfo.InvariantInfo) & "' y = '" & Microsoft.VisualBasic.CompilerServices.Conversions.ToString(ny, System.Globalization.NumberFormatInfo.InvariantInfo) & "' width = '" & Microsoft.VisualBasic.CompilerServices.Conversions.ToString(w, System.Globalization.NumberFormatInfo.InvariantInfo) & "' height = '" & Microsoft.VisualBasic.CompilerServices.Conversions.ToString(h, System.Globalization.NumberFormatInfo.InvariantInfo) & "' />"
         End Sub
 
     End Class
