@@ -4,7 +4,7 @@ namespace MeltaTo {
     using stdole;
 
     /// <summary>
-    /// Second piece of the SpellEditor coclass: the properties and the ToolButtonVisible indexer of
+    /// The SpellEditor coclass's properties and the ToolButtonVisible indexer of
     /// _SpellEditor, which it takes over from SpellEditor___v4 (same DispIds as there).
     /// </summary>
     public partial class SpellEditorClass {
