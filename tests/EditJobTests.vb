@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports brilaNo
 Imports ElbeVik
 
-' Issue 7, jobs E1-E12, A1-A9 and TR1-TR4: the Edit and Add menus and the model tree, on a model of
+' The Edit and Add menus and the model tree, on a model of
 ' a shop (tests/data/edit/Shop.kmm): Store (Price 10, Tax with rule {Price}*0.2, a note, sub-entity
 ' Shelf with Width) and Stock (Count 5, Code: system defined, name fixed).
 Public Class EditJobTests
@@ -107,7 +107,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub E1_CopyPutsTreeItemsAndGridRowsOnTheClipboard()
+    Public Sub CopyPutsTreeItemsAndGridRowsOnTheClipboard()
         Pick("Store")
         Click(main.MMCopy)
         Assert.Equal("Store", Clipboard.GetText())
@@ -119,7 +119,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub E2_CutTakesTheItemAwayForPaste()
+    Public Sub CutTakesTheItemAwayForPaste()
         Pick("Shelf")
         Click(main.MMCut)
         Assert.Equal("Price=10,Tax=2|", Shown("Store"))
@@ -129,7 +129,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub E3_PastePutsCopiesUnderTheSelectedItem()
+    Public Sub PastePutsCopiesUnderTheSelectedItem()
         Pick("Store")
         Click(main.MMCopy)
         Pick("Stock")
@@ -145,7 +145,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub E4_RenameUpdatesTheRulesThatNameTheItem()
+    Public Sub RenameUpdatesTheRulesThatNameTheItem()
         main.MMTreeViewAttributes.PerformClick()
         Rename("Price", "Cost")
         Assert.Equal("Cost=10,Tax=2|Shelf", Shown("Store"))
@@ -153,7 +153,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub E5_DeleteRefusesSystemDefinedItems()
+    Public Sub DeleteRefusesSystemDefinedItems()
         main.MMTreeViewAttributes.PerformClick()
         main.MMTreeViewFixedItems.PerformClick()
         Pick("Code")
@@ -167,7 +167,7 @@ Public Class EditJobTests
 
     ' With attributes shown in the tree, Delete selects the next entity, not an attribute.
     <Fact>
-    Public Sub E5_DeleteSelectsTheNextEntity()
+    Public Sub DeleteSelectsTheNextEntity()
         Pick("Stock")
         Click(main.MMRight)
         main.MMTreeViewAttributes.PerformClick()
@@ -179,7 +179,7 @@ Public Class EditJobTests
 
     ' Plain text pasted on the notes panel becomes a note of the item, as copied.
     <Fact>
-    Public Sub E3_PasteTextAddsANote()
+    Public Sub PasteTextAddsANote()
         Clipboard.SetText("Salt & pepper")
         Pick("Stock")
         ClickRow(frmPKMMain.frmComments, 9)
@@ -188,7 +188,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub E6_UndoBringsBackTheModelBeforeTheEdit()
+    Public Sub UndoBringsBackTheModelBeforeTheEdit()
         Pick("Shelf")
         Click(main.MMDelete)
         Click(main.MMUndo)
@@ -197,7 +197,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub E7_UpAndDownReorderSiblings()
+    Public Sub UpAndDownReorderSiblings()
         Pick("Stock")
         Click(main.MMUp)
         Assert.Equal("|Stock,Store", Shown(""))
@@ -207,7 +207,7 @@ Public Class EditJobTests
 
     ' Up with nothing selected leaves the next selection to fill the panels.
     <Fact>
-    Public Sub E7_UpWithNothingSelectedLeavesSelectingWorking()
+    Public Sub UpWithNothingSelectedLeavesSelectingWorking()
         main.TreeViewDataView.SelectedNode = Nothing
         Click(main.MMUp)
         Pick("Store")
@@ -216,7 +216,7 @@ Public Class EditJobTests
 
     ' Attributes are hidden in the tree (the view's default) while the moved item has some.
     <Fact>
-    Public Sub E8_RightAndLeftMoveAnItemAndLeaveTheRootInPlace()
+    Public Sub RightAndLeftMoveAnItemAndLeaveTheRootInPlace()
         Pick("Stock")
         Click(main.MMRight)
         Assert.Equal("Price=10,Tax=2|Shelf,Stock", Shown("Store"))
@@ -228,7 +228,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub E9_EditItemChangesNameAndValue()
+    Public Sub EditItemChangesNameAndValue()
         main.MMTreeViewAttributes.PerformClick()
         Pick("Count")
         Answer = Fill("Qty", "7")
@@ -239,7 +239,7 @@ Public Class EditJobTests
 
     ' The shortcut as the message loop hands it to the focused tree.
     <Fact>
-    Public Sub E10_AdminEditFlagsTheItemSystemDefined()
+    Public Sub AdminEditFlagsTheItemSystemDefined()
         main.MMTreeViewAttributes.PerformClick()
         Pick("Count")
         Answer = Function(f)
@@ -257,7 +257,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub E12_RenameIsOfferedOnlyForItemsWithEditableNames()
+    Public Sub RenameIsOfferedOnlyForItemsWithEditableNames()
         main.MMTreeViewAttributes.PerformClick()
         main.MMTreeViewFixedItems.PerformClick()
         Pick("Code")
@@ -271,7 +271,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub A1_AddItemDialogAddsAnEntityOrAnAttribute()
+    Public Sub AddItemDialogAddsAnEntityOrAnAttribute()
         Pick("Stock")
         Answer = Fill("Till", Nothing, True)
         Click(main.MMInsertItem)
@@ -282,7 +282,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub A2_AddEntityInsertsOncePerClickOrInsertKey()
+    Public Sub AddEntityInsertsOncePerClickOrInsertKey()
         Pick("Stock")
         Answer = Fill("Bin", Nothing, True)
         Click(main.MMInsertEntity)
@@ -293,7 +293,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub A3_AddAttribute()
+    Public Sub AddAttribute()
         Pick("Stock")
         Answer = Fill("Weight", "12")
         Click(main.MMInsertAttribute)
@@ -307,7 +307,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub A4_AddRuleAddsARowToTheRulesPanel()
+    Public Sub AddRuleAddsARowToTheRulesPanel()
         main.MMTreeViewAttributes.PerformClick()
         Click(main.MMViewDerivation)
         Pick("Count")
@@ -317,7 +317,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub A5_AddNoteKeepsTheTextTyped()
+    Public Sub AddNoteKeepsTheTextTyped()
         Pick("Stock")
         Answer = Function(f)
                      If TypeOf f Is FieldEditor Then DirectCast(f, FieldEditor).TxTextControl1.Text = "Count weekly"
@@ -328,7 +328,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub A6_AddFileTakesTheFileChosen()
+    Public Sub AddFileTakesTheFileChosen()
         ' In a folder of its own: Mono's file dialog makes thumbnails of the pictures in the folder it
         ' lists on a thread that deadlocks with the dialog's closing, and the shared temporary folder has some.
         Dim doc As String = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName, "count.txt")
@@ -341,7 +341,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub A7_AddGlobalVariableUnderTheGlobalsHeader()
+    Public Sub AddGlobalVariableUnderTheGlobalsHeader()
         Click(main.MMTreeViewGlobals)
         main.TreeViewDataViewGlobals.SelectedNode = main.TreeViewDataViewGlobals.Nodes(0)
         Answer = Function(f) DialogResult.OK
@@ -351,7 +351,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub A8_AddLocalVariableToTheAttribute()
+    Public Sub AddLocalVariableToTheAttribute()
         main.MMTreeViewAttributes.PerformClick()
         Pick("Count")
         Answer = Function(f) DialogResult.OK
@@ -361,7 +361,7 @@ Public Class EditJobTests
 
     ' The Alert Manager starts a model without alerts with ALERT1.
     <Fact>
-    Public Sub A9_AddAlertOnlyWithTheAlertManagerOpen()
+    Public Sub AddAlertOnlyWithTheAlertManagerOpen()
         Click(main.MMinsertAlert)
         Assert.Equal(0, frmPKMMain.CurrentPKM.UserAlertList.Length)
         Click(main.MMAlertManager)
@@ -370,7 +370,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub TR1_SelectingAnItemFillsThePanelsAndTheStatusBar()
+    Public Sub SelectingAnItemFillsThePanelsAndTheStatusBar()
         main.MMTreeViewAttributes.PerformClick()
         Click(main.MMViewDerivation)
         Pick("Tax")
@@ -383,7 +383,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub TR2_KeysMoveAndDeleteItems()
+    Public Sub KeysMoveAndDeleteItems()
         Pick("Stock")
         Key(Keys.Shift Or Keys.Up)
         Assert.Equal("|Stock,Store", Shown(""))
@@ -393,7 +393,7 @@ Public Class EditJobTests
     End Sub
 
     <Fact>
-    Public Sub TR3_RenameInPlaceKeepsAttributeNamesUnique()
+    Public Sub RenameInPlaceKeepsAttributeNamesUnique()
         main.MMTreeViewAttributes.PerformClick()
         Rename("Price", "tax")
         Assert.Contains(Dialogs, Function(d) d.Contains("Duplicate name: tax"))
@@ -403,7 +403,7 @@ Public Class EditJobTests
 
     ' The drag data is what the tree's ItemDrag puts on; the drop is handled on a timer.
     <Fact>
-    Public Sub TR4_DragAndDropMovesTheItem()
+    Public Sub DragAndDropMovesTheItem()
         Dim t As TreeViewWithControls = main.TreeViewDataView
         Dim data As New DataObject
         data.SetData("KMObjectList", GetType(TreeViewWithControls).GetMethod("GetSelectedItems", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(t, {Find(t.Nodes, "Shelf")}))

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports brilaNo
 Imports ElbeVik
 
-' Issue 6: the File menu, the model tabs and closing (jobs F1-F13, S14-S16), run through
+' The File menu, the model tabs and closing, run through
 ' frmPKMMain's menu items on models the tests make.
 Public Class FileJobTests
     Implements IDisposable
@@ -81,7 +81,7 @@ Public Class FileJobTests
     End Function
 
     <Fact>
-    Public Sub F1_NewGivesATabWithTheRootAndItsSettings()
+    Public Sub NewGivesATabWithTheRootAndItsSettings()
         main.NewToolStripButton.PerformClick()
         Assert.Equal("KMM2", main.TabControl1.SelectedTab.Text)
         Assert.Equal("Knowledge Tree", frmPKMMain.CurrentPKM.RootEntity.Name)
@@ -90,7 +90,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F2_OpenShowsTheModel()
+    Public Sub OpenShowsTheModel()
         Dim p = SavedModel("plant.kmm", "Pump")
         main.MMClose.PerformClick()
         Picking(p)
@@ -100,7 +100,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F2_MissingFileAndOtherExtensionAreRefused()
+    Public Sub MissingFileAndOtherExtensionAreRefused()
         File.WriteAllText(Path.Combine(dir, "a.txt"), "x")
         main.OpenPKM(Path.Combine(dir, "gone.kmm"))
         main.OpenPKM(Path.Combine(dir, "a.txt"))
@@ -110,7 +110,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F2_AFileHeldElsewhereOpensAsACopy()
+    Public Sub AFileHeldElsewhereOpensAsACopy()
         Dim p = SavedModel("held.kmm", "Pump")
         main.MMClose.PerformClick()
         Using other As New FileStream(p, FileMode.Open, FileAccess.ReadWrite, FileShare.Read)
@@ -123,7 +123,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F2_DecliningToReloadAnOpenModelKeepsItUnsaved()
+    Public Sub DecliningToReloadAnOpenModelKeepsItUnsaved()
         Dim p = SavedModel("open.kmm", "Pump")
         Change("Valve")
         Picking(p)
@@ -134,7 +134,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F2_AModelWhoseGroupsWereAllDeletedOpens()
+    Public Sub AModelWhoseGroupsWereAllDeletedOpens()
         Dim p As String = Path.Combine(dir, "nogroups.kmm")
         File.WriteAllText(p, "<PKM UID='P1'><Group-Names/><Property-List/><Global-Reference-List/><System-Alert-List/><User-Alert-List/>" &
             "<KM-Entity UID='E1' Expanded='True'><Ent-Name>Plant</Ent-Name><Sub-Entity-List><KM-Entity UID='E2' Expanded='True'><Ent-Name>Pump</Ent-Name>" &
@@ -146,7 +146,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F3_CloseAsksToSaveAndTheLastCloseTurnsTheMenusOff()
+    Public Sub CloseAsksToSaveAndTheLastCloseTurnsTheMenusOff()
         Dim p = SavedModel("close.kmm", "Pump")
         Change("Valve")
         main.MMClose.PerformClick()
@@ -157,7 +157,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F3_CancelKeepsTheModelOpen()
+    Public Sub CancelKeepsTheModelOpen()
         Change("Valve")
         Answer = Function(f) DialogResult.Cancel
         main.MMClose.PerformClick()
@@ -166,7 +166,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F4_SaveWritesTheModelAndShowsTheTrialReminder()
+    Public Sub SaveWritesTheModelAndShowsTheTrialReminder()
         Dim p = SavedModel("save.kmm", "Pump")
         Dialogs.Clear()
         Change("Valve")
@@ -178,7 +178,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F5_SaveAsNamesTheRootAndTheTabAfterTheFile()
+    Public Sub SaveAsNamesTheRootAndTheTabAfterTheFile()
         Dim p = SavedModel("Pumps.kmm", "Pump")
         Assert.True(File.Exists(p))
         Assert.Equal("Pumps", main.TabControl1.SelectedTab.Text)
@@ -189,7 +189,7 @@ Public Class FileJobTests
 
     ' Save holds the file open; Save As onto that file still writes it.
     <Fact>
-    Public Sub F5_SaveAsOntoTheFileThatSaveHolds()
+    Public Sub SaveAsOntoTheFileThatSaveHolds()
         Dim p = SavedModel("held.kmm", "Pump")
         Change("Valve")
         main.MMSave.PerformClick()
@@ -198,7 +198,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F6_SaveAllSavesEachChangedModelAndAsksANameForANewOne()
+    Public Sub SaveAllSavesEachChangedModelAndAsksANameForANewOne()
         Dim p = SavedModel("first.kmm", "Pump")
         Change("Valve")
         main.MMNew.PerformClick()
@@ -211,7 +211,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F7_ImportXmlBecomesASubtreeOfTheSelectedEntity()
+    Public Sub ImportXmlBecomesASubtreeOfTheSelectedEntity()
         Dim x = Path.Combine(dir, "plant.xml")
         File.WriteAllText(x, "<?xml version=""1.0""?><plant site=""North""><pump><flow>10</flow></pump></plant>")
         frmPKMMain.CurrentPKM.RootEntity.AppendSubEntity("Pump", "p1")
@@ -224,7 +224,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F7_LeafEntitiesOfANewModelReplaceItsRoot()
+    Public Sub LeafEntitiesOfANewModelReplaceItsRoot()
         Dim x = Path.Combine(dir, "plant.xml")
         File.WriteAllText(x, "<plant><pump><flow>10</flow></pump></plant>")
         Picking(x)
@@ -234,7 +234,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F7_BadXmlIsRefused()
+    Public Sub BadXmlIsRefused()
         Dim x = Path.Combine(dir, "bad.xml")
         File.WriteAllText(x, "<plant><pump></plant>")
         Picking(x)
@@ -244,7 +244,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F8_RecentFilesReopenAndDropAMissingFile()
+    Public Sub RecentFilesReopenAndDropAMissingFile()
         Dim a = SavedModel("a.kmm", "Pump")
         main.MMNew.PerformClick()
         Dim b = SavedModel("b.kmm", "Valve")
@@ -277,7 +277,7 @@ Public Class FileJobTests
     End Function
 
     <Fact>
-    Public Sub F9_BundleCopiesTheFilesAndPointsThePathsAtThem()
+    Public Sub BundleCopiesTheFilesAndPointsThePathsAtThem()
         Dim kmb As New XmlDocument
         kmb.Load(BundledModel())
         Assert.Equal({".\plant_files\plant_subfolderfiles\spec.txt", ".\docs\a.txt", ".\plant_files\out.txt"},
@@ -286,7 +286,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F9_AModelNeverSavedOrABundleThereAlreadyIsRefused()
+    Public Sub AModelNeverSavedOrABundleThereAlreadyIsRefused()
         main.BundleToolStripMenuItem.PerformClick()
         BundledModel()
         main.BundleToolStripMenuItem.PerformClick()
@@ -295,7 +295,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F10_UnbundleOpensTheModelWithPathsToTheCopiedFiles()
+    Public Sub UnbundleOpensTheModelWithPathsToTheCopiedFiles()
         Dim moved = Path.Combine(dir, "moved")
         Directory.Move(Path.GetDirectoryName(BundledModel()), moved)
         Picking(Path.Combine(moved, "plant.kmb"))
@@ -308,7 +308,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F10_OnlyAKmbIsUnbundled()
+    Public Sub OnlyAKmbIsUnbundled()
         File.WriteAllText(Path.Combine(dir, "plant.kmm"), "")
         Picking(Path.Combine(dir, "plant.kmm"))
         main.UnbundleToolStripMenuItem.PerformClick()
@@ -316,7 +316,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F12_ExitSavesEveryChangedModelOnYes()
+    Public Sub ExitSavesEveryChangedModelOnYes()
         Dim p = SavedModel("exit.kmm", "Pump")
         Change("Valve")
         main.MMNew.PerformClick()
@@ -329,7 +329,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F13_SwitchingTabsReloadsTheModel()
+    Public Sub SwitchingTabsReloadsTheModel()
         SavedModel("one.kmm", "Pump")
         main.MMNew.PerformClick()
         SavedModel("two.kmm", "Valve")
@@ -339,7 +339,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub F13_ClosingTheFirstTabMakesTheNextCurrent()
+    Public Sub ClosingTheFirstTabMakesTheNextCurrent()
         SavedModel("one.kmm", "Pump")
         main.MMNew.PerformClick()
         SavedModel("two.kmm", "Valve")
@@ -350,7 +350,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub S14_ClosingTheWindowAsksAndSavesOnYes()
+    Public Sub ClosingTheWindowAsksAndSavesOnYes()
         Dim p = SavedModel("window.kmm", "Pump")
         Change("Valve")
         Answer = Function(f) DialogResult.Cancel
@@ -363,7 +363,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub S15_AChangeStarsTheTab()
+    Public Sub AChangeStarsTheTab()
         main.MarkModified()
         Wait(Function() main.TabControl1.SelectedTab.Text.EndsWith("*"))
         Assert.Equal("KMM1*", main.TabControl1.SelectedTab.Text)
@@ -371,7 +371,7 @@ Public Class FileJobTests
     End Sub
 
     <Fact>
-    Public Sub S16_AResizeLaysThePanelsOutAgain()
+    Public Sub AResizeLaysThePanelsOutAgain()
         main.Size = New Drawing.Size(main.Width - 200, main.Height - 100)
         Assert.True(main.tmrResize.Enabled)
         Wait(Function() Not main.tmrResize.Enabled)

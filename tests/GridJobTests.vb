@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports brilaNo
 Imports ElbeVik
 
-' Issue 8, jobs G1-G15: the panel grids, on a model of an order (tests/data/grid/shop.kmm). Its
+' The panel grids, on a model of an order (tests/data/grid/shop.kmm). Its
 ' Order item has the attributes Price 10, Qty 3 and Total (rule ={{Price}}*{{Qty}}*{Rate}), a note
 ' and the files spec.txt, gone.txt (missing) and other.kmm; the model has the globals Rate and Color.
 Public Class GridJobTests
@@ -132,7 +132,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G1_PanelsShowTheSelectedItemsNotesFilesRulesAndVariables()
+    Public Sub PanelsShowTheSelectedItemsNotesFilesRulesAndVariables()
         Assert.Equal(2, frmPKMMain.frmComments.flexGrid.Rows.Count)
         Assert.Equal("Spec", frmPKMMain.frmRefFile.flexGrid(1, 1))
         Assert.Equal(Path.Combine(dir, "other.kmm"), frmPKMMain.frmRefFile.flexGrid(3, 4))
@@ -143,7 +143,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G2_EditedRuleIsWrittenBackAndUndone()
+    Public Sub EditedRuleIsWrittenBackAndUndone()
         Pick("Total")
         Edit(frmPKMMain.frmDerivation, 1, 1, "={{Price}}*{{Qty}}*{Rate}+1")
         Assert.Equal("={{Price}}*{{Qty}}*{Rate}+1", Attr("Total").Derivation.ExpressionList(1).DExpression)
@@ -153,14 +153,14 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G3_ChangedValueIsCarriedIntoTheRulesThatUseIt()
+    Public Sub ChangedValueIsCarriedIntoTheRulesThatUseIt()
         Pick("Qty")
         Edit(frmPKMMain.frmDerivation, 1, 1, "5")
         Assert.Equal("100", Attr("Total").Value)
     End Sub
 
     <Fact>
-    Public Sub G4_BadRuleOpensTheExpressionChecker()
+    Public Sub BadRuleOpensTheExpressionChecker()
         Pick("Total")
         Edit(frmPKMMain.frmDerivation, 1, 1, "=({{Price}}*2")
         Assert.Contains(Dialogs, Function(d) d.StartsWith("Expression Checker") AndAlso d.Contains("Unbalanced parentheses"))
@@ -175,7 +175,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G6_AddAttachesTheChosenFile()
+    Public Sub AddAttachesTheChosenFile()
         Dim g As pnlGrid = frmPKMMain.frmRefFile
         Choose(g.OpenFileDialog1, Path.Combine(dir, "new.txt"))
         g.btnBrowseFile.PerformClick()
@@ -184,7 +184,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G7_BrowseWebLooksForTheBrowser()
+    Public Sub BrowseWebLooksForTheBrowser()
         ' The button is hidden in this build; its handler is run as the button would.
         Dim g As pnlGrid = frmPKMMain.frmRefFile
         Handler(g, "btnBrowseWeb_Click", g.btnBrowseWeb, EventArgs.Empty)
@@ -192,7 +192,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G8_OpenOnAModelReferenceOpensThatModel()
+    Public Sub OpenOnAModelReferenceOpensThatModel()
         Dim g As pnlGrid = frmPKMMain.frmRefFile
         Click(g, 3, 1)
         g.btnOpen.PerformClick()
@@ -201,7 +201,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G9_ReplacePutsTheNewFileInTheRow()
+    Public Sub ReplacePutsTheNewFileInTheRow()
         Dim g As pnlGrid = frmPKMMain.frmRefFile
         Click(g, 1, 1)
         Choose(g.OpenFileDialog1, Path.Combine(dir, "new.txt"))
@@ -212,7 +212,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G10_DroppedOutlookMessageIsSavedAsReference()
+    Public Sub DroppedOutlookMessageIsSavedAsReference()
         Dim mail As New Microsoft.Office.Interop.Outlook.Application
         mail.ActiveExplorer.Selection.Clear()
         mail.ActiveExplorer.Selection.Add(New Microsoft.Office.Interop.Outlook.MailItem With {.Subject = "Order 42", .SenderName = "Ann", .ReceivedTime = #3/5/2024 2:31:00 PM#})
@@ -238,7 +238,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G11_FileDroppedOnARowReplacesItsReference()
+    Public Sub FileDroppedOnARowReplacesItsReference()
         Answer = Function(f) Press(f, "Yes")
         Drop(frmPKMMain.frmRefFile, 2, New DataObject(DataFormats.FileDrop, New String() {Path.Combine(dir, "new.txt")}))
         WaitFor(Function() Paths()(1).EndsWith("new.txt"))
@@ -257,7 +257,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G12_VerifyFilesMarksTheMissingFile()
+    Public Sub VerifyFilesMarksTheMissingFile()
         Dim g As pnlGrid = frmPKMMain.frmRefFile
         frmPKMMain.userProp.verifyFiles = False
         g.DisplayPKMData()
@@ -267,7 +267,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G13_NoteEditedInTheEditorKeepsItsFormatting()
+    Public Sub NoteEditedInTheEditorKeepsItsFormatting()
         Answer = Function(f)
                      Dim tx As TXTextControl.TextControl = f.Controls.Find("TxTextControl1", True)(0)
                      tx.Select(0, 6)
@@ -285,7 +285,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G14_InsertAndDeleteKeysAddAndRemoveNotes()
+    Public Sub InsertAndDeleteKeysAddAndRemoveNotes()
         Dim g As pnlGrid = frmPKMMain.frmComments
         Click(g, 1, 1)
         Answer = Function(f)
@@ -300,7 +300,7 @@ Public Class GridJobTests
     End Sub
 
     <Fact>
-    Public Sub G15_DropRefreshesTheFilesPanelOnTheUpdateTimer()
+    Public Sub DropRefreshesTheFilesPanelOnTheUpdateTimer()
         ' Files rows copied in another window are not taken by the Files panel; its update timer
         ' redraws the panel once.
         Dim g As pnlGrid = frmPKMMain.frmRefFile

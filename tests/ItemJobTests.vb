@@ -3,8 +3,8 @@ Imports System.Windows.Forms
 Imports brilaNo
 Imports ElbeVik
 
-' Issue 7 (part): the data view's value column (V8, TR5-TR7), the Add/Edit Item dialog with its
-' value-format picker and template editor (I1-I3) and the Getting Started pane (GS1-GS4), run from
+' The data view's value column, the Add/Edit Item dialog with its
+' value-format picker and template editor and the Getting Started pane, run from
 ' the started program on a model written here; then rules and error paths they rest on.
 Public Class ItemJobTests
     Implements IDisposable
@@ -87,7 +87,7 @@ Public Class ItemJobTests
     End Function
 
     <Fact>
-    Public Sub I1_EditItemTurnsValueIntoDropDownList()
+    Public Sub EditItemTurnsValueIntoDropDownList()
         Dim main = Open()
         main.CurrentTreeDV.SelectedNode = Node(main, "Pump", "Colour")
         Answer = Function(f) Later(f, Sub()
@@ -113,7 +113,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub I2_FormatPickerOffersTheFormatTables()
+    Public Sub FormatPickerOffersTheFormatTables()
         Dim main = Open()
         main.CurrentTreeDV.SelectedNode = Node(main, "Pump", "Length")
         Dim picked As String = "", sample As String = ""
@@ -130,7 +130,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub I3_EditTemplatesSavesNewTemplateToVftPath()
+    Public Sub EditTemplatesSavesNewTemplateToVftPath()
         Dim main = Open()
         main.CurrentTreeDV.SelectedNode = Node(main, "Pump", "Length")
         Dim failure As Exception = Nothing
@@ -166,7 +166,7 @@ Public Class ItemJobTests
 
     ' Add unit on a new template that has no categories yet leaves the editor working.
     <Fact>
-    Public Sub I3_AddUnitOnANewTemplateIsHarmless()
+    Public Sub AddUnitOnANewTemplateIsHarmless()
         Dim main = Open()
         main.CurrentTreeDV.SelectedNode = Node(main, "Pump", "Length")
         Dim failure As Exception = Nothing
@@ -192,7 +192,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub V8_ValueColumnShowsUnits()
+    Public Sub ValueColumnShowsUnits()
         Dim main = Open()
         ShowUnits(main)
         Dim vv = main.TreeValueView
@@ -202,7 +202,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub TR7_ValueColumnEditsListValueAndUnit()
+    Public Sub ValueColumnEditsListValueAndUnit()
         Dim main = Open()
         Dim vv = main.TreeValueView
         Member(ValueLabel(main, vv.ValuePanel, Node(main, "Pump", "Colour")), "OnClick", EventArgs.Empty)
@@ -220,7 +220,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub TR5_TextDroppedOnItemBecomesNote()
+    Public Sub TextDroppedOnItemBecomesNote()
         Dim main = Open(False)
         Dim pump = Node(main, "Pump")
         Dim at As Drawing.Point = main.CurrentTreeDV.PointToScreen(pump.Bounds.Location + New Drawing.Size(3, 3))
@@ -237,7 +237,7 @@ Public Class ItemJobTests
     ' An Outlook Express message dropped on an item is saved byte for byte, and one sent today
     ' gets its To/From note.
     <Fact>
-    Public Sub TR5_MailDroppedOnItemIsSavedWhole()
+    Public Sub MailDroppedOnItemIsSavedWhole()
         Dim main = Open(False)
         Dim pump As KMEntity = Node(main, "Pump").Tag.kmobject
         frmPKMMain.userProp.pathOutlookSaveLocation = Path.GetTempPath()
@@ -257,7 +257,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub TR6_CollapseIsKeptInModel()
+    Public Sub CollapseIsKeptInModel()
         Dim main = Open(False)
         Node(main).Collapse()
         Assert.False(frmPKMMain.CurrentPKM.RootEntity.Expanded)
@@ -266,7 +266,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub GS1_RecentFileLinkOpensModel()
+    Public Sub RecentFileLinkOpensModel()
         Dim main = Open(False)
         Dim kmm As String = Path.Combine(Path.GetTempPath(), "Plant" & Path.GetRandomFileName() & ".kmm")
         File.WriteAllText(kmm, Model.Replace("Station", "Plant"))
@@ -281,7 +281,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub GS2_QuickStartAddsEntityAndNote()
+    Public Sub QuickStartAddsEntityAndNote()
         Dim main = Open(False)
         main.MMHelpGettingStarted.PerformClick()
         Dim gs As WizardPanelControl = Member(main, "get_GSPanel")
@@ -299,7 +299,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub GS3_TreeBuilderAddsEntity()
+    Public Sub TreeBuilderAddsEntity()
         Dim main = Open(False)
         main.MMHelpGettingStarted.PerformClick()
         Dim gs As WizardPanelControl = Member(main, "get_GSPanel")
@@ -317,7 +317,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub GS4_PaneResetsWhenAModelOpens()
+    Public Sub PaneResetsWhenAModelOpens()
         Dim main = StartMain()
         main.MMHelpGettingStarted.PerformClick()
         Dim gs As WizardPanelControl = Member(main, "get_GSPanel")

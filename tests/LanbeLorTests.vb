@@ -1,10 +1,10 @@
 Imports LanbeLor
 
-' Jobs LL1-LL3 of the LanbeLor library (DXF / AP212 object model).
+' Jobs of the LanbeLor library (DXF / AP212 object model).
 Public Class LanbeLorTests
 
     <Fact>
-    Public Sub LL1_DrawingHandsOutHandlesAndAddsBlockRefs()
+    Public Sub DrawingHandsOutHandlesAndAddsBlockRefs()
         Dim drawing As New dxfDrawing
         drawing.Tables("Header").Rows.Add("9", "$HANDLESEED")
         drawing.Tables("Header").Rows.Add("5", "1FF")
@@ -30,7 +30,7 @@ Public Class LanbeLorTests
     End Sub
 
     <Fact>
-    Public Sub LL2_ArmDocumentTakesElementsFromModel()
+    Public Sub ArmDocumentTakesElementsFromModel()
         Dim kmm As String = Path.GetTempFileName
         Dim armFile As String = Path.GetTempFileName
         File.WriteAllText(kmm, "<PKM UID='M1'><KM-Entity UID='E1'/></PKM>")
@@ -55,7 +55,7 @@ Public Class LanbeLorTests
     End Sub
 
     <Fact>
-    Public Sub LL3_EntityLookupsAndVectorMaths()
+    Public Sub EntityLookupsAndVectorMaths()
         Dim entities As New kmmEntityCollection
         Dim power As New kmmEntity("1", "Connector A")
         power.addAttribute(Nothing, "SubType", "Power", """a""b", Nothing)

@@ -2,7 +2,7 @@ Imports ElbeVik
 Imports ValueFormatLib
 Imports ReportBuilder
 
-' Jobs of the libraries ElbeVik (EV), ValueFormatLib (VF) and ReportBuilder (RB), then their rules.
+' Jobs of the libraries ElbeVik, ValueFormatLib and ReportBuilder, then their rules.
 Public Class LibraryTests
 
     Private Shared Function WriteModel() As String
@@ -15,7 +15,7 @@ Public Class LibraryTests
     End Function
 
     <Fact>
-    Public Sub EV_LoadEditSaveReload()
+    Public Sub LoadEditSaveReload()
         Dim kmm As String = WriteModel()
         Dim pkm As New PKM(kmm)
         Dim att As KMEntAttribute = pkm.RootEntity.AppendSubEntity("Pump", "E2").AppendAttribute("Flow", "A1")
@@ -35,7 +35,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub VF_FormatsValueAndReadsUnit()
+    Public Sub FormatsValueAndReadsUnit()
         Dim fmt As String = "Table=Default;Cat=4;Culture=en-US;SciNotation=False;Precision=2;UOM=m"
         Assert.Equal("1,234.50 m", ValueFormatReader.FormatValue("1234.5", fmt, True))
         Assert.Equal("m", ValueFormatReader.ExtractUOM(fmt))
@@ -45,7 +45,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub RB_ProducesDraftReport()
+    Public Sub ProducesDraftReport()
         Dim pkm As New PKM("Model", "E1")
         Dim ent As KMEntity = pkm.RootEntity.AppendSubEntity("Pump", "E2")
         Dim att As KMEntAttribute = ent.AppendAttribute("Flow", "A1")
@@ -73,7 +73,7 @@ Public Class LibraryTests
 
     ' A note that is a whole HTML page gives the report only its body's content.
     <Fact>
-    Public Sub RB_NoteThatIsAWholePageGivesItsBody()
+    Public Sub NoteThatIsAWholePageGivesItsBody()
         Dim pkm As New PKM("Model", "E1")
         Dim ent As KMEntity = pkm.RootEntity.AppendSubEntity("Pump", "E2")
         ent.AppendComment("<html><head><title>Memo</title></head><body><p>Serviced</p></body></html>")
@@ -88,7 +88,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub EV_RootCannotBeDeletedButItemsCanThroughSystemDef()
+    Public Sub RootCannotBeDeletedButItemsCanThroughSystemDef()
         Dim pkm As New PKM("Model", "E1")
         Dim ent As KMEntity = pkm.RootEntity.AppendSubEntity("Pump", "E2")
         Assert.Throws(Of MoveRootException)(Sub() pkm.RootEntity.Delete())
@@ -100,7 +100,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub EV_RenamingAnAttributeRewritesRules()
+    Public Sub RenamingAnAttributeRewritesRules()
         Dim pkm As New PKM("Model", "E1")
         Dim cost As KMEntAttribute = pkm.RootEntity.AppendAttribute("Cost", "A1")
         Dim sub1 As KMEntity = pkm.RootEntity.AppendSubEntity("Part", "E2")
@@ -111,7 +111,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub EV11_RenamingAGroupLeavesAGroupEndingInItsName()
+    Public Sub RenamingAGroupLeavesAGroupEndingInItsName()
         Dim pkm As New PKM("Model", "E1")
         pkm.addGroup("Pumps", "")
         pkm.addGroup("Old Pumps", "")
@@ -124,7 +124,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub EV6_RemovedRuleStaysRemovedAfterReload()
+    Public Sub RemovedRuleStaysRemovedAfterReload()
         Dim kmm As String = WriteModel()
         Dim pkm As New PKM(kmm)
         Dim att As KMEntAttribute = pkm.RootEntity.AppendAttribute("Cost", "A1")
@@ -135,7 +135,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub EV_UndoRebuildsModelFromSnapshot()
+    Public Sub UndoRebuildsModelFromSnapshot()
         Dim kmm As String = WriteModel()
         Dim pkm As New PKM(kmm)
         Dim snap As XmlDocument = CType(pkm.pr_SourceDOC.Clone, XmlDocument)
@@ -154,7 +154,7 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub EV_InsertBeforeAForeignItemIsRefused()
+    Public Sub InsertBeforeAForeignItemIsRefused()
         Dim pkm As New PKM("Model", "E1")
         Dim other As KMEntity = pkm.RootEntity.AppendSubEntity("Other", "E2")
         other.AppendReferenceFile("/a.txt")

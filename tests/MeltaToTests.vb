@@ -1,13 +1,13 @@
 Imports AxMeltaTo
 Imports MeltaTo
 
-' The spell editor's interop parts (MT1): the editor's COM events reach a program's handlers
+' The spell editor's interop parts: the editor's COM events reach a program's handlers
 ' through AxMeltaTo's event multicaster. There is no COM here, so the test makes the call the
 ' editor would make.
 Public Class MeltaToTests
 
     <Fact>
-    Public Sub MT1_SpellingErrorReachesFormAndReturnsItsChoice()
+    Public Sub SpellingErrorReachesFormAndReturnsItsChoice()
         Dim editor As New AxSpellEditor()
         Dim seen As String = Nothing
         AddHandler editor.SpellingError, Sub(s, e)

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports brilaNo
 Imports ElbeVik
 
-' Issue 9: reports, Report Builder, Help menu, licence dialogs and the small dialogs, run from the
+' Reports, Report Builder, Help menu, licence dialogs and the small dialogs, run from the
 ' started program (behind the licence check) on a model made here.
 Public Class ReportHelpJobTests
 
@@ -58,7 +58,7 @@ Public Class ReportHelpJobTests
         setup.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & "/"
     End Sub
 
-    ' R1: the seven summaries as HTML (opening the file needs the desktop, which Mono can't reach),
+    ' The seven summaries as HTML (opening the file needs the desktop, which Mono can't reach),
     ' and as a Word document with each title in its page header.
     <Fact>
     Public Sub SummaryReportsHoldTheModelsItems()
@@ -79,7 +79,7 @@ Public Class ReportHelpJobTests
         Assert.Contains("Page {PAGE} of {NUMPAGES}", doc)
     End Sub
 
-    ' R2: Reports > Summary > Options, with the sections and output file chosen in the panel.
+    ' Reports > Summary > Options, with the sections and output file chosen in the panel.
     <Fact>
     Public Sub ReportOptionsReportButtonWritesTheChosenSections()
         Dim main = StartWithModel()
@@ -110,7 +110,7 @@ Public Class ReportHelpJobTests
         frmPKMMain.formReportOpts.btnCloseForm1.PerformClick()
     End Sub
 
-    ' R3: a new draft, the root dragged in with its children, indent, heading level picked in
+    ' A new draft, the root dragged in with its children, indent, heading level picked in
     ' SelectHeadingLevel, options, rename; saved in the .kmm and back after reopening; deleted.
     <Fact>
     Public Sub ReportBuilderDraftIsKeptInTheModelFile()
@@ -168,7 +168,7 @@ Public Class ReportHelpJobTests
         Assert.Equal(0, frmPKMMain.CurrentPKM.DraftList.Length)
     End Sub
 
-    ' R4: Generate writes the draft as a Word document (through the Word stand-in) while the
+    ' Generate writes the draft as a Word document (through the Word stand-in) while the
     ' progress window is up.
     <Fact>
     Public Sub ReportBuilderGeneratesTheDraftAsDoc()
@@ -190,8 +190,9 @@ Public Class ReportHelpJobTests
         Assert.True(progressShown)
     End Sub
 
-    ' R5, H2 and the "Learn More..." link open topics of the help file beside the program. The
-    ' shell step cannot run under Mono; the file and its topics must ship.
+    ' The Report Builder's help, Help > Help and Support and the "Learn More..." link open topics
+    ' of the help file beside the program. The shell step cannot run under Mono; the file and its
+    ' topics must ship.
     <Fact>
     Public Sub HelpFileTheCodeOpensShipsWithItsTopics()
         Dim main = StartMain()
@@ -202,7 +203,7 @@ Public Class ReportHelpJobTests
         Assert.Contains("/Webmail.htm", chm)
     End Sub
 
-    ' H1: Help > Getting Started shows the task pane.
+    ' Help > Getting Started shows the task pane.
     <Fact>
     Public Sub GettingStartedShowsTheTaskPane()
         Dim main = StartMain()
@@ -211,7 +212,7 @@ Public Class ReportHelpJobTests
         Assert.True(All(main).OfType(Of WizardPanelControl).Single().Visible)
     End Sub
 
-    ' H3: the tips window shows a tip from the text dictionary; Show another moves on.
+    ' The tips window shows a tip from the text dictionary; Show another moves on.
     <Fact>
     Public Sub TipsShowAnotherTip()
         Dim main = StartMain()
@@ -225,7 +226,7 @@ Public Class ReportHelpJobTests
         Assert.Null(frmPKMMain.formTips)
     End Sub
 
-    ' H4: the three examples of this edition open; the fourth has none and stays hidden.
+    ' The three examples of this edition open; the fourth has none and stays hidden.
     <Fact>
     Public Sub ExamplesOfThisEditionOpen()
         ProgramFolderAsStarted()
@@ -238,7 +239,7 @@ Public Class ReportHelpJobTests
         Assert.Empty(Dialogs)
     End Sub
 
-    ' H6: About names the program; closing it enables the menu item again.
+    ' About names the program; closing it enables the menu item again.
     <Fact>
     Public Sub AboutShowsTheProgram()
         Dim main = StartMain()
@@ -249,7 +250,7 @@ Public Class ReportHelpJobTests
         Assert.True(main.MMHelpAbout.Enabled)
     End Sub
 
-    ' S3-S5, S7: the licence dialog shows the refusal the licensing library gives (no days, no
+    ' The licence dialog shows the refusal the licensing library gives (no days, no
     ' trial); Activate sends the purchase code to the key service, which refuses, and the dialog
     ' says so; Cancel refuses the run. The licence notes it opens ship beside the program.
     <Fact>
@@ -281,7 +282,7 @@ Public Class ReportHelpJobTests
         Assert.StartsWith("{\rtf", File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "License Notes.rtf")))
     End Sub
 
-    ' S8: after Save the trial reminder comes up (on exit: StartTests).
+    ' After Save the trial reminder comes up (on exit: StartTests).
     <Fact>
     Public Sub TrialReminderAfterSave()
         Dim main = StartWithModel()
@@ -289,7 +290,7 @@ Public Class ReportHelpJobTests
         Assert.Contains(Dialogs, Function(d) d.Contains("Your trial period has expired.") AndAlso d.Contains("Buy Now"))
     End Sub
 
-    ' D1: "Do not ask me again" keeps the answer; the message is not shown a second time.
+    ' "Do not ask me again" keeps the answer; the message is not shown a second time.
     <Fact>
     Public Sub CheckedMessageKeepsTheAnswer()
         StartMain()
@@ -303,7 +304,7 @@ Public Class ReportHelpJobTests
         Assert.Single(Dialogs)
     End Sub
 
-    ' D3: the web-mail choice, as DownloadMailPages makes it, stores the chosen way.
+    ' The web-mail choice, as DownloadMailPages makes it, stores the chosen way.
     <Fact>
     Public Sub WebMailChoiceIsStored()
         StartMain()
@@ -316,7 +317,7 @@ Public Class ReportHelpJobTests
         Assert.Equal(WebArchive.WebArchiveType.Complete, frmPKMMain.userProp.UrlDragAction)
     End Sub
 
-    ' D4: the web-page archive shows its progress; Cancel ends it with nothing saved (Mono's
+    ' The web-page archive shows its progress; Cancel ends it with nothing saved (Mono's
     ' WebBrowser has no engine to load the page).
     <Fact>
     Public Sub WebArchiveShowsProgressUntilCancel()

@@ -1,6 +1,6 @@
 Imports brilaNo
 
-' Issue 5: the main form set up as the application framework makes it; Load runs File > New.
+' The main form set up as the application framework makes it; Load runs File > New.
 Public Class StartTests
 
     <Fact>
@@ -15,7 +15,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub S10_LayoutChosenIsShownAfterARestart()
+    Public Sub LayoutChosenIsShownAfterARestart()
         Dim main = StartMain()
         main.MMDocView.PerformClick()
         main.Close()
@@ -26,7 +26,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub S11_RecentFilesAreInTheMenuAfterARestart()
+    Public Sub RecentFilesAreInTheMenuAfterARestart()
         Dim main = StartMain()
         Dim kmm As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".kmm")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "data", "edit", "Shop.kmm"), kmm)

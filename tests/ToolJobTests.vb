@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports brilaNo
 Imports C1.Win.C1FlexGrid
 
-' Issue 9, Tools: the Alert Manager, Search, Customize Text, Variable Manager, XML view, Options and
+' Tools: the Alert Manager, Search, Customize Text, Variable Manager, XML view, Options and
 ' the expression checker, run from the started program on the model tests/data/tools/plant.kmm.
 Public Class ToolJobTests
     Implements IDisposable
@@ -95,7 +95,7 @@ Public Class ToolJobTests
 #Region "Alert Manager (T1, AL1-AL4)"
 
     <Fact>
-    Public Sub T1_AlertManagerOpensWithAFirstAlert()
+    Public Sub AlertManagerOpensWithAFirstAlert()
         main.MMAlertManager.PerformClick()
         Dim g As C1FlexGrid = frmPKMMain.formAlertManager.C1FlexGrid1
         Assert.Equal("ALERT1", g.GetData(1, 1))
@@ -104,7 +104,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub AL1_DefineAlertsWithUniqueNames()
+    Public Sub DefineAlertsWithUniqueNames()
         Dim am As frmAlertMgr = OpenAlertManager()
         Key(am.C1FlexGrid1, Keys.Insert)
         EditCell(am.C1FlexGrid1, 2, 1, "hightemp")
@@ -117,7 +117,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub AL1b_ShiftInsertNamesEachNewAlert()
+    Public Sub ShiftInsertNamesEachNewAlert()
         Dim am As frmAlertMgr = OpenAlertManager()
         Key(am.C1FlexGrid1, Keys.Insert)
         am.C1FlexGrid1.Row = 1 : am.C1FlexGrid1.RowSel = 2
@@ -130,7 +130,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub AL2_ActivateAllAlerts()
+    Public Sub ActivateAllAlerts()
         Dim am As frmAlertMgr = OpenAlertManager()
         am.C1FlexGrid1.Select(1, 4)
         Key(am.C1FlexGrid1, Keys.Space)
@@ -141,7 +141,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub AL3_RuleFiresPopupAndMail()
+    Public Sub RuleFiresPopupAndMail()
         Dim smtp = netDumbster.smtp.SimpleSmtpServer.Start(25)
         Try
             SetMailServer("127.0.0.1")
@@ -165,7 +165,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub AL4_CloseAlertManager()
+    Public Sub CloseAlertManager()
         Dim am As frmAlertMgr = OpenAlertManager()
         am.btnCloseForm.PerformClick()
         Application.DoEvents()
@@ -208,7 +208,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub T2_SearchPanelOpens()
+    Public Sub SearchPanelOpens()
         OpenSearch("")
         Assert.NotNull(frmPKMMain.formSearch)
         Assert.False(main.MMSearch.Enabled)
@@ -216,7 +216,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub SR1_FindNextAndPrevious()
+    Public Sub FindNextAndPrevious()
         Dim s As frmSearch = OpenSearch("steam")
         s.btnFTFindNext.PerformClick()
         Assert.Equal("Boiler", frmPKMMain.CurrentEntity.Name)
@@ -228,7 +228,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub SR2_ReplaceAndReplaceAll()
+    Public Sub ReplaceAndReplaceAll()
         Dim s As frmSearch = OpenSearch("steam")
         s.cboFTReplaceWith.Text = "water"
         s.btnFTFindNext.PerformClick()
@@ -241,7 +241,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub SR3_ListItemsAndGoTo()
+    Public Sub ListItemsAndGoTo()
         Dim s As frmSearch = OpenSearch("")
         ClickHidden(s.btnLIListItems)
         Dim g As C1FlexGrid = s.fgLIListDisplay
@@ -252,7 +252,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub SR4_ListNoteTextsAndGoTo()
+    Public Sub ListNoteTextsAndGoTo()
         Dim s As frmSearch = OpenSearch("")
         ClickHidden(s.btnLTListText)
         Dim g As C1FlexGrid = s.fgLTListDisplay
@@ -264,7 +264,7 @@ Public Class ToolJobTests
 
     ' Unchecking one kind of note text under Select All is a change to the model.
     <Fact>
-    Public Sub SR4_UncheckingOneKindMarksTheModelModified()
+    Public Sub UncheckingOneKindMarksTheModelModified()
         Dim s As frmSearch = OpenSearch("")
         Assert.True(s.cbxLTSelectAll.Checked)
         s.cbxLTComments.Checked = False
@@ -272,7 +272,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub SR6_CloseSearchPanel()
+    Public Sub CloseSearchPanel()
         OpenSearch("").btnFTCancel.PerformClick()
         Application.DoEvents()
         Assert.Null(frmPKMMain.formSearch)
@@ -292,7 +292,7 @@ Public Class ToolJobTests
     End Function
 
     <Fact>
-    Public Sub T3_CustomizeTextOpensTheTextGrids()
+    Public Sub CustomizeTextOpensTheTextGrids()
         main.MMEditAltText.PerformClick()
         Dim t As frmEditModuleText = frmPKMMain.formEditModuleText
         Assert.True(t.Visible)
@@ -301,7 +301,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub CT1_ChangeACaptionAndAMessage()
+    Public Sub ChangeACaptionAndAMessage()
         Dim caption As String = CustomizeText(Function(t) t.PG_ControlsFlexGrid, "My caption")
         Dim message As String = CustomizeText(Function(t) t.MM_MessagesflexGrid, "My message")
         Dim saved As Date = File.GetLastWriteTime(main.localAppDir & "\KMControlList.dat")
@@ -313,7 +313,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub CT2_ClearAlternateTexts()
+    Public Sub ClearAlternateTexts()
         Dim message As String = CustomizeText(Function(t) t.MM_MessagesflexGrid, "My message")
         frmPKMMain.formEditModuleText.ApplyButton.PerformClick()
         frmPKMMain.formEditModuleText.ClearButton.PerformClick()
@@ -324,7 +324,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub T4_VariableManagerDefinesGlobalAndLocalVariables()
+    Public Sub VariableManagerDefinesGlobalAndLocalVariables()
         TypeRule("Temperature", "120")
         main.MMDefineGlobalVariable.PerformClick()
         Dim v As frmVarDefinition = frmPKMMain.formVarDefinition
@@ -345,7 +345,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub T5_ViewModelXml()
+    Public Sub ViewModelXml()
         Record.Exception(Sub() main.MMViewXML.PerformClick())
         Dim xml As New XmlDocument
         xml.Load(main.localAppDir & "/plant.kmm.xml")
@@ -377,7 +377,7 @@ Public Class ToolJobTests
     End Function
 
     <Fact>
-    Public Sub T6_OptionsShowsItsPages()
+    Public Sub OptionsShowsItsPages()
         Dim pages As String() = Nothing
         InOptions("Messages", Sub(o)
                                   pages = o.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
@@ -389,7 +389,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub OP1_OutlookAndWebPageFolders()
+    Public Sub OutlookAndWebPageFolders()
         ' Browse For Folder: pick the first folder of its tree, OK.
         Answer = Function(f)
                      Dim tree As TreeView = AllControls(f).OfType(Of TreeView).First()
@@ -408,13 +408,13 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub OP2_MailSettingsKept()
+    Public Sub MailSettingsKept()
         SetMailServer("127.0.0.1")
         InOptions("Alerts", Sub(o) Assert.Equal({"127.0.0.1", "plant@example.com"}, {o.tbSMTP.Text, o.tbUserName.Text}))
     End Sub
 
     <Fact>
-    Public Sub OP3_ReactivateMessages()
+    Public Sub ReactivateMessages()
         Dim msg As ElbeVik.CheckedMsg = TextCust.CkMsg.Cast(Of DictionaryEntry).Select(Function(d) CType(d.Value, ElbeVik.CheckedMsg)).First()
         msg.Suppress = True
         frmPKMMain.userProp.skipTip = True
@@ -429,7 +429,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub OP4_WebMailKeptAs()
+    Public Sub WebMailKeptAs()
         InOptions("Web based email", Sub(o)
                                          o.rbTextFile.Checked = True
                                          o.cbxDisplayEmailProps.Checked = False
@@ -439,20 +439,20 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub OP5_DefaultNoteFont()
+    Public Sub DefaultNoteFont()
         InOptions("Notes", Sub(o) o.TextControl2.Selection.FontName = "DejaVu Serif")
         Assert.Equal("DejaVu Serif", frmPKMMain.userProp.defaultEditorFontName)
     End Sub
 
     <Fact>
-    Public Sub OP6_FileVerification()
+    Public Sub FileVerification()
         Dim verify As Boolean = frmPKMMain.userProp.verifyFiles
         InOptions("File Locations", Sub(o) o.cbxFileVerification.Checked = Not verify)
         Assert.Equal(Not verify, frmPKMMain.userProp.verifyFiles)
     End Sub
 
     <Fact>
-    Public Sub OP7_ResolveFilesListsMissingFiles()
+    Public Sub ResolveFilesListsMissingFiles()
         frmPKMMain.CurrentEntity.AppendReferenceFile().Path = "/nowhere/spec.pdf"
         Dim listed As String = Nothing
         Answer = Function(f)
@@ -488,7 +488,7 @@ Public Class ToolJobTests
     End Function
 
     <Fact>
-    Public Sub EX1_CheckerSelectsTheUnknownNameAndTurnsTextIntoALiteral()
+    Public Sub CheckerSelectsTheUnknownNameAndTurnsTextIntoALiteral()
         Dim result As String = Nothing
         Assert.Equal("Limit", CheckRule("=Limit * 2", Sub(x)
                                                           x.btnTextAll.PerformClick()
@@ -499,7 +499,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub EX2_CheckerDeclaresAGlobalVariable()
+    Public Sub CheckerDeclaresAGlobalVariable()
         CheckRule("=Limit * 2", Sub(x)
                                     x.btnCreateGlobal.PerformClick()
                                     x.btnOK.PerformClick()
@@ -509,7 +509,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub EX2b_CheckerKeepsAnUnbalancedRuleOpen()
+    Public Sub CheckerKeepsAnUnbalancedRuleOpen()
         Dim header As String = Nothing
         CheckRule("=(Limit * 2", Sub(x)
                                      x.btnCreateGlobal.PerformClick()
@@ -522,7 +522,7 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
-    Public Sub EX3_PickAVariableIntoAnAlertMessage()
+    Public Sub PickAVariableIntoAnAlertMessage()
         TypeRule("Temperature", "120")
         Dim am As frmAlertMgr = OpenAlertManager()
         main.MMDefineGlobalVariable.PerformClick()

@@ -4,7 +4,7 @@ Imports System.Xml.Linq
 Imports brilaNo
 Imports ElbeVik
 
-' Issue 8, the View menu, panels and the Document Console, run from the started program on the
+' The View menu, panels and the Document Console, run from the started program on the
 ' model tests/data/views/pump.kmm. Documents open in DocViewer.exe, the stand-in document program
 ' (stubs/native), whose windows the console finds and places through the user32 stand-ins.
 Public Class ViewJobTests
@@ -80,14 +80,14 @@ Public Class ViewJobTests
     End Function
 
     <Fact>
-    Public Sub V1_RefreshShowsTheModelAgain()
+    Public Sub RefreshShowsTheModelAgain()
         frmPKMMain.CurrentPKM.RootEntity.SubEntityList(1).Name = "Motor drive"
         main.MMRefresh.PerformClick()
         Assert.Contains("Motor drive", Names(frmPKMMain.TreeViewDataView.Nodes))
     End Sub
 
     <Fact>
-    Public Sub V2_ExpandAndCollapseAllInTheDataView()
+    Public Sub ExpandAndCollapseAllInTheDataView()
         main.MMExpandAll.PerformClick()
         Dim root As TreeNode = frmPKMMain.TreeViewDataView.Nodes(0)
         Assert.True(root.IsExpanded AndAlso root.Nodes(0).IsExpanded)
@@ -98,7 +98,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub V3_LargeIcons()
+    Public Sub LargeIcons()
         main.MMMLargeIcons.PerformClick()
         Assert.Equal(38, Field(Of ToolStrip)("ToolBar1").Height)
         Assert.Equal(24, Field(Of ToolStrip)("ToolBar1").ImageScalingSize.Width)
@@ -107,7 +107,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub V4_ArrangementsPlaceThePanels()
+    Public Sub ArrangementsPlaceThePanels()
         main.MMDocView.PerformClick()
         Assert.IsType(Of frmViewer)(main.pnlTopRightMid.Controls(0))
         Assert.Equal("frmRefFile", Slot(main.pnlBottomMid))
@@ -119,7 +119,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub V5_ShowAndHideEachPanel()
+    Public Sub ShowAndHideEachPanel()
         main.MMViewComments.PerformClick()
         main.MMViewReferenceFile.PerformClick()
         Assert.Equal(0, main.pnlTopRightMid.Controls.Count + main.pnlTopRightLower.Controls.Count)
@@ -134,7 +134,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub V6_UndockDockAndClosePanels()
+    Public Sub UndockDockAndClosePanels()
         frmPKMMain.frmComments.cmdUndock.PerformClick()
         Dim float As frmFloat = Application.OpenForms.OfType(Of frmFloat).Single()
         Assert.Same(float, frmPKMMain.frmComments.ParentForm)
@@ -148,7 +148,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub V7_TreeFilters()
+    Public Sub TreeFilters()
         main.MMTreeViewAttributes.PerformClick()
         Assert.Contains("Flow", Names(frmPKMMain.TreeViewDataView.Nodes))
         Assert.DoesNotContain("Standard Parts", Names(frmPKMMain.TreeViewDataView.Nodes))
@@ -159,7 +159,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub V9_TaskPane()
+    Public Sub TaskPane()
         Dim pane As Panel = Field(Of Panel)("pnlTaskPane")
         Field(Of ToolStripMenuItem)("ReportsToolStripMenuItem").PerformClick()
         Assert.IsType(Of ReportBuilder.ReportBuilderPanel)(pane.Controls(0))
@@ -171,7 +171,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub DC1_OpenDocumentInTheConsole()
+    Public Sub OpenDocumentInTheConsole()
         Dim viewer = OpenDocument("datasheet.txt")
         Assert.Equal("datasheet.txt", viewer.tbcConsole.SelectedTab.Text)
         Assert.Equal(Path.Combine(data, "datasheet.txt"), viewer.txtViewerFilename.Text)
@@ -183,7 +183,7 @@ Public Class ViewJobTests
     ' No menu passes a template label; displayNewDocument is the console's entry for them. The test
     ' host's base folder lacks the program's trailing separator, which the template path needs.
     <Fact>
-    Public Sub DC2_NewDocumentFromTemplate()
+    Public Sub NewDocumentFromTemplate()
         Dim setup = CType(GetType(AppDomain).GetMethod("getSetup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(AppDomain.CurrentDomain, Nothing), AppDomainSetup)
         setup.ApplicationBase = setup.ApplicationBase.TrimEnd("/"c) & "/"
         main.MMDocView.PerformClick()
@@ -193,7 +193,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub DC3_SwitchTabs()
+    Public Sub SwitchTabs()
         OpenDocument("datasheet.txt")
         Dim viewer = OpenDocument("manual.txt")
         Assert.Equal(Tag(viewer, 1).mainWindow, viewer.appWindow)
@@ -203,7 +203,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub DC4_CloseOneDocumentThenAll()
+    Public Sub CloseOneDocumentThenAll()
         OpenDocument("datasheet.txt")
         Dim viewer = OpenDocument("manual.txt")
         Dim programs = {Tag(viewer, 0).pid, Tag(viewer, 1).pid}.Select(Function(pid) Process.GetProcessById(pid)).ToList()
@@ -220,7 +220,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub DC5_AnchorKeepsTheDocumentOnTheConsole()
+    Public Sub AnchorKeepsTheDocumentOnTheConsole()
         Dim viewer = OpenDocument("datasheet.txt")
         Dim right = GetType(frmViewer).GetMethod("getRectRight", BindingFlags.NonPublic Or BindingFlags.Static)
         Dim before As Integer = right.Invoke(Nothing, {viewer.appWindow})
@@ -236,7 +236,7 @@ Public Class ViewJobTests
     ' The drop the console tab drag ends in (DoDragDrop needs a real pointer): the data the tab
     ' drag carries, dropped on the Motor node.
     <Fact>
-    Public Sub DC6_TabDroppedOnTheModelAttachesTheDocument()
+    Public Sub TabDroppedOnTheModelAttachesTheDocument()
         Dim viewer = OpenDocument("datasheet.txt")
         Dim tree As TreeViewWithControls = frmPKMMain.TreeViewDataView
         Dim target = tree.PointToScreen(tree.Nodes(0).Nodes(0).Bounds.Location + New Drawing.Size(5, 5))
@@ -250,7 +250,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub DC7_TimerDropsTheTabOfAnEndedProgram()
+    Public Sub TimerDropsTheTabOfAnEndedProgram()
         OpenDocument("datasheet.txt")
         Dim viewer = OpenDocument("manual.txt")
         Process.GetProcessById(Tag(viewer, 0).pid).Kill()
@@ -259,7 +259,7 @@ Public Class ViewJobTests
     End Sub
 
     <Fact>
-    Public Sub DC8_UndockDockAndCloseTheConsole()
+    Public Sub UndockDockAndCloseTheConsole()
         Dim viewer = OpenDocument("datasheet.txt")
         Dim program = Process.GetProcessById(Tag(viewer, 0).pid)
         viewer.cmdUndock.PerformClick()
@@ -279,7 +279,7 @@ Public Class ViewJobTests
     ' Closed with Exit (its document left open), the console opens again in Doc View, where the
     ' close left the right side collapsed: the new document gets its tab and Undock floats it.
     <Fact>
-    Public Sub DC8_ConsoleOpensAgainAfterItsExit()
+    Public Sub ConsoleOpensAgainAfterItsExit()
         Dim viewer = OpenDocument("datasheet.txt")
         Dim program = Process.GetProcessById(Tag(viewer, 0).pid)
         Answer = Function(f) DialogResult.No
@@ -295,7 +295,7 @@ Public Class ViewJobTests
     ' Files panel > Open > Open in Document Viewer on a file added to Motor, in a folder whose
     ' name has capitals (this file system tells names apart by case).
     <Fact>
-    Public Sub DC9_FilesPanelOpensAFileFromAFolderWithCapitals()
+    Public Sub FilesPanelOpensAFileFromAFolderWithCapitals()
         Dim plan As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "Plans", "greenhouse-plan.txt")
         Directory.CreateDirectory(Path.GetDirectoryName(plan))
         File.WriteAllText(plan, "plan")
