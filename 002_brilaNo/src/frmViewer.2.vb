@@ -381,7 +381,7 @@ Partial Public Class frmViewer
                         appmainWindow = appDatatagadded.mainWindow
                         ' 6 minimizes the hosted program's main window before its page is moved
                         ' here.
-                        ShowWindow(appmainWindow, 6)
+                        ShowWindow(appmainWindow, SW_MINIMIZE)
                         tbcConsole.TabPages.Add(oPage)
                     Catch err
                     End Try

@@ -20,9 +20,9 @@ Partial Public Class frmViewer
         While currentHwnd > 0
             ' GW_HWNDNEXT (2) steps down the Z-order and GW_HWNDPREV (3) steps up.
             If up Then
-                currentHwnd = GetWindow(currentHwnd, 2)
+                currentHwnd = GetWindow(currentHwnd, GW_HWNDNEXT)
             Else
-                currentHwnd = GetWindow(currentHwnd, 3)
+                currentHwnd = GetWindow(currentHwnd, GW_HWNDPREV)
             End If
             ' Only visible, enabled, non-child windows are considered, so only top-level windows
             ' are candidates.

@@ -514,9 +514,9 @@ Partial Public Class frmViewer
                     ' Places the program window at 200,250 with size 710x510 and brings it
                     ' forward. Any failure here, including a missing window, is swallowed by the
                     ' empty Catch.
-                    SetWindowPos(mainWindowOf(myProcess).ToInt32, -2, 200, 250, 710, 510, 16)
+                    SetWindowPos(mainWindowOf(myProcess).ToInt32, HWND_NOTOPMOST, 200, 250, 710, 510, SWP_NOACTIVATE)
 
-                    ShowWindow(mainWindowOf(myProcess).ToInt32, 1)
+                    ShowWindow(mainWindowOf(myProcess).ToInt32, SW_SHOWNORMAL)
                     SwitchToThisWindow(mainWindowOf(myProcess).ToInt32, False)
 
                 Catch ex As System.ComponentModel.Win32Exception

@@ -431,12 +431,12 @@ Partial Public Class frmViewer
                 If isZoomedState Then
                     ' hWndInsertAfter 1 is HWND_BOTTOM. SWP_NOACTIVATE keeps the focus where it
                     ' is, and nothing moves unless the anchor box is checked.
-                    SetWindowPos(appWindow, 1, getRectLeft(appWindow), _
+                    SetWindowPos(appWindow, HWND_BOTTOM, getRectLeft(appWindow), _
                                 getRectTop(appWindow), getRectRight(appWindow) - getRectLeft(appWindow), _
                                 getRectBottom(appWindow) - getRectTop(appWindow), SWP_NOACTIVATE)
 
                 Else
-                    SetWindowPos(appWindow, 1, Me.Parent.PointToScreen(Me.Location).X + 5, _
+                    SetWindowPos(appWindow, HWND_BOTTOM, Me.Parent.PointToScreen(Me.Location).X + 5, _
                     Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
                 End If
             End If
@@ -453,29 +453,29 @@ Partial Public Class frmViewer
 
             If Me.cbxAnchor.Checked Then
                 If isZoomedState Then
-                    SetWindowPos(appWindow, 1, getRectLeft(appWindow), _
+                    SetWindowPos(appWindow, HWND_BOTTOM, getRectLeft(appWindow), _
                                 getRectTop(appWindow), getRectRight(appWindow) - getRectLeft(appWindow), _
                                 getRectBottom(appWindow) - getRectTop(appWindow), SWP_NOACTIVATE)
 
                     ' docWindow is moved with appWindow so both sit at the bottom of the z-order.
-                    SetWindowPos(docWindow, 1, getRectLeft(docWindow), _
+                    SetWindowPos(docWindow, HWND_BOTTOM, getRectLeft(docWindow), _
                                 getRectTop(docWindow), getRectRight(docWindow) - getRectLeft(docWindow), _
                                 getRectBottom(docWindow) - getRectTop(docWindow), SWP_NOACTIVATE)
 
                 Else
-                    SetWindowPos(appWindow, 1, Me.Parent.PointToScreen(Me.Location).X + 5, _
+                    SetWindowPos(appWindow, HWND_BOTTOM, Me.Parent.PointToScreen(Me.Location).X + 5, _
                     Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
-                    SetWindowPos(docWindow, 1, Me.Parent.PointToScreen(Me.Location).X + 5, _
+                    SetWindowPos(docWindow, HWND_BOTTOM, Me.Parent.PointToScreen(Me.Location).X + 5, _
                     Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_NOACTIVATE)
 
 
                 End If
             Else
-                SetWindowPos(appWindow, 1, getRectLeft(appWindow), _
+                SetWindowPos(appWindow, HWND_BOTTOM, getRectLeft(appWindow), _
                                 getRectTop(appWindow), getRectRight(appWindow) - getRectLeft(appWindow), _
                                 getRectBottom(appWindow) - getRectTop(appWindow), SWP_NOACTIVATE)
 
-                SetWindowPos(docWindow, 1, getRectLeft(docWindow), _
+                SetWindowPos(docWindow, HWND_BOTTOM, getRectLeft(docWindow), _
                                 getRectTop(docWindow), getRectRight(docWindow) - getRectLeft(docWindow), _
                                 getRectBottom(docWindow) - getRectTop(docWindow), SWP_NOACTIVATE)
 
@@ -551,7 +551,7 @@ Partial Public Class frmViewer
             If Not Me.cbxAnchor.Checked Then
 
                 ' 1 is SW_SHOWNORMAL.
-                ShowWindow(appWindow, 1)
+                ShowWindow(appWindow, SW_SHOWNORMAL)
 
                 ' If the window was maximized, the following will restore the window to its original size.
 
@@ -562,7 +562,7 @@ Partial Public Class frmViewer
                 ' When anchored, a maximized window is left alone unless this is a new document;
                 ' isNewDoc is cleared after the first call.
                 If Not isMaxChecked And (isNewDoc Or Not isZoomedState) Then
-                    ShowWindow(appWindow, 1)
+                    ShowWindow(appWindow, SW_SHOWNORMAL)
                     SetWindowPos(appWindow, HWND_TOPMOST, Me.Parent.PointToScreen(Me.Location).X + 5, _
                     Me.Parent.PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_SHOWWINDOW)
                 End If

@@ -32,7 +32,7 @@ Partial Public Class frmViewer
                 ' 6 is SW_MINIMIZE. Every tab's main window except the selected tab's is
                 ' minimized. A page without AppDocData throws and is skipped.
                 If Me.tbcConsole.SelectedIndex <> n Then
-                    ShowWindow(docData.mainWindow, 6)
+                    ShowWindow(docData.mainWindow, SW_MINIMIZE)
                 End If
             Catch ex As Exception
 
@@ -294,7 +294,7 @@ Partial Public Class frmViewer
                             ' Unanchored: shown normally and not topmost, keeping its own
                             ' position.
                             If cbxAnchor.Checked = False Then
-                                ShowWindow(appWindow, 1)
+                                ShowWindow(appWindow, SW_SHOWNORMAL)
                                 SetWindowPos(appWindow, HWND_NOTOPMOST,
                                          getRectLeft(appWindow),
                                          getRectTop(appWindow),
@@ -309,7 +309,7 @@ Partial Public Class frmViewer
                                 ' last minimize pass.
                                 If Not isMaxChecked And (isNewDoc Or Not isZoomedState) Then
 
-                                    ShowWindow(appWindow, 1)
+                                    ShowWindow(appWindow, SW_SHOWNORMAL)
                                     SetWindowPos(appWindow, HWND_TOPMOST,
                                                  Me.Parent.PointToScreen(Me.Location).X + 5,
                                                  (Me.Parent.PointToScreen(Me.Location)).Y + 50,
@@ -486,12 +486,12 @@ Partial Public Class frmViewer
         ' z-order and without activation.
         Dim inc As Integer = 100
         inc = inc - 20
-        ShowWindow(appW, 1)
-        SetWindowPos(appW, HWND_BOTTOM, 50 + inc, 50 + inc, 700, 500, 16)
+        ShowWindow(appW, SW_SHOWNORMAL)
+        SetWindowPos(appW, HWND_BOTTOM, 50 + inc, 50 + inc, 700, 500, SWP_NOACTIVATE)
 
         If appW <> docW Then
-            ShowWindow(docW, 1)
-            SetWindowPos(docW, HWND_BOTTOM, 50 + inc, 50 + inc, 700, 500, 16)
+            ShowWindow(docW, SW_SHOWNORMAL)
+            SetWindowPos(docW, HWND_BOTTOM, 50 + inc, 50 + inc, 700, 500, SWP_NOACTIVATE)
         End If
     End Sub
     Sub topOffAllWindows()
@@ -513,8 +513,8 @@ Partial Public Class frmViewer
             page = DirectCast(enumerator.Current, TabPage)
 
             x = x - 20
-            ShowWindow(page.Tag.mainWindow, 1)
-            SetWindowPos(page.Tag.mainWindow, HWND_BOTTOM, x, x - 50, 700, 500, 16)
+            ShowWindow(page.Tag.mainWindow, SW_SHOWNORMAL)
+            SetWindowPos(page.Tag.mainWindow, HWND_BOTTOM, x, x - 50, 700, 500, SWP_NOACTIVATE)
             SwitchToThisWindow(page.Tag.mainWindow, False)
             i = i + 1
             If i > 6 Then

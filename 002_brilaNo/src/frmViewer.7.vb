@@ -101,11 +101,11 @@ Partial Public Class frmViewer
         appWindow = tempAppWindow
 
         If tempWindow > 0 Then
-            ShowWindow(tempWindow, 1)
+            ShowWindow(tempWindow, SW_SHOWNORMAL)
             ' -2 is HWND_NOTOPMOST; position and size are read back from the window itself,
             ' e.g. left 100 and right 900 give width 800, so only visibility and z-order
             ' change.
-            SetWindowPos(tempWindow, -2, getRectLeft(tempWindow), getRectTop(tempWindow), getRectRight(tempWindow) - getRectLeft(tempWindow), getRectBottom(tempWindow) - getRectTop(tempWindow), SWP_SHOWWINDOW)
+            SetWindowPos(tempWindow, HWND_NOTOPMOST, getRectLeft(tempWindow), getRectTop(tempWindow), getRectRight(tempWindow) - getRectLeft(tempWindow), getRectBottom(tempWindow) - getRectTop(tempWindow), SWP_SHOWWINDOW)
             Return True
         Else
             Return False
@@ -139,8 +139,8 @@ Partial Public Class frmViewer
                 ' Inserting after appWindow puts the viewer directly below the application's
                 ' window in the z-order; 16 is SWP_NOACTIVATE, so focus does not move. The
                 ' second call with -2 then clears any topmost state.
-                SetWindowPos(viewerWindow, appWindow, getRectLeft(viewerWindow), getRectTop(viewerWindow), getRectRight(viewerWindow) - getRectLeft(viewerWindow), getRectBottom(viewerWindow) - getRectTop(viewerWindow), 16)
-                SetWindowPos(viewerWindow, -2, getRectLeft(viewerWindow), getRectTop(viewerWindow), getRectRight(viewerWindow) - getRectLeft(viewerWindow), getRectBottom(viewerWindow) - getRectTop(viewerWindow), 16)
+                SetWindowPos(viewerWindow, appWindow, getRectLeft(viewerWindow), getRectTop(viewerWindow), getRectRight(viewerWindow) - getRectLeft(viewerWindow), getRectBottom(viewerWindow) - getRectTop(viewerWindow), SWP_NOACTIVATE)
+                SetWindowPos(viewerWindow, HWND_NOTOPMOST, getRectLeft(viewerWindow), getRectTop(viewerWindow), getRectRight(viewerWindow) - getRectLeft(viewerWindow), getRectBottom(viewerWindow) - getRectTop(viewerWindow), SWP_NOACTIVATE)
 
             End If
         Catch ex As Exception

@@ -54,7 +54,7 @@ Partial Public Class frmViewer
                     Exit Sub
                 End If
 
-                currentWindowStyleLong = GetWindowLong(GetForegroundWindow(), -8)
+                currentWindowStyleLong = GetWindowLong(GetForegroundWindow(), GWL_HWNDPARENT)
 
                 Dim myRectLeft1 As Long = getRectLeft(appWindow)
                 Dim myRectRight1 As Long = getRectRight(appWindow)
@@ -68,7 +68,7 @@ Partial Public Class frmViewer
                         ' terminator. The returned length excludes it and is used to cut the
                         ' buffer.
                         titleBufferLotus = Space(SWP_HIDEWINDOW)
-                        titleTextLength = SendMessage(GetForegroundWindow(), WM_GETTEXT, CType(SWP_HIDEWINDOW, Int32), titleBufferLotus)
+                        titleTextLength = SendMessage(GetForegroundWindow(), WM_GETTEXT, SWP_HIDEWINDOW, titleBufferLotus)
 
                         ' Trim the null character.
                         myWinText = titleBufferLotus.Substring(0, titleTextLength)
@@ -266,7 +266,7 @@ Partial Public Class frmViewer
                                         ' A pending tab close is finished here by sending
                                         ' message 2 to the document window and removing the
                                         ' page.
-                                        SendMessage(myPage.Tag.docWindow, 2, 0, 0)
+                                        SendMessage(myPage.Tag.docWindow, WM_DESTROY, 0, 0)
                                         tbcConsole.Controls.Remove(myPage)
                                     Else
                                         Dim winMatch As Boolean = False
@@ -406,12 +406,12 @@ Partial Public Class frmViewer
                                                                 myPage.Name = ""
                                                                 txtViewerFilename.Text = ""
                                                             End If
-                                                            ShowWindow(appWindow, 1)
+                                                            ShowWindow(appWindow, SW_SHOWNORMAL)
                                                             ' The window is inset 5 px at the sides, 50 px at
                                                             ' the top and 110 px in total height. A panel of
                                                             ' 800x600 at screen (100,100) places it at (105,150)
                                                             ' with size 790x490.
-                                                            dummy = SetWindowPos(appWindow, CInt(-1), PointToScreen(Me.Location).X + 5, PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_SHOWWINDOW)
+                                                            dummy = SetWindowPos(appWindow, HWND_TOPMOST, PointToScreen(Me.Location).X + 5, PointToScreen(Me.Location).Y + 50, Me.Width - 10, Me.Height - 110, SWP_SHOWWINDOW)
                                                             restoreappWindow()
                                                         End If
                                                     End If

@@ -17,7 +17,7 @@ Partial Public Class frmViewer
     Private Overloads Function checkForeground(ByVal contr As Control) As Boolean
         Try
             Dim fWin As Integer = GetForegroundWindow()
-            If contr.Handle.ToInt32 = GetWindowLong(fWin, -8) Then
+            If contr.Handle.ToInt32 = GetWindowLong(fWin, GWL_HWNDPARENT) Then
                 Return True
             ElseIf contr.Handle.ToInt32 = fWin Then
                 Return True
