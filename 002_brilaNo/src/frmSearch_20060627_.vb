@@ -70,11 +70,11 @@ Partial Public Class frmSearch
                         aNameTxtBox = CType(xCTL, System.Windows.Forms.TextBox)
                     End If
                     ' replace from the current position; a match only before it is not used
-                    If InStr(CType(NextStart, Integer) + 1, aNameTxtBox.Text, cboFTFindWhat.Text, CompareMethod.Text) > 0 Then
+                    If InStr(NextStart + 1, aNameTxtBox.Text, cboFTFindWhat.Text, CompareMethod.Text) > 0 Then
                         ' Zero-based index of the first match at or after NextStart; InStr is
                         ' 1-based, hence the -1. For example, with "abcabc", "bc" and NextStart 2,
                         ' InStr on "cabc" gives 3, so iStart = 2 + 3 - 1 = 4.
-                        iStart = CType(NextStart, Integer) + InStr(aNameTxtBox.Text.Substring(NextStart), cboFTFindWhat.Text, CompareMethod.Text) - 1
+                        iStart = NextStart + InStr(aNameTxtBox.Text.Substring(NextStart), cboFTFindWhat.Text, CompareMethod.Text) - 1
                     Else
                         ' Every message box here is wrapped in frmTopOff and frmTopOn; keep them
                         ' paired.
