@@ -216,7 +216,7 @@ Partial Public Class frmSearch
             Next
 
             ' if not derived, show inheritance?
-            Dim dervExpList As KMAttDerivationExpressionList = CType(globalVariable.EmbAttribute.Derivation.ExpressionList, KMAttDerivationExpressionList)
+            Dim dervExpList As KMAttDerivationExpressionList = globalVariable.EmbAttribute.Derivation.ExpressionList
 
             Dim dervExp As KMDExp
             For Each dervExp In dervExpList
@@ -256,7 +256,7 @@ Partial Public Class frmSearch
             Next
 
             ' if not derived, show inheritance?
-            Dim dervExpList As KMAttDerivationExpressionList = CType(globalVariable.EmbAttribute.Derivation.ExpressionList, KMAttDerivationExpressionList)
+            Dim dervExpList As KMAttDerivationExpressionList = globalVariable.EmbAttribute.Derivation.ExpressionList
 
             Dim dervExp As KMDExp
             For Each dervExp In dervExpList
@@ -375,7 +375,7 @@ Partial Public Class frmSearch
 
             For Each var In varList
                 ' if not derived, show inheritance?
-                dervExpList = CType(var.EmbAttribute.Derivation.ExpressionList, KMAttDerivationExpressionList)
+                dervExpList = var.EmbAttribute.Derivation.ExpressionList
                 For Each dervExp In dervExpList
                     ' k numbers expressions continuously across all global variables, starting at
                     ' 1.
