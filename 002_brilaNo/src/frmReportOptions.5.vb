@@ -137,7 +137,7 @@ Partial Public Class frmReportOptions
         ' off only disables its controls: the column flags keep whatever values they already hold
         ' in the project.
         Select Case cbxASOnOff.CheckState
-            Case 1 'Checked
+            Case CheckState.Checked
                 frmPKMMain.CurrentPKM.PropertyList(76).Value = "True"
                 txtRPASTitle.Enabled = True
                 cbxRPASParentName.Enabled = True
@@ -254,7 +254,7 @@ Partial Public Class frmReportOptions
         ' Same rule as the assumption section: only Checked turns the section on (index 85), and
         ' the column flags keep their values while disabled.
         Select Case cbxADSOnOff.CheckState
-            Case 1 'Checked
+            Case CheckState.Checked
                 frmPKMMain.CurrentPKM.PropertyList(85).Value = "True"
                 txtRPADSTitle.Enabled = True
                 cbxRPADSParentName.Enabled = True
@@ -399,7 +399,7 @@ Partial Public Class frmReportOptions
                         Handles cbxGVSOnOff.CheckedChanged
         ' Section flag at index 98, with the same on/off rule as above.
         Select Case cbxGVSOnOff.CheckState
-            Case 1 'Checked
+            Case CheckState.Checked
                 frmPKMMain.CurrentPKM.PropertyList(98).Value = "True"
                 txtRPGVSTitle.Enabled = True
                 cbxRPGVGlobalName.Enabled = True
@@ -470,7 +470,7 @@ Partial Public Class frmReportOptions
                         Handles cbxLVSOnOff.CheckedChanged
         ' Section flag at index 104, with the same on/off rule as above.
         Select Case cbxLVSOnOff.CheckState
-            Case 1 'Checked
+            Case CheckState.Checked
                 frmPKMMain.CurrentPKM.PropertyList(104).Value = "True"
                 txtRPLVSTitle.Enabled = True
                 cbxRPLVLocalName.Enabled = True
@@ -541,7 +541,7 @@ Partial Public Class frmReportOptions
                         Handles cbxRFSOnOff.CheckedChanged
         ' Section flag at index 110, with the same on/off rule as above.
         Select Case cbxRFSOnOff.CheckState
-            Case 1 'Checked
+            Case CheckState.Checked
                 frmPKMMain.CurrentPKM.PropertyList(110).Value = "True"
                 txtRPRFSTitle.Enabled = True
                 cbxRPRFSParentItem.Enabled = True
@@ -625,7 +625,7 @@ Partial Public Class frmReportOptions
                                     Handles cbxEntSumOnOff.CheckedChanged
         ' Section flag at index 125. The title is stored at 126 and the column flags at 127–129.
         Select Case cbxEntSumOnOff.CheckState
-            Case 1 'Checked
+            Case CheckState.Checked
                 frmPKMMain.CurrentPKM.PropertyList(125).Value = "True"
                 txtEntSumTitle.Enabled = True
                 cbsEntSumRefFiles.Enabled = True
