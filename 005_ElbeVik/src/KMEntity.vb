@@ -404,30 +404,30 @@ Public Class KMEntity
     Public Sub RegenerateUIDs()
         ' Give this entity a new GUID, and each of the attributes, and this
         ' entity's sub-entities
-        Dim Bee As System.Guid
-        Bee = System.Guid.NewGuid
+        Dim freshGuid As System.Guid
+        freshGuid = System.Guid.NewGuid
         Dim NewGuid As String
-        NewGuid = "E" + Bee.ToString
+        NewGuid = "E" + freshGuid.ToString
         Me.GUID = NewGuid
-        Dim item As KMEntAttribute, subA As KMEntity, Gamma As KMDExp, Delta As KMReference
+        Dim item As KMEntAttribute, subA As KMEntity, expr As KMDExp, localRef As KMReference
         For Each item In pr_Attributes
-            Bee = System.Guid.NewGuid
-            NewGuid = "A" + Bee.ToString
+            freshGuid = System.Guid.NewGuid
+            NewGuid = "A" + freshGuid.ToString
             item.GUID = NewGuid
-            For Each Gamma In item.Derivation.ExpressionList
-                Bee = System.Guid.NewGuid
-                NewGuid = "D" + Bee.ToString
-                Gamma.GUID = NewGuid
-            Next Gamma
-            For Each Delta In item.LocalReferenceList
-                Bee = System.Guid.NewGuid
-                NewGuid = "L" + Delta.name + Bee.ToString
-                Delta.UID = NewGuid
-            Next Delta
+            For Each expr In item.Derivation.ExpressionList
+                freshGuid = System.Guid.NewGuid
+                NewGuid = "D" + freshGuid.ToString
+                expr.GUID = NewGuid
+            Next expr
+            For Each localRef In item.LocalReferenceList
+                freshGuid = System.Guid.NewGuid
+                NewGuid = "L" + localRef.name + freshGuid.ToString
+                localRef.UID = NewGuid
+            Next localRef
         Next item
         For Each subA In pr_SubEntities
-            Bee = System.Guid.NewGuid
-            NewGuid = "E" + Bee.ToString
+            freshGuid = System.Guid.NewGuid
+            NewGuid = "E" + freshGuid.ToString
             subA.GUID = NewGuid
             ' The recursive call also assigns subA a fresh GUID of its own.
             subA.RegenerateUIDs()
@@ -437,10 +437,10 @@ Public Class KMEntity
     Public Sub RegenerateUIDsForImport()
         ' Give this entity a new GUID, and each of the attributes, and this
         ' entity's sub-entities
-        Dim Bee As System.Guid
-        Bee = System.Guid.NewGuid
+        Dim freshGuid As System.Guid
+        freshGuid = System.Guid.NewGuid
         Dim NewGuid As String
-        NewGuid = "E" + Bee.ToString
+        NewGuid = "E" + freshGuid.ToString
         Me.GUID = NewGuid
         Dim item As KMEntAttribute, subA As KMEntity
         ' Legacy code (like in PEF xml from PEDL export) may include toggle variables which
@@ -449,8 +449,8 @@ Public Class KMEntity
         Dim Aatt1 As KMEntAttribute, existingName As String, novelName As String
         Dim nameOk As Boolean, aval As Integer
         For Each item In Me.pr_Attributes
-            Bee = System.Guid.NewGuid
-            NewGuid = "A" + Bee.ToString
+            freshGuid = System.Guid.NewGuid
+            NewGuid = "A" + freshGuid.ToString
             item.GUID = NewGuid
             ' An attribute with an empty name takes the entity's name. The duplicate pass below
             ' then separates it from other attributes with that name.
@@ -550,8 +550,8 @@ Public Class KMEntity
                 option_setting = saveItemDescription.Substring(0, ind)
                 toggleval = option_setting.IndexOf("=")
                 If toggleval > -1 Then
-                    Bee = System.Guid.NewGuid
-                    NewGuid = "A" + Bee.ToString
+                    freshGuid = System.Guid.NewGuid
+                    NewGuid = "A" + freshGuid.ToString
                     option_string = item.Name & "-" & option_setting.Substring(0, toggleval)
                     ' option_string may already be in pr_Attributes (having been appended from a previous option)
                     Dim nameOK2 As Boolean
@@ -621,8 +621,8 @@ Public Class KMEntity
 
         ' Give all sub-entities new UIDs... and create new UIDs for attributes of those:
         For Each subA In pr_SubEntities
-            Bee = System.Guid.NewGuid
-            NewGuid = "E" + Bee.ToString
+            freshGuid = System.Guid.NewGuid
+            NewGuid = "E" + freshGuid.ToString
             subA.GUID = NewGuid
             subA.RegenerateUIDsForImport()
         Next
