@@ -446,7 +446,7 @@ Public Class KMEntity
         ' Legacy code (like in PEF xml from PEDL export) may include toggle variables which
         ' have no names (ie ""). Give them the parent entity name. This may be multiplied by
         ' adding"(1)" to the name if necessary.
-        Dim Aatt1 As KMEntAttribute, existingName As String, novelName As String
+        Dim otherAtt As KMEntAttribute, existingName As String, novelName As String
         Dim nameOk As Boolean, aval As Integer
         For Each item In Me.pr_Attributes
             freshGuid = System.Guid.NewGuid
@@ -466,12 +466,12 @@ Public Class KMEntity
             ' "(1)", so "Speed" becomes "Speed(1)".
             While nameOk = True
                 nameOk = False
-                For Each Aatt1 In Me.pr_Attributes
-                    If item.UID <> Aatt1.UID Then
-                        If Aatt1.Name = existingName Then
+                For Each otherAtt In Me.pr_Attributes
+                    If item.UID <> otherAtt.UID Then
+                        If otherAtt.Name = existingName Then
                             ' a duplicate name
                             If existingName.EndsWith(")") = False Then
-                                Aatt1.Name = existingName & "(1)"
+                                otherAtt.Name = existingName & "(1)"
                             Else
                                 ' Another attribute with this name and a name ending ")" has its
                                 ' trailing "(n)" counter raised, for one- to three-digit n. For
@@ -485,36 +485,36 @@ Public Class KMEntity
                                     If novelName.StartsWith("(") = False Then
                                         novelName = existingName.Substring(existingName.Length - 5, 5)
                                         If novelName.StartsWith("(") = False Then
-                                            Aatt1.Name = existingName & "(1)"
+                                            otherAtt.Name = existingName & "(1)"
                                         Else
                                             Try
                                                 aval = CType(novelName.Substring(1, 3), Integer)
-                                                Aatt1.Name = existingName.Substring(0, existingName.Length - 4) & (aval + 1) & ")"
+                                                otherAtt.Name = existingName.Substring(0, existingName.Length - 4) & (aval + 1) & ")"
                                             Catch ex As Exception
-                                                Aatt1.Name = existingName & "(1)"
+                                                otherAtt.Name = existingName & "(1)"
                                             End Try
                                         End If
                                     Else
                                         Try
                                             aval = CType(novelName.Substring(1, 2), Integer)
-                                            Aatt1.Name = existingName.Substring(0, existingName.Length - 3) & (aval + 1) & ")"
+                                            otherAtt.Name = existingName.Substring(0, existingName.Length - 3) & (aval + 1) & ")"
                                         Catch ex As Exception
-                                            Aatt1.Name = existingName & "(1)"
+                                            otherAtt.Name = existingName & "(1)"
                                         End Try
                                     End If
                                 Else
                                     Try
                                         aval = CType(novelName.Substring(1, 1), Integer)
-                                        Aatt1.Name = existingName.Substring(0, existingName.Length - 2) & (aval + 1) & ")"
+                                        otherAtt.Name = existingName.Substring(0, existingName.Length - 2) & (aval + 1) & ")"
                                     Catch ex As Exception
-                                        Aatt1.Name = existingName & "(1)"
+                                        otherAtt.Name = existingName & "(1)"
                                     End Try
                                 End If
                             End If
                             nameOk = True
                         End If
                     End If
-                Next Aatt1
+                Next otherAtt
             End While
         Next item
         ' Now expand toggles.
@@ -560,9 +560,9 @@ Public Class KMEntity
                     ' "(n)" counting as above applies, so a second "Mode-On" becomes "Mode-On(1)".
                     While nameOK2 = True
                         nameOK2 = False
-                        For Each Aatt1 In Me.pr_Attributes
-                            If item.UID <> Aatt1.UID Then
-                                If Aatt1.Name = option_string Then
+                        For Each otherAtt In Me.pr_Attributes
+                            If item.UID <> otherAtt.UID Then
+                                If otherAtt.Name = option_string Then
                                     ' a duplicate name
                                     If option_string.EndsWith(")") = False Then
                                         option_string = option_string & "(1)"
@@ -602,7 +602,7 @@ Public Class KMEntity
                                     nameOK2 = True
                                 End If
                             End If
-                        Next Aatt1
+                        Next otherAtt
                     End While
                     item.Description = ""
                     ' tc counts the originals handled so far. When item is not the last original,
