@@ -17,7 +17,7 @@ Public Class KMDraftItem
         MyBase.New(SourceNode, ParentList)
         pr_SourceNode.SelectSingleNode("ItemId").InnerText = Id
         HeadingLevel = Level
-        If CType(HeadingLevel, Integer) > 6 Then
+        If HeadingLevel > DraftItemHeadingLevel.H6 Then
             HeadingLevel = DraftItemHeadingLevel.H6
         End If
         _Owner = OwnerDraft
