@@ -8,9 +8,7 @@ Public Class PKMFunctions
     Public Shared Function GenerateGUID(ByVal Prefix As String) As String
         Dim aGUID As System.Guid
         aGUID = System.Guid.NewGuid
-        Dim sNewUid As String
-        sNewUid = Prefix & aGUID.ToString()
-        Return sNewUid
+        Return Prefix & aGUID.ToString()
     End Function
 
     Public Shared Function truncateDataDict(ByVal prop As String) As String
