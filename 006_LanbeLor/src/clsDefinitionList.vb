@@ -304,10 +304,7 @@ Public Class Vector_3D
     'Methods
     Public Function DotProd(ByVal V2 As Vector_3D) As Double
         ' For example, (1, 2, 3) dot (4, 5, 6) = 4 + 10 + 18 = 32.
-        Dim DP As Double = 0
-
-        DP = ((XLen * V2.pr_XLen) + (YLen * V2.pr_YLen) + (ZLen * V2.pr_ZLen))
-        Return DP
+        Return ((XLen * V2.pr_XLen) + (YLen * V2.pr_YLen) + (ZLen * V2.pr_ZLen))
     End Function
 
     Public Function CrossProd(ByVal V2 As Vector_3D) As Vector_3D
