@@ -40,8 +40,7 @@ Public Class KMComment
     End Sub
 
     Public Function Copy() As KMComment
-        Dim copCom As New KMComment(pr_SourceNode.CloneNode(True), Nothing)
-        Return copCom
+        Return New KMComment(pr_SourceNode.CloneNode(True), Nothing)
     End Function
 
     Public Overloads Overrides Function ToString() As String
