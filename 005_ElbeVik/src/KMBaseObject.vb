@@ -234,17 +234,16 @@ Public MustInherit Class KMBaseObject
     End Sub
 
     Public Sub AppendComment(ByVal commnt As KMComment, Optional ByVal Before As KMComment = Nothing)
-        Dim cmnt As KMComment = commnt
         If Before IsNot Nothing Then
             Dim tIndex As Int32 = Me.pr_Comments.Index(Before)
             If tIndex <= 0 Or tIndex > Me.pr_Comments.Length Then Throw New IndexOutOfRangeException("Value of Argument 'Before' is not a member of the comments of the referenced object")
             ' The passed comment's own node is inserted; a node already in this document is moved
             ' from its old parent, and one from another XmlDocument makes the insert throw.
-            Me.pr_SourceNode.SelectSingleNode("Comment-List").InsertBefore(cmnt.SourceNode, Before.SourceNode)
-            Me.pr_Comments.Insert(cmnt, tIndex)
+            Me.pr_SourceNode.SelectSingleNode("Comment-List").InsertBefore(commnt.SourceNode, Before.SourceNode)
+            Me.pr_Comments.Insert(commnt, tIndex)
         Else
-            Me.pr_SourceNode.SelectSingleNode("Comment-List").AppendChild(cmnt.SourceNode)
-            Me.pr_Comments.Add(cmnt)
+            Me.pr_SourceNode.SelectSingleNode("Comment-List").AppendChild(commnt.SourceNode)
+            Me.pr_Comments.Add(commnt)
         End If
     End Sub
 
