@@ -4,11 +4,11 @@ Public Class PKM
     Public savedVerticalSize As Double = -1
     Public savedEyeVectorX As Single
     Public savedEyeVectorY As Single
-    Public undoDxfPairsStack(20) As Object
-    Public undodxfEntityStack(20) As Object
-    Public undoDxfShapesStack(20) As Object
-    Public undoDxfBuffersStack(20) As Object
-    Public undoDxfBlocksStack(20) As Object
+    Public undoDxfPairsStack(UNDOSTACKLENGTH) As Object
+    Public undodxfEntityStack(UNDOSTACKLENGTH) As Object
+    Public undoDxfShapesStack(UNDOSTACKLENGTH) As Object
+    Public undoDxfBuffersStack(UNDOSTACKLENGTH) As Object
+    Public undoDxfBlocksStack(UNDOSTACKLENGTH) As Object
     Public Const UNDOSTACKLENGTH = 20
     Public undoDocumentStack(UNDOSTACKLENGTH) As XmlDocument
     Public undoSourceStack(UNDOSTACKLENGTH) As XmlElement
