@@ -36,7 +36,7 @@ Public Class dxfSpaceManager
                 ' The count is reset before newX is computed, so the new row begins at the
                 ' base X.
                 rowBlockCount = 0
-                currentY = nextRowY - 1
+                currentY = nextRowY - yMarginSpace
                 newX = currentX + (rowBlockCount * xMarginSpace)
                 newY = currentY
             End If
