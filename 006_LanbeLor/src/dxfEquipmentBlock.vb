@@ -112,7 +112,7 @@ Public Class dxfEquipmentBlock
                         tempY = rightPoint.pr_y
                         ' Adding 0.6 cancels rightConnectorXoffset, so the connection point lies
                         ' on the right edge.
-                        temConnectorPoint = New CartesianPoint(tempX + 0.6, tempY + 0.075)
+                        temConnectorPoint = New CartesianPoint(tempX - rightConnectorXoffset, tempY + 0.075)
                         tempConnector.pr_ConnectionPoint = temConnectorPoint
                         'increase the rightPoint y by the ConnectorsVerticalSpacing which is determined after the number of connectors on each side
                         rightPoint.pr_y = rightPoint.pr_y + ConnectorsVerticalSpacing
