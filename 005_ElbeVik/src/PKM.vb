@@ -574,9 +574,7 @@ Public Class PKM
     ''' </summary>
     Public Sub AppendProperty(ByVal PropertyName As String, ByVal PropertyValue As String, Optional ByVal Before As ElbeVik.KMProperty = Nothing)
         Dim node As Xml.XmlElement = pr_SourceDOC.CreateElement("Property")
-        Dim properNode As String = PropertyValue
-        properNode = parseStringForXML(properNode)
-        node.InnerXml = "<Name>" & parseStringForXML(PropertyName) & "</Name>" & "<Value>" & properNode & "</Value>"
+        node.InnerXml = "<Name>" & parseStringForXML(PropertyName) & "</Name>" & "<Value>" & parseStringForXML(PropertyValue) & "</Value>"
         Dim Index As Integer
         If Not Before Is Nothing Then
             Index = pr_Properties.Index(Before)
