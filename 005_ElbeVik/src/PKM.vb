@@ -272,13 +272,13 @@ Public Class PKM
     ''' entity. Example: for attribute UID u under Root\Pump, it returns ".\Root\Pump".
     ''' </summary>
     Shared Function BuildEntityPathFromSourceUID(ByVal StartEnt As Xml.XmlElement, ByVal sUID As String, ByVal retString As String) As String
-        If StartEnt.GetAttribute("UID").ToString = sUID Then
+        If StartEnt.GetAttribute("UID") = sUID Then
             ' The name is read from the first child, which is Ent-Name in nodes built by
             ' CreateEntityNode.
             Return retString & StartEnt.FirstChild.InnerText
         Else
             For Each ent As Xml.XmlElement In StartEnt.SelectNodes("Attribute-List/Ent-Attribute")
-                If ent.GetAttribute("UID").ToString = sUID Then
+                If ent.GetAttribute("UID") = sUID Then
                     Return retString & StartEnt.FirstChild.InnerText
                 End If
             Next
