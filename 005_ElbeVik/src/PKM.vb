@@ -869,13 +869,10 @@ Public Class PKM
         Return retNode
     End Function
     Friend Shared Function CreateHandleNode(ByVal SourceNode As Xml.XmlElement) As Xml.XmlElement
-        Dim retNode As Xml.XmlElement
         Dim tdoc As Xml.XmlDocument
         tdoc = SourceNode.OwnerDocument
 
-        retNode = tdoc.CreateElement("Handle")
-
-        Return retNode
+        Return tdoc.CreateElement("Handle")
     End Function
     Friend Shared Function CreateAttributeNode(ByVal Paste As Boolean, ByVal SourceNode As Xml.XmlElement, ByVal InnerXml As String, ByVal UID As String) As Xml.XmlElement
         Dim retNode As Xml.XmlElement
@@ -969,15 +966,12 @@ Public Class PKM
     Public Shared Function CreateEntityNodeForimport(ByVal SourceNode As Xml.XmlElement, ByVal InnerXml As String) As Xml.XmlElement
         Dim retNode As Xml.XmlElement
         Dim tdoc As Xml.XmlDocument
-        Dim subnode As Xml.XmlElement
         tdoc = SourceNode.OwnerDocument
 
         retNode = tdoc.CreateElement("dummy")
         retNode.InnerXml = InnerXml
 
-        subnode = retNode.SelectSingleNode("/KM-Entity")
-
-        Return subnode
+        Return retNode.SelectSingleNode("/KM-Entity")
     End Function
 
     ''' <summary>
