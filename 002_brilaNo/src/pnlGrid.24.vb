@@ -464,23 +464,19 @@ Partial Public Class pnlGrid
             Dim eAttr As KMEntAttribute
             For Each eAttr In ent.AttributeList
                 If eAttr.Name.ToUpper = attrName.ToUpper() Then
-                    Dim rtnValue As String = eAttr.Value
-
-                    Return rtnValue
+                    Return eAttr.Value
                 End If
             Next
             Dim lrAttr As KMReference
 
             For Each lrAttr In attr.LocalReferenceList
                 If lrAttr.name.ToUpper = attrName.ToUpper() Then
-                    Dim rtnValue As String = lrAttr.DirectSourceAttribute.Value
-                    Return rtnValue
+                    Return lrAttr.DirectSourceAttribute.Value
                 End If
             Next
             For Each lrAttr In pkmModel.GlobalReferenceList
                 If lrAttr.name.ToUpper = attrName.ToUpper() Then
-                    Dim rtnValue As String = lrAttr.DirectSourceAttribute.Value
-                    Return rtnValue
+                    Return lrAttr.DirectSourceAttribute.Value
                 End If
             Next
         Catch ex As Exception
