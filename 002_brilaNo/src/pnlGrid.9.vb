@@ -83,8 +83,7 @@ Partial Public Class pnlGrid
 			Marshal.SizeOf(psfi), &H110)
 
 		'can get large or small icons
-		Dim fileIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(psfi.hIcon)
-		Return fileIcon
+		Return System.Drawing.Icon.FromHandle(psfi.hIcon)
 
 	End Function
 
