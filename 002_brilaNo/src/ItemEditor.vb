@@ -512,9 +512,9 @@ Public Class ItemEditor
             'Save Value is fixed option setting
             eItem.ValueEdit = Not Me.cbxValueFixed.Checked
 
-            ' RuleEdit is written only when AppType's numeric value exceeds 1. Otherwise the
+            ' RuleEdit is written only when AppType comes after brilaNo. Otherwise the
             ' item's rule flag is left unchanged.
-            If frmPKMMain.AppType > 1 Then
+            If frmPKMMain.AppType > ApplicationType.brilaNo Then
                 eItem.RuleEdit = Not Me.cbxRulesFixed.Checked
             End If
 
