@@ -399,7 +399,7 @@ Public Class ValueView
         ' Recalculation runs only for these application types. The steps run in this order: domain
         ' values, propagation, globals, locals, the rules panel, and the 3D display for
         ' episTreeDesign.
-        If frmPKMMain.AppType > 1 AndAlso frmPKMMain.AppType <> ApplicationType.evmeTra Then
+        If frmPKMMain.AppType > ApplicationType.brilaNo AndAlso frmPKMMain.AppType <> ApplicationType.evmeTra Then
             ' An attribute named "EmbededAttribute" is first recalculated within its parent
             ' object.
             If tAttr.Name.Equals("EmbededAttribute") Then
