@@ -199,12 +199,12 @@ Partial Public Class pnlGrid
                                 frmAtt.UpdateAttributeValues()
                             End If
 
-                            highlightLocalandGlobalVariables(CInt(flexGrid.Row), strEnteredText)
+                            highlightLocalandGlobalVariables(flexGrid.Row, strEnteredText)
 
                             Me.Focus()
                         End If
 
-                        flexGrid.Select(CInt(flexGrid.Row), 0)
+                        flexGrid.Select(flexGrid.Row, 0)
 
                     ElseIf flexGrid.Col = 2 Then 'Active column
 
@@ -261,11 +261,11 @@ Partial Public Class pnlGrid
                         Exit Sub
                     End If
 
-                    Dim rfile As KMReferenceFile = frmPKMMain.CurrentRefFileList.Item(CInt(flexGrid.Row))
+                    Dim rfile As KMReferenceFile = frmPKMMain.CurrentRefFileList.Item(flexGrid.Row)
                     ' Column 5 is the group checkbox; for it, strEnteredText keeps the text read
                     ' at the start.
                     If flexGrid.Col < 5 Then ' no need to call GetData if only manipulating the checkbox column
-                        strEnteredText = CType(flexGrid.GetData(CInt(flexGrid.Row), CInt(flexGrid.Col)), String)
+                        strEnteredText = CType(flexGrid.GetData(flexGrid.Row, flexGrid.Col), String)
                     End If
                     Select Case flexGrid.Col
                         Case 1
@@ -302,10 +302,10 @@ Partial Public Class pnlGrid
                     End If
 
                     Dim lstLocals As KMReferenceList = frmPKMMain.CurrentAttribute.LocalReferenceList
-                    Dim lv As KMReference = lstLocals.Item(CInt(flexGrid.Row))
+                    Dim lv As KMReference = lstLocals.Item(flexGrid.Row)
                     ' Columns 5 and 6 keep the text read at the start from the current cell.
                     If flexGrid.Col < 5 Then
-                        strEnteredText = CType(flexGrid.GetData(CInt(flexGrid.Row), CInt(flexGrid.Col)), String)
+                        strEnteredText = CType(flexGrid.GetData(flexGrid.Row, flexGrid.Col), String)
                     End If
                     Select Case flexGrid.Col
                         Case 1
@@ -458,7 +458,7 @@ Partial Public Class pnlGrid
 
                             ' Column 2 holds an attribute name, matched case-insensitively against
                             ' the source entity's attributes.
-                            Dim srcAttributeUID As String = CType(flexGrid.GetData(CInt(flexGrid.Row), 2), String)
+                            Dim srcAttributeUID As String = CType(flexGrid.GetData(flexGrid.Row, 2), String)
                             If srcAttributeUID = "" Then Exit Sub
                             Dim selectedLocal As New KMLocalVar(lv, tMainForm)
                             Dim selPKM As ElbeVik.PKM = selectedLocal.SourcePKM
@@ -892,7 +892,7 @@ Partial Public Class pnlGrid
                             ' as sourceArg for the selected KMGlobalVar
                             If tMainForm.inDisplayPKMDataFlag Then Exit Sub
 
-                            Dim srcAttributeUID As String = CType(flexGrid.GetData(CInt(flexGrid.Row), 2), String)
+                            Dim srcAttributeUID As String = CType(flexGrid.GetData(flexGrid.Row, 2), String)
                             If srcAttributeUID = "" Then Exit Sub
                             Dim selectedGlobal As New KMGlobalVar(gv, tMainForm)
                             Dim selPKM As ElbeVik.PKM = selectedGlobal.SourcePKM
