@@ -2343,7 +2343,7 @@ Module GUIModules
                 ' Place on clipboard by involving data object copy
 
                 ObjData = New DataObject
-                ObjData.SetData(CStr(DataFormats.Text), False, CObj(EditSeg))
+                ObjData.SetData(DataFormats.Text, False, EditSeg)
                 System.Windows.Forms.Clipboard.SetDataObject(ObjData)
                 Return Nothing
             End If
@@ -2406,8 +2406,8 @@ Module GUIModules
             styleString = styleString + "EndFragment:" + Format(105 + s + h6, "0000000000") + vbCrLf
             sbuffer = styleString + sHTML + HTMLStr2
             ObjData = New DataObject
-            ObjData.SetData(CStr(DataFormats.Text), False, CObj(TextStr))
-            ObjData.SetData(CStr(DataFormats.Html), False, CObj(sbuffer))
+            ObjData.SetData(DataFormats.Text, False, TextStr)
+            ObjData.SetData(DataFormats.Html, False, sbuffer)
             Return ObjData
         Catch ex As Exception
             MsgBox("NewDataObject.2:" & vbCrLf & ex.ToString())
@@ -2644,11 +2644,11 @@ Module GUIModules
             ' format holding uText. With no Html format they never take the XML path on paste.
             ' GetFromDataObject tests Text before Comment, so it reads the uText string.
             If CurCopItemType = "KMCommentGrid" Then
-                ObjData.SetData("Comment", CObj(namestr))
-                ObjData.SetData(CStr(DataFormats.Text), CObj(sTextHTML))
+                ObjData.SetData("Comment", namestr)
+                ObjData.SetData(DataFormats.Text, sTextHTML)
             Else
-                ObjData.SetData(CStr(DataFormats.Text), False, CObj(namestr))
-                ObjData.SetData(CStr(DataFormats.Html), False, CObj(FileData))
+                ObjData.SetData(DataFormats.Text, False, namestr)
+                ObjData.SetData(DataFormats.Html, False, FileData)
             End If
 
             Return ObjData
