@@ -399,7 +399,7 @@ NextCtlI:
             If ctlText.Length > 0 Then
                 GetControlText = ctlText
             Else
-                GetControlText = CStr(objCtl.Text)
+                GetControlText = objCtl.Text
             End If
             GetControlText = frmSearch.DoReplace(GetControlText, "<insert_productname>", productText)
 
