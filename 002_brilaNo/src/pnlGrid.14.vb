@@ -12,7 +12,7 @@ Partial Public Class pnlGrid
     Public Sub DisplayGridRow(ByVal RowNum As Integer)
         Select Case Me.tKMGT
             Case KMGridType.KMAttGrid
-                Dim Att As KMEntAttribute = CType(Me.CurrentAttList.Item(RowNum), KMEntAttribute)
+                Dim Att As KMEntAttribute = Me.CurrentAttList.Item(RowNum)
                 flexGrid.SetData(RowNum, 1, Att.Name, True)
                 flexGrid.SetData(RowNum, 2, Att.Value, True)
                 flexGrid.SetData(RowNum, 3, Att.Description, True)
@@ -28,7 +28,7 @@ Partial Public Class pnlGrid
                 ' The list is refreshed before indexing. The grid row number is used directly as
                 ' the list index.
                 frmPKMMain.setCurrentRefFileList()
-                Dim RF As KMReferenceFile = CType(frmPKMMain.CurrentRefFileList.Item(RowNum), KMReferenceFile)
+                Dim RF As KMReferenceFile = frmPKMMain.CurrentRefFileList.Item(RowNum)
                 flexGrid.SetData(RowNum, 1, RF.FileAlias, True)
                 ' A failure reading FileName leaves that cell as it was, and the notes and path
                 ' are still written.
@@ -43,7 +43,7 @@ Partial Public Class pnlGrid
                 Exit Select
             Case KMGridType.KMGlobalGrid
                 Dim GRef As KMReferenceList = frmPKMMain.CurrentPKM.GlobalReferenceList
-                Dim RE As KMReference = CType(GRef.Item(RowNum), KMReference)
+                Dim RE As KMReference = GRef.Item(RowNum)
                 ' Column 0 shows the row number. The name and value come from
                 ' DirectSourceAttribute when it is set, and otherwise from the wrapper and
                 ' EmbeddedValue.
@@ -67,7 +67,7 @@ Partial Public Class pnlGrid
             Case KMGridType.KMLocalGrid
                 ' Local rows follow the same layout as global rows, indexed into
                 ' CurrentReferenceList.
-                Dim Re As KMReference = CType(frmPKMMain.CurrentReferenceList.Item(RowNum), KMReference)
+                Dim Re As KMReference = frmPKMMain.CurrentReferenceList.Item(RowNum)
                 flexGrid.SetData(RowNum, 0, RowNum, True)
                 flexGrid.SetData(RowNum, 1, Re.name, True)
                 Dim KMLV As New KMLocalVar(Re, Me.tMainForm)

@@ -786,7 +786,7 @@ Partial Public Class pnlGrid
 
                     Dim glist As KMReferenceList = frmPKMMain.CurrentPKM.GlobalReferenceList
                     ' Grid row n is global list item n.
-                    Dim gv As KMReference = CType(glist.Item(flexGrid.Row), KMReference)
+                    Dim gv As KMReference = glist.Item(flexGrid.Row)
                     Select Case flexGrid.Col
                         Case 1
                             ' concat "G" preceding user given name for global references

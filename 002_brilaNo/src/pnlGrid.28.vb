@@ -127,7 +127,7 @@ Partial Public Class pnlGrid
                         ' Rows outside 1..Length exit without marking the model modified and
                         ' without restoring the undocked form view.
                         If droppedRow < 1 Or droppedRow > frmPKMMain.CurrentEntity.AttributeList.Length Then Exit Sub
-                        currAttribute = CType(frmPKMMain.CurrentEntity.AttributeList(droppedRow), KMEntAttribute)
+                        currAttribute = frmPKMMain.CurrentEntity.AttributeList(droppedRow)
 
                         If Not currAttribute Is Nothing Then
                             'First check to see whether this reference already exists
