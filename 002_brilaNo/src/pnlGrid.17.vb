@@ -385,7 +385,7 @@ Partial Public Class pnlGrid
                                         Dim messageText2 As String = TextCust.GetMessageText("pnlGrid.flexGrid_AfterEdit.1b")
                                         Dim messageText3 As String = TextCust.GetMessageText("MessageHeader")
 
-                                        MsgBox(CStr(messageText1 & strEnteredText & messageText2), MsgBoxStyle.OkOnly, CStr(messageText3))
+                                        MsgBox(messageText1 & strEnteredText & messageText2, MsgBoxStyle.OkOnly, messageText3)
                                         tMainForm.frmTopOn()
                                         Dim maxLocalIndex As Integer = 1
                                         Dim vEntered2 As KMReference
@@ -824,7 +824,7 @@ Partial Public Class pnlGrid
                                         Dim messageText1 As String = TextCust.GetMessageText("pnlGrid.flexGrid_AfterEdit.1a")
                                         Dim messageText2 As String = TextCust.GetMessageText("pnlGrid.flexGrid_AfterEdit.2b")
                                         Dim messageText3 As String = TextCust.GetMessageText("MessageHeader")
-                                        MsgBox(CStr(messageText1 & strEnteredText & messageText2), MsgBoxStyle.OkOnly, CStr(messageText3))
+                                        MsgBox(messageText1 & strEnteredText & messageText2, MsgBoxStyle.OkOnly, messageText3)
                                         tMainForm.frmTopOn()
                                         Dim maxGlobalIndex As Integer = 1
                                         Dim glVar As KMReference
@@ -1189,7 +1189,7 @@ Partial Public Class pnlGrid
             tMainForm.frmTopOff()
             Dim messageText1 As String = TextCust.GetMessageText("pnlGrid.flexGrid_AfterEdit.3")
             Dim messageText2 As String = TextCust.GetMessageText("MessageHeader")
-            MsgBox(CStr(messageText1 & ue.Message), MsgBoxStyle.OkOnly, CStr(messageText2))
+            MsgBox(messageText1 & ue.Message, MsgBoxStyle.OkOnly, messageText2)
             tMainForm.frmTopOn()
         End Try
     End Sub
