@@ -355,7 +355,7 @@ NextCtlI:
             If msgText.Length > 0 Then
                 GetMessageText = msgText
             Else
-                GetMessageText = CStr(objMsg.MessageText)
+                GetMessageText = objMsg.MessageText
             End If
 
             GetMessageText = frmSearch.DoReplace(GetMessageText, "<insert_productname>", productText)
