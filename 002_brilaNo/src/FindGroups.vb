@@ -278,7 +278,7 @@ Public Class FindGroups
                     ' After these two assignments, currentGroup holds the value it had before
                     ' them.
                     frmPKMMain.CurrentPKM.deleteGroup(selectedGroup)
-                    Dim currentGroupB As String = CStr(frmPKMMain.CurrentPKM.currentGroup)
+                    Dim currentGroupB As String = frmPKMMain.CurrentPKM.currentGroup
                     frmPKMMain.CurrentPKM.currentGroup = selectedGroup
                     frmPKMMain.CurrentPKM.currentGroup = currentGroupB
                     ' The list box is not updated by deleteGroup, so a count of 1 means the only
@@ -366,7 +366,7 @@ Public Class FindGroups
                     Exit Sub
                 End If
                 frmPKMMain.CurrentPKM.deleteGroup(selectedGroup)
-                Dim currentGroupB As String = CStr(frmPKMMain.CurrentPKM.currentGroup)
+                Dim currentGroupB As String = frmPKMMain.CurrentPKM.currentGroup
                 frmPKMMain.CurrentPKM.currentGroup = selectedGroup
                 frmPKMMain.CurrentPKM.currentGroup = currentGroupB
                 If LBFindVars.Items.Count = 1 Then
