@@ -237,7 +237,6 @@ Partial Public Class frmPKMMain
             ' Filter is reassigned here on every call, so the dxf and graphics entries appended
             ' below do not accumulate across opens.
             OpenFileDialog1.Filter = "episTree files (*.kmm)|*.kmm|episTree bundle files (*.kmb)|*.kmb"
-            'issue 1811
             If AppType = ApplicationType.brilaNoDesign OrElse AppType = ApplicationType.brilaNoDrawing Then
                 OpenFileDialog1.Filter &= "|AutoCad dxf files (*.dxf)|*.dxf"
                 OpenFileDialog1.Filter &= "|Graphics files(*.jpg, *.gif, *.bmp, *.png, *.tif)|*.jpg;*.gif; *.bmp; *.png; *.tif"
