@@ -135,7 +135,6 @@ Partial Public Class frmPKMMain
         ' Does not refresh DERIVATION, COMMENTS or REFFILE
         If CurrentPKM Is Nothing Then Exit Sub
         inRefresh = True
-        'bug 76 02 25
         saveNodePosition()
 
         displayDataView()
@@ -155,7 +154,6 @@ Partial Public Class frmPKMMain
     End Sub
 
     Private Sub TabControl1_resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.Resize
-        'bug 38
         Dim tst As String
         tst = "test"
     End Sub
@@ -189,7 +187,6 @@ Partial Public Class frmPKMMain
             Exit Sub
         End If
     End Sub
-    'end bug 38
     Public Sub resizeMainForm()
         UpdateFormHeaders(KMGridType.NoGrid)
         Dim oldtop2, oldtop4, newHeight, rightLowerHeight As Integer
@@ -203,8 +200,7 @@ Partial Public Class frmPKMMain
         rightMidHeight = Me.pnlTopRightMid.Height
         rightUpperHeight = Me.pnlTopRightUpper.Height
         ' forget minimized windows
-        'BUG 58
-        'BUG 191 resize is too slow need tp save the current state for both left and right.... routine is executing twice
+        'resize is too slow need tp save the current state for both left and right.... routine is executing twice
         If Me.WindowState <> FormWindowState.Minimized Then
             If rightLowerHeight > 0 And rightUpperHeight > 0 Then
                 bhPct = 90
@@ -213,12 +209,11 @@ Partial Public Class frmPKMMain
             Else
                 bhPct = 60
             End If
-            'bug 196 first resize routine get stuck? Also right side flexgrids are not loaded
+            'first resize routine get stuck? Also right side flexgrids are not loaded
             ResizePanels(Me.pnlBottom, False)
             ResizePanels(Me.pnlRight, False) 'public only default
         End If
         SetPanelWidthsRight()
-        'bug 129 76 03 11
         If isGlobalBoxChecked Then
             If CurrentTreeDV.Nodes.Count <> 0 Then
                 ' inResize is set only for the EnsureVisible call so code reading it can tell a
@@ -298,8 +293,8 @@ Partial Public Class frmPKMMain
                 Me.SplitterGlobals.SplitPosition = Me.TabControl1.Size.Height
             End If
         End If
-        'bug 65 fix right nside panels
-        ' bug 65 - save bigHoriz splitter mand modPct when UI loaded
+        'fix right nside panels
+        ' save bigHoriz splitter mand modPct when UI loaded
         oldtop2 = Me.Splitter2.Top
         oldtop4 = Me.Splitter4.Top
 
@@ -309,7 +304,7 @@ Partial Public Class frmPKMMain
         rightMidHeight = Me.pnlTopRightMid.Height
         rightUpperHeight = Me.pnlTopRightUpper.Height
 
-        'Bug 196 resize too slow and my code was working, order or sequence was out.
+        'resize too slow and my code was working, order or sequence was out.
         'if bottom panel gets too small and holds any content
         'expand to 20% of panel height
         If Me.pnlBottom.Height < (Me.pnlMain.Height) * 0.2 AndAlso
@@ -321,7 +316,7 @@ Partial Public Class frmPKMMain
             Me.pnlBottom.Height = Me.pnlMain.Height * 0.2
         End If
 
-        'BUG 191 resize is too slow need tp save the current state for both left and right.... routine is executing twice
+        'resize is too slow need tp save the current state for both left and right.... routine is executing twice
         If rightLowerHeight > 0 And rightUpperHeight > 0 Then
             bhPct = 90
         ElseIf rightLowerHeight = 0 And rightUpperHeight = 0 Then
@@ -410,7 +405,6 @@ Partial Public Class frmPKMMain
 #Region " Menu Handlers"
 #Region " Help"
     Private Sub MMHelpIndex_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MMHelpIndex.Click
-        'BUG 59 02 20
         Try
             ' Failures such as a missing help file are ignored.
             Process.Start(AppDomain.CurrentDomain.BaseDirectory & "episTree.chm")
@@ -518,7 +512,6 @@ Partial Public Class frmPKMMain
     Private Sub MMAlertManager_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MMAlertManager.Click
         If CurrentPKM Is Nothing Then Exit Sub
         If formAlertManager Is Nothing Then
-            'bug 50 02 20
             Dim ff As Object = New frmFloat(Me, KMGridType.NoGrid_AlertManager)
             formAlertManager.isDocked = False
             With ff
@@ -585,7 +578,7 @@ Partial Public Class frmPKMMain
         Dim ContentBottomLeft As String = userProp.pnlBottomLeftContents
         Dim ContentBottomMid As String = userProp.pnlBottomMidContents
         Dim ContentBottomRight As String = userProp.pnlBottomRightContents
-        'bug 73 start from bottom
+        'start from bottom
         If StartOnBottom Then
             ' The first empty slot wins: bottom left, mid, right, then top right upper, mid,
             ' lower. Without StartOnBottom the top-right slots are tried first.
@@ -618,7 +611,6 @@ Partial Public Class frmPKMMain
             ElseIf ContentBottomRight = "" Then
                 ContentBottomRight = frm
             Else
-                'bug 59 j 02 20
 jmpfull:
                 ' When all six slots are taken, the form opens floating instead and the saved
                 ' layout is left unchanged. A name not listed here does nothing.

@@ -622,7 +622,7 @@ Partial Public Class frmPKMMain
 
         childAttributeList = ParentEntity.AttributeList
         For Each childAttribute In childAttributeList
-            'Bug#2717 Change drives to update Bug fix
+            'Change drives to update
             refFiles = childAttribute.ReferenceFileList
             For Each refFile In refFiles
                 refFile.Path = frmSearch.DoReplace(refFile.Path, oldDriveID, newDriveID)
