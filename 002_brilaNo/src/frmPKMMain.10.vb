@@ -154,8 +154,6 @@ Partial Public Class frmPKMMain
     End Sub
 
     Private Sub TabControl1_resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.Resize
-        Dim tst As String
-        tst = "test"
     End Sub
 
     Private Sub frmPKMMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
