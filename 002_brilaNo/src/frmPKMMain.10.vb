@@ -245,15 +245,15 @@ Partial Public Class frmPKMMain
         ' Positions are kept as fractions of pnlRight's height so they can be scaled later. For
         ' example, Splitter2 at 200 in a 600-pixel pnlRight gives ratio1 0.333, and it comes back
         ' at 300 when pnlRight is 900.
-        ratio1 = CType(Splitter2.SplitPosition / pnlRight.Height, Double)
-        ratio2 = CType(Splitter4.SplitPosition / pnlRight.Height, Double)
+        ratio1 = Splitter2.SplitPosition / pnlRight.Height
+        ratio2 = Splitter4.SplitPosition / pnlRight.Height
     End Sub
 
     Private Sub Splitter4Moved(ByVal sender As System.Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles Splitter4.SplitterMoved
         If bigHorisontalSplitterMoved Then Return
         internalSplitterMoved = True
-        ratio1 = CType(Splitter2.SplitPosition / pnlRight.Height, Double)
-        ratio2 = CType(Splitter4.SplitPosition / pnlRight.Height, Double)
+        ratio1 = Splitter2.SplitPosition / pnlRight.Height
+        ratio2 = Splitter4.SplitPosition / pnlRight.Height
 
     End Sub
 
@@ -449,7 +449,7 @@ Partial Public Class frmPKMMain
         For Each n In node.Nodes
 
             Dim res As TreeNode = findNodeByTag(n, tag)
-            If Not res Is Nothing Then Return CType(res, TreeNode)
+            If Not res Is Nothing Then Return res
         Next
 
         Return Nothing 'not found
