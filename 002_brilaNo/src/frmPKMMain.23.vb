@@ -37,7 +37,7 @@ Partial Public Class frmPKMMain
                 Dim varTypeKMReference As ElbeVik.KMReference
                 Dim varTypeKMRNode As TreeNode
 
-                Dim varRefType As Type = CType(VarNTag.kmObject, Object).GetType
+                Dim varRefType As Type = VarNTag.kmObject.GetType
 
                 ' VB's And binds tighter than Or, so this reads as A Or (B And C): either a
                 ' KMReference node or the "Global Variables" header node.
@@ -197,7 +197,7 @@ Partial Public Class frmPKMMain
 
             Dim varTypeKMRefrence As ElbeVik.KMReference
 
-            Dim varRefType As Type = CType(varVarRefNTag.kmObject, Object).GetType
+            Dim varRefType As Type = varVarRefNTag.kmObject.GetType
             ' AndAlso keeps the KMReference cast from running on other tag types. Only UIDs
             ' starting with "L" count as local references.
             Dim varLocalRef As Boolean = varRefType.Name = "KMReference" AndAlso CType(varVarRefNTag.kmObject, ElbeVik.KMReference).UID.StartsWith("L")

@@ -39,7 +39,7 @@ Partial Public Class frmPKMMain
             Exit Sub
         End Try
 
-        sType = CType(ctl, Object).GetType.ToString
+        sType = ctl.GetType.ToString
 
         frmRectDisplay.Hide()
 
