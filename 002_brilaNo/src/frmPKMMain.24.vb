@@ -264,7 +264,7 @@ Partial Public Class frmPKMMain
                     Else
                         CurrentEntity = CurrentPKM.RootEntity
                         Dim tentity As KMEntity = CurrentPKM.RootEntity
-                        Dim tss As System.Windows.Forms.TreeNode = GUIModules.FindTNodeFromEntity(CType(CurrentTree.Nodes(0), System.Windows.Forms.TreeNode), tentity)
+                        Dim tss As System.Windows.Forms.TreeNode = GUIModules.FindTNodeFromEntity(CurrentTree.Nodes(0), tentity)
                         TreeViewDataView.SelectedNode = tss
                         reDisplayDV = True
 
