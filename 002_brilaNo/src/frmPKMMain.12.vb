@@ -51,7 +51,7 @@ Partial Public Class frmPKMMain
         Catch ex As Exception
             MainForm.frmTopOff()
             Dim DialogTitle As String = TextCust.GetMessageText("MessageHeader")
-            MsgBox("File " & fileToOpen & " not found.", 48, DialogTitle)
+            MsgBox("File " & fileToOpen & " not found.", MsgBoxStyle.Exclamation, DialogTitle)
             MainForm.frmTopOn()
         End Try
     End Sub
@@ -74,7 +74,7 @@ Partial Public Class frmPKMMain
         Catch ex As Exception
             MainForm.frmTopOff()
             Dim DialogTitle As String = TextCust.GetMessageText("MessageHeader")
-            MsgBox("File " & fileToOpen & " not found.", 48, DialogTitle)
+            MsgBox("File " & fileToOpen & " not found.", MsgBoxStyle.Exclamation, DialogTitle)
             MainForm.frmTopOn()
         End Try
     End Sub
@@ -97,7 +97,7 @@ Partial Public Class frmPKMMain
         Catch ex As Exception
             MainForm.frmTopOff()
             Dim DialogTitle As String = TextCust.GetMessageText("MessageHeader")
-            MsgBox("File " & fileToOpen & " not found.", 48, DialogTitle)
+            MsgBox("File " & fileToOpen & " not found.", MsgBoxStyle.Exclamation, DialogTitle)
             MainForm.frmTopOn()
         End Try
     End Sub
@@ -431,7 +431,7 @@ Partial Public Class frmPKMMain
             myNode.Parent.Nodes.Remove(myNode)
             Return True
         Else
-            MsgBox(tAtt.Name & " is a system defined attribute and cannot be deleted.", 48, Nothing)
+            MsgBox(tAtt.Name & " is a system defined attribute and cannot be deleted.", MsgBoxStyle.Exclamation, Nothing)
             Return False
         End If
 
@@ -447,7 +447,7 @@ Partial Public Class frmPKMMain
             myNode.Parent.Nodes.Remove(myNode)
             Return True
         Else
-            MsgBox(tEnt.Name & " is a component in system defined entity and cannot be deleted.", 48, Nothing)
+            MsgBox(tEnt.Name & " is a component in system defined entity and cannot be deleted.", MsgBoxStyle.Exclamation, Nothing)
             Return False
         End If
     End Function

@@ -719,7 +719,7 @@ Partial Public Class frmPKMMain
             frmTopOff()
             Dim HEADER As String
             HEADER = TextCust.GetMessageText("MessageHeader")
-            MsgBox(ex.Message, 0, HEADER)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, HEADER)
             frmTopOn()
         End Try
 
