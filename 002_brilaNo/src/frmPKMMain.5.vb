@@ -56,7 +56,7 @@ Partial Public Class frmPKMMain
             ' Docks the browser window beside this form with the same top and height, filling the
             ' rest of the primary working area less 3 pixels. For example, a working area 1920
             ' wide and a form 1200 wide give a browser 717 wide, starting at Right + 1.
-            SetWindowPos(ViewBrowser, 0, Me.Right + 1, Me.Top, Screen.PrimaryScreen.WorkingArea.Width - Me.Width - 3, Me.Height, SWP_SHOWWINDOW)
+            SetWindowPos(ViewBrowser, HWND_TOP, Me.Right + 1, Me.Top, Screen.PrimaryScreen.WorkingArea.Width - Me.Width - 3, Me.Height, SWP_SHOWWINDOW)
             ' Gives focus back to the main window after the browser window is moved.
             Me.Activate()
         End If
