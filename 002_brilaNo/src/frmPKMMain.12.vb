@@ -110,11 +110,11 @@ Partial Public Class frmPKMMain
         Dim taskWidth As Integer
         ' The branches are exclusive. A visible task pane is held to at least 100 px, and the
         ' other cases are checked only when that minimum is already met.
-        If pnlTaskPane.Visible AndAlso pnlTaskPane.Width < 100 Then
-            taskWidth = 100
+        If pnlTaskPane.Visible AndAlso pnlTaskPane.Width < MIN_WIDTH_GS Then
+            taskWidth = MIN_WIDTH_GS
             pnlTaskPane.Width = taskWidth
-        ElseIf pnlRight.Width < 0 AndAlso pnlRight.Visible Then
-            taskWidth = (pnlBase.Width - pnlPKM.Width - 0 - splTopVertical.Width - splTaskPane.Width)
+        ElseIf pnlRight.Width < MIN_WIDTH_RT_PNL AndAlso pnlRight.Visible Then
+            taskWidth = (pnlBase.Width - pnlPKM.Width - MIN_WIDTH_RT_PNL - splTopVertical.Width - splTaskPane.Width)
             pnlTaskPane.Width = taskWidth
         ElseIf Not pnlRight.Visible Then
             ' With the right panel hidden, the splitter moves to pnlPKM's right edge and pnlPKM
@@ -150,12 +150,12 @@ Partial Public Class frmPKMMain
     End Sub
     Friend Sub SetPanelWidthsRight()
         ' The 100 px minimum includes the splitter. With a 3 px splitter, pnlPKM becomes 97 px.
-        If pnlPKM.Width < 100 Then
-            pnlPKM.Width = 100 - splTopVertical.Width
+        If pnlPKM.Width < MIN_WIDTH_TREE Then
+            pnlPKM.Width = MIN_WIDTH_TREE - splTopVertical.Width
         End If
-        If pnlRight.Width < 0 AndAlso pnlRight.Visible Then
-            pnlRight.Width = 0
-            pnlPKM.Width = (pnlMain.Width - 0 - splTopVertical.Width)
+        If pnlRight.Width < MIN_WIDTH_RT_PNL AndAlso pnlRight.Visible Then
+            pnlRight.Width = MIN_WIDTH_RT_PNL
+            pnlPKM.Width = (pnlMain.Width - MIN_WIDTH_RT_PNL - splTopVertical.Width)
         End If
         ' The left-side rules and the saved splitter position are always applied after the right
         ' side is adjusted.
