@@ -111,14 +111,14 @@ Partial Public Class frmPKMMain
 
                     ' The list is read 1-based: index Length is the last entry. The new entry is
                     ' read back at varNodeIndex, right after the selected one.
-                    If varNodeIndex < CType(CurrentPKM.GlobalReferenceList, ElbeVik.KMList).Length + 1 And varRefType.Name = "KMReference" Then
+                    If varNodeIndex < CurrentPKM.GlobalReferenceList.Length + 1 And varRefType.Name = "KMReference" Then
                         Dim varTempKMRef As KMReference = CurrentPKM.GlobalReferenceList(varNodeIndex)
                         Call CurrentPKM.AppendGlobalReference(varInputUID, "", True, varTempKMRef)
                         varTypeKMReference = CurrentPKM.GlobalReferenceList(varNodeIndex)
                     Else
                         Call CurrentPKM.AppendGlobalReference(varInputUID, "", True, Nothing)
 
-                        varTypeKMReference = CurrentPKM.GlobalReferenceList(CType(CurrentPKM.GlobalReferenceList, ElbeVik.KMList).Length)
+                        varTypeKMReference = CurrentPKM.GlobalReferenceList(CurrentPKM.GlobalReferenceList.Length)
                     End If
 
                     varTypeKMRNode = New TreeNode(sInput)
@@ -148,7 +148,7 @@ Partial Public Class frmPKMMain
                             ' sits beside the selected global, matching the tree.
                             frmGlobal.flexGrid.AddItem(varNodeIndex.ToString + vbTab + sInput, varNodeIndex)
                         Else
-                            varNodeIndex = CType(CurrentPKM.GlobalReferenceList, ElbeVik.KMList).Length
+                            varNodeIndex = CurrentPKM.GlobalReferenceList.Length
                             frmGlobal.flexGrid.AddItem(varNodeIndex.ToString + vbTab + sInput, varNodeIndex)
                         End If
 
@@ -261,7 +261,7 @@ Partial Public Class frmPKMMain
                         End If
                     Next varExistingVarRefList
 
-                    If varNodeIndex < CType(CurrentAttribute.LocalReferenceList, ElbeVik.KMList).Length + 1 Then
+                    If varNodeIndex < CurrentAttribute.LocalReferenceList.Length + 1 Then
                         varTempKMRef = CurrentAttribute.LocalReferenceList(varNodeIndex)
                         CurrentAttribute.AppendLocalReference(varInputUID, "", True, varTempKMRef)
                         varTypeKMRefrence = CurrentAttribute.LocalReferenceList(varNodeIndex)
@@ -269,15 +269,15 @@ Partial Public Class frmPKMMain
 
                     Else
                         CurrentAttribute.AppendLocalReference(varInputUID, "", True, Nothing)
-                        varTypeKMRefrence = CurrentAttribute.LocalReferenceList(CType(CurrentAttribute.LocalReferenceList, ElbeVik.KMList).Length)
+                        varTypeKMRefrence = CurrentAttribute.LocalReferenceList(CurrentAttribute.LocalReferenceList.Length)
                     End If
                 ElseIf varAttribType Then
                     ' For an attribute node, the new local goes last. With 3 locals, varNodeIndex
                     ' is 3, the new list entry is at 4, the tree child index is 3 and the grid row
                     ' is 4.
-                    varNodeIndex = CType(CurrentAttribute.LocalReferenceList, ElbeVik.KMList).Length
+                    varNodeIndex = CurrentAttribute.LocalReferenceList.Length
                     CurrentAttribute.AppendLocalReference(varInputUID, "", True, Nothing)
-                    varTypeKMRefrence = CurrentAttribute.LocalReferenceList(CType(CurrentAttribute.LocalReferenceList, ElbeVik.KMList).Length)
+                    varTypeKMRefrence = CurrentAttribute.LocalReferenceList(CurrentAttribute.LocalReferenceList.Length)
                 End If
 
                 Dim varNewTreeNodeMan As New TreeNode(sInput)
