@@ -161,13 +161,13 @@ endmove:
             ' The undo stacks and pointer are passed into the new PKM, so the history survives the
             ' rebuild.
             CurrentPKM = New PKM(CurrentPKM.PropertyList(2).Value, CurrentPKM.fs, _
-                                          CType(CurrentPKM.undoSourceStack(CurrentPKM.undoPointer), System.Xml.XmlNode), _
-                                          CType(CurrentPKM.undoDocumentStack(CurrentPKM.undoPointer), System.Xml.XmlDocument), _
+                                          CurrentPKM.undoSourceStack(CurrentPKM.undoPointer), _
+                                          CurrentPKM.undoDocumentStack(CurrentPKM.undoPointer), _
                                           CurrentPKM.PropertyList(3).Value, CurrentPKM.undoDocumentStack, CurrentPKM.undoSourceStack, _
-                                          CType(CurrentPKM.undoSelectedNodeStack, Object()), CurrentPKM.undoIsGlobalTree, _
-                                          CType(CurrentPKM.undoDxfPairsStack, Object()), CType(CurrentPKM.undodxfEntityStack, Object()), _
-                                          CType(CurrentPKM.undoDxfShapesStack, Object()), CType(CurrentPKM.undoDxfBuffersStack, Object()), _
-                                          CType(CurrentPKM.undoDxfBlocksStack, Object()), CurrentPKM.undoPointer, CurrentPKM.UID)
+                                          CurrentPKM.undoSelectedNodeStack, CurrentPKM.undoIsGlobalTree, _
+                                          CurrentPKM.undoDxfPairsStack, CurrentPKM.undodxfEntityStack, _
+                                          CurrentPKM.undoDxfShapesStack, CurrentPKM.undoDxfBuffersStack, _
+                                          CurrentPKM.undoDxfBlocksStack, CurrentPKM.undoPointer, CurrentPKM.UID)
             ' Set after construction, so the restored document starts as saved.
             CurrentPKM.PropertyList(3).Value = "Saved"
 
