@@ -1,5 +1,5 @@
 ' Stands for the outside C1FlexGrid grid library (C1.Win.C1FlexGrid): the grid control that
-' 002_brilaNo shows behind its panels, written from the program's calls only. A painted grid
+' brilaNo shows behind its panels, written from the program's calls only. A painted grid
 ' (GDI+ on a Control) with scroll bars and a TextBox / ComboBox cell editor. The first
 ' Rows.Fixed rows and Cols.Fixed columns are headers that stay put while the rest scrolls.
 Imports System.ComponentModel

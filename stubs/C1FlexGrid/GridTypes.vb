@@ -1,5 +1,5 @@
 ' Stands for the outside C1FlexGrid grid library (C1.Win.C1FlexGrid): the enums, event
-' arguments, hit-test result and cell styles its callers in 002_brilaNo use. Written from those
+' arguments, hit-test result and cell styles its callers in brilaNo use. Written from those
 ' callers only.
 
 Namespace C1.Win.C1FlexGrid

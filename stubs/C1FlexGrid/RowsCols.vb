@@ -1,5 +1,5 @@
 ' Stands for the outside C1FlexGrid grid library (C1.Win.C1FlexGrid): the rows and columns of
-' the grid and their collections, as 002_brilaNo calls them. A row holds its own cell values and
+' the grid and their collections, as brilaNo calls them. A row holds its own cell values and
 ' check boxes, so moving or sorting rows carries the cells along.
 
 Namespace C1.Win.C1FlexGrid

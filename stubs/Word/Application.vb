@@ -1,5 +1,5 @@
 ' Stand-in for Word (Microsoft.Office.Interop.Word), a host program: the application, its document
-' collection and the Normal template, written from the calls in 004_ReportBuilder and in 002's
+' collection and the Normal template, written from the calls in ReportBuilder and in brilaNo's
 ' GUIModules.vb. Documents hold the text they were opened with; nothing is shown on screen.
 Imports System.Runtime.InteropServices
 
