@@ -317,7 +317,8 @@ Public Class GridJobTests
         Assert.Equal(3, Paths().Length)
     End Sub
 
-    ' Rules: a number stays a number, text is quoted, IF picks its branch, functions are computed.
+    ' Rules: a number stays a number, text is quoted, IF picks its branch, functions are computed,
+    ' a quoted text never equals 0 and a one-item choice list gives its item.
     <Fact>
     Public Sub RulesAreEvaluatedByTheirKind()
         Pick("Total")
@@ -329,6 +330,10 @@ Public Class GridJobTests
         Edit(g, 1, 1, "paid")
         Assert.Equal("""paid""", Attr("Total").Derivation.ExpressionList(1).DExpression)
         Assert.Equal("paid", Attr("Total").Value)
+        Edit(g, 1, 1, "=IF ""paid"" = 0 THEN 1 ELSE 2")
+        Assert.Equal("2", Attr("Total").Value)
+        Edit(g, 1, 1, "=|7")
+        Assert.Equal("7", Attr("Total").Value)
     End Sub
 
     ' A source name that no attribute of the source item has is refused without an error.
@@ -338,21 +343,6 @@ Public Class GridJobTests
         Pick("Total")
         Edit(frmPKMMain.frmLocal, 1, 2, "Nope")
         Assert.DoesNotContain(Dialogs, Function(d) d.Contains("could not be saved"))
-    End Sub
-
-    ' A quoted text is compared with a number as text, so it never equals 0.
-    <Fact>
-    Public Sub TextIsNotEqualToZero()
-        Pick("Total")
-        Edit(frmPKMMain.frmDerivation, 1, 1, "=IF ""paid"" = 0 THEN 1 ELSE 2")
-        Assert.Equal("2", Attr("Total").Value)
-    End Sub
-
-    <Fact>
-    Public Sub OneItemChoiceListGivesItsItem()
-        Pick("Total")
-        Edit(frmPKMMain.frmDerivation, 1, 1, "=|7")
-        Assert.Equal("7", Attr("Total").Value)
     End Sub
 
     <Fact>

@@ -132,6 +132,25 @@ Public Class ItemJobTests
     <Fact>
     Public Sub EditTemplatesSavesNewTemplateToVftPath()
         Dim main = Open()
+        Assert.Null(EditNewTemplate(main, Sub(f)
+                                              CType(Member(f, "AddCategoriesToolStripButton"), ToolStripButton).PerformClick()
+                                              CType(Member(f, "CategoryComboBox"), ComboBox).SelectedIndex = 0
+                                          End Sub))
+        Dim saved As New XmlDocument
+        saved.Load(main.VftPath)
+        Assert.NotNull(saved.SelectSingleNode("Format-Tables/Format-Table[@name='Site']/Value-Format[@category='4']/VF-Enum[@name='Length']"))
+    End Sub
+
+    ' Add unit on a new template that has no categories yet leaves the editor working.
+    <Fact>
+    Public Sub AddUnitOnANewTemplateIsHarmless()
+        Assert.Null(EditNewTemplate(Open(), Sub(f) CType(Member(f, "AddUOMToolStripButton"), ToolStripButton).PerformClick()))
+    End Sub
+
+    ' Edit Item on Pump's Length, its Edit Templates link, then in the template editor a new
+    ' template named Site (with the Number category, if asked) and the given steps; the editor is
+    ' closed with its OK button. Returns what the steps threw.
+    Private Function EditNewTemplate(ByVal main As frmPKMMain, ByVal steps As Action(Of Form)) As Exception
         main.CurrentTreeDV.SelectedNode = Node(main, "Pump", "Length")
         Dim failure As Exception = Nothing
         Answer = Function(f)
@@ -142,8 +161,7 @@ Public Class ItemJobTests
                      If f.Name = "VftEditor" Then Return Later(f, Sub()
                                                                       Try
                                                                           CType(Member(f, "AddTemplateToolStripButton"), ToolStripButton).PerformClick()
-                                                                          CType(Member(f, "AddCategoriesToolStripButton"), ToolStripButton).PerformClick()
-                                                                          CType(Member(f, "CategoryComboBox"), ComboBox).SelectedIndex = 0
+                                                                          steps(f)
                                                                       Catch ex As Exception
                                                                           failure = ex
                                                                       End Try
@@ -158,38 +176,8 @@ Public Class ItemJobTests
                      Return DialogResult.OK
                  End Function
         main.MMEditItem.PerformClick()
-        Assert.Null(failure)
-        Dim saved As New XmlDocument
-        saved.Load(main.VftPath)
-        Assert.NotNull(saved.SelectSingleNode("Format-Tables/Format-Table[@name='Site']/Value-Format[@category='4']/VF-Enum[@name='Length']"))
-    End Sub
-
-    ' Add unit on a new template that has no categories yet leaves the editor working.
-    <Fact>
-    Public Sub AddUnitOnANewTemplateIsHarmless()
-        Dim main = Open()
-        main.CurrentTreeDV.SelectedNode = Node(main, "Pump", "Length")
-        Dim failure As Exception = Nothing
-        Answer = Function(f)
-                     If TypeOf f Is ItemEditor Then Return Later(f, Sub()
-                                                                        Click(DirectCast(f, ItemEditor).EditTemplatesLinkLabel)
-                                                                        f.Close()
-                                                                    End Sub)
-                     If f.Name = "VftEditor" Then Return Later(f, Sub()
-                                                                      Try
-                                                                          CType(Member(f, "AddTemplateToolStripButton"), ToolStripButton).PerformClick()
-                                                                          CType(Member(f, "AddUOMToolStripButton"), ToolStripButton).PerformClick()
-                                                                      Catch ex As Exception
-                                                                          failure = ex
-                                                                      End Try
-                                                                      CType(Member(f, "Button6"), Button).PerformClick()
-                                                                  End Sub)
-                     Descendants(f).OfType(Of TextBox).First().Text = "Site"
-                     Return DialogResult.OK
-                 End Function
-        main.MMEditItem.PerformClick()
-        Assert.Null(failure)
-    End Sub
+        Return failure
+    End Function
 
     <Fact>
     Public Sub ValueColumnShowsUnits()
