@@ -435,6 +435,28 @@ Public Class EditJobTests
         Assert.Equal("Count=5,Code=X1|", Shown("Stock"))
     End Sub
 
+    ' Three lines pasted on two selected rows of the Variables panel: asked of, the rows that fit
+    ' take the text.
+    <Fact>
+    Public Sub PasteOfMoreRowsThanLeftAsksAndFillsTheRowsThatFit()
+        Click(main.MMViewGlobalVars)
+        Click(main.MMTreeViewGlobals)
+        Answer = Function(f) DialogResult.OK
+        For i As Integer = 1 To 2
+            main.TreeViewDataViewGlobals.SelectedNode = main.TreeViewDataViewGlobals.Nodes(0)
+            Click(main.MMInsertGlobalReference)
+        Next
+        Dim g As pnlGrid = frmPKMMain.frmGlobal
+        ClickRow(g, 1)
+        g.flexGrid.Select(1, 0)
+        g.flexGrid.RowSel = 2
+        g.flexGrid.ColSel = g.flexGrid.Cols.Count - 1
+        Clipboard.SetText("a" & vbCrLf & "b" & vbCrLf & "c")
+        Click(main.MMPaste)
+        Assert.Contains(Dialogs, Function(d) d.Contains(TextCust.GetMessageText("KMW0004")))
+        Assert.Equal("b", CStr(g.flexGrid(2, 1)))
+    End Sub
+
     ' Under Mono an empty clipboard has no data object at all.
     <Fact>
     Public Sub PasteWithAnEmptyClipboardChangesNothing()

@@ -2998,7 +2998,8 @@ Module GUIModules
                 Exit Sub
             End If
             ' A shape mismatch only asks; the paste then goes ahead with the clipboard's own
-            ' shape. Any non-empty cell in that area triggers the overwrite question.
+            ' shape. Any non-empty cell of that area that lies inside the grid triggers the
+            ' overwrite question.
             If (taN1 <> currgridrows Or taN2 <> currgridcols) And Not (currgridrows = 1 And currgridcols = 1) Then
                 Result = TextCust.CkMsg.Display("KMW0001", "")
                 If Result = vbCancel Then
@@ -3006,7 +3007,7 @@ Module GUIModules
                 End If
                 For i10 = 0 To taN1 - 1
                     For j10 = 0 To taN2 - 1
-                        If flexGrid(i1 + i10, i2 + j10) <> "" Then
+                        If i1 + i10 <= flexGrid.Rows.Count - 1 AndAlso i2 + j10 <= flexGrid.Cols.Count - 1 AndAlso flexGrid(i1 + i10, i2 + j10) <> "" Then
                             DirectPaste = True
                         End If
                     Next
