@@ -112,6 +112,7 @@ Public Class EditJobTests
         Click(main.MMCopy)
         Assert.Equal("Store", Clipboard.GetText())
         Assert.Contains("<copysource type=""KMEntity""", CStr(Clipboard.GetData(DataFormats.Html)))
+        Assert.Contains("<td>Store</td>", CStr(Clipboard.GetData(DataFormats.Html)))
         ClickRow(frmPKMMain.frmComments, 1)
         Click(main.MMCopy)
         Assert.Equal("Store note", Clipboard.GetText())

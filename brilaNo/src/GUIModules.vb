@@ -2516,21 +2516,21 @@ Module GUIModules
 
                 Select Case myNode.Name
                     Case "KM-Entity"
-                        tsb = tsb + "  <td>" + CType(h, KMEntity).Name + "x</td>" & vbCrLf
+                        tsb = tsb + "  <td>" + CType(h, KMEntity).Name + "</td>" & vbCrLf
                         namestr = CType(h, KMEntity).Name
                     Case "Ent-Attribute"
-                        tsb = tsb + "  <td>" + CType(h, KMEntAttribute).Name + "x</td>" & vbCrLf
+                        tsb = tsb + "  <td>" + CType(h, KMEntAttribute).Name + "</td>" & vbCrLf
                         namestr += CType(h, KMEntAttribute).Name & vbTab
-                        tsb = tsb + "  <td>" + CType(h, KMEntAttribute).Value + "x</td>" & vbCrLf
+                        tsb = tsb + "  <td>" + CType(h, KMEntAttribute).Value + "</td>" & vbCrLf
                         namestr += CType(h, KMEntAttribute).Value & vbTab
-                        tsb = tsb + "  <td>" + CType(h, KMEntAttribute).Description + "x</td>" & vbCrLf
+                        tsb = tsb + "  <td>" + CType(h, KMEntAttribute).Description + "</td>" & vbCrLf
                         namestr += CType(h, KMEntAttribute).Description
                     Case "Att-Derivation"
                     Case "DExp"
                         tsb = tsb + "  <td>" + CType(h, KMDExp).DExpression + "</td>" & vbCrLf
                         namestr += CType(h, KMDExp).DExpression
                     Case "Comment"
-                        tsb = tsb + "  <td>" + CType(h, KMComment).Text + "x</td>" & vbCrLf
+                        tsb = tsb + "  <td>" + CType(h, KMComment).Text + "</td>" & vbCrLf
                         namestr += CType(h, KMComment).Text
                         sTextHTML = sTextHTML + CType(h, KMComment).uText
                     Case "Reference"
