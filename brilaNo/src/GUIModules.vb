@@ -2608,9 +2608,9 @@ Module GUIModules
             ' of every copied node. It must stay well-formed for a paste to be recognised as
             ' coming from this program.
             s = s + "<xbody>" & vbCrLf
-            ' CurCopItemType, EditSeg and EditCell go into attribute values unescaped. A quote,
-            ' '<' or '&' in them makes LoadXml fail on paste.
-            s = s + "<copysource type=""" & CurCopItemType & """ seg=""" & EditSeg & """ cell=""" & EditCell & """/>" & vbCrLf
+            ' EditSeg and EditCell are escaped into their attribute values, so LoadXml on paste
+            ' reads back the text as copied.
+            s = s + "<copysource type=""" & CurCopItemType & """ seg=""" & ElbeVik.PKM.parseStringForXML(EditSeg) & """ cell=""" & ElbeVik.PKM.parseStringForXML(EditCell) & """/>" & vbCrLf
             ' listTag holds the node name of the last item in the loop. The wrapper element
             ' therefore assumes every item in KMObjList has the same node type.
             s = s + "<" & listTag & ">" & vbCrLf
