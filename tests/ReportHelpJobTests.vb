@@ -110,6 +110,24 @@ Public Class ReportHelpJobTests
         frmPKMMain.formReportOpts.btnCloseForm1.PerformClick()
     End Sub
 
+    ' Rule: with no output file set, the options show and the report writes report.html in the
+    ' reports folder that opening the options makes.
+    <Fact>
+    Public Sub ReportWithNoOutputFileWritesTheDefaultFile()
+        Dim main = StartWithModel()
+        Dim report As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "episTree", "Reports", "report.html")
+        frmPKMMain.CurrentPKM.PropertyList(PropertyKeys.GOOutputFile).Value = ""
+        main.MMEditReports.PerformClick()
+        Dim ro = frmPKMMain.formReportOpts
+        Assert.EndsWith("\episTree\Reports\report.html", ro.txtGOOutputFilename.Text)
+        If File.Exists(report) Then File.Delete(report)
+        ro.txtGOOutputFilename.Text = ""
+        ro.cbxRFSOnOff.Checked = True
+        ro.btnReport1.PerformClick()
+        Assert.Contains("Motor data sheet", File.ReadAllText(report))
+        ro.btnCloseForm1.PerformClick()
+    End Sub
+
     ' A new draft, the root dragged in with its children, indent, heading level picked in
     ' SelectHeadingLevel, options, rename; saved in the .kmm and back after reopening; deleted.
     <Fact>

@@ -153,11 +153,12 @@ Module GUIModules
     End Function
     ''' <summary>
     ''' Removes the file name, leaving the folder with its trailing backslash: "C:\a\b.txt" gives
-    ''' "C:\a\".
+    ''' "C:\a\". A path with no file name, such as an empty one, comes back as it is.
     ''' </summary>
     Public Function getPath(ByVal fullPath As String) As String
         Dim fname As String
         fname = getFileName(fullPath)
+        If fname = "" Then Return fullPath
         getPath = fullPath.Replace(fname, "")
     End Function
     ''' <summary>
@@ -896,10 +897,9 @@ Module GUIModules
 
         Dim reportName As String = CurrentPKM.PropertyList(2).Value
         Dim outputFile As String = CurrentPKM.PropertyList(52).Value
-        ' Only the folder is checked. If it doesn't exist, the report goes to a fixed file under
-        ' My Documents, and that folder is created when needed.
-        Dim obfile As New System.IO.DirectoryInfo(getPath(outputFile))
-        If Not obfile.Exists Then
+        ' Only the folder is checked. If the setting is empty or its folder doesn't exist, the
+        ' report goes to a fixed file under My Documents, and that folder is created when needed.
+        If Not System.IO.Directory.Exists(getPath(outputFile)) Then
             outputFile = (System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments) + "\episTree\Reports\report.html")
             Dim outputDir As String = (System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments) + "\episTree\Reports")
             If System.IO.Directory.Exists(outputDir) = False Then

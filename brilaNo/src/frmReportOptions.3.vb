@@ -60,11 +60,9 @@ Partial Public Class frmReportOptions
                 Dim reportOuputPath as String = .Item(PropertyKeys.GOOutputFile).Value
 
                 ' The saved output file is kept only if the directory that getPath derives from it
-                ' exists; otherwise the box shows report.html in the default reports folder, which
-                ' the step above has just made sure exists.
-                Dim oldPath as new DirectoryInfo(getPath(reportOuputPath))
-
-                If not oldPath.Exists Then
+                ' exists; otherwise, as for an empty setting, the box shows report.html in the
+                ' default reports folder, which the step above has just made sure exists.
+                If not Directory.Exists(getPath(reportOuputPath)) Then
 
                     reportOuputPath = reportFolder + "\report.html"
 
