@@ -365,9 +365,9 @@ Module GUIModules
             Exit Sub
         End If
 
-        If (CurrentEntity Is Nothing) Or (frmPKMMain.MainForm.isDataView = False) Then
+        If ((CurrentEntity Is Nothing) Or (frmPKMMain.MainForm.isDataView = False)) AndAlso frmPKMMain.MainForm.CurrentTree.SelectedNode IsNot Nothing Then
             ' The selected node's tag is cast to KMEntity, so in this case the tag must hold the
-            ' entity itself.
+            ' entity itself. With no selected node the entity is left to the node check below.
             CurrentEntity = CType(frmPKMMain.MainForm.CurrentTree.SelectedNode.Tag, KMEntity)
         End If
 
