@@ -345,6 +345,25 @@ Public Class GridJobTests
         Assert.DoesNotContain(Dialogs, Function(d) d.Contains("could not be saved"))
     End Sub
 
+    ' A copied variable pasted into its list is numbered; the shop's variables name no source
+    ' model. The menu pastes through the panel only outside the data view, so the panel's paste
+    ' is run as the menu would.
+    <Fact>
+    Public Sub PastedVariableTakesTheNextFreeNumber()
+        Dim g As pnlGrid = frmPKMMain.frmGlobal
+        Click(g, 1, 0)
+        main.MMCopy.PerformClick()
+        g.PastePKMReferences()
+        Assert.Equal({"Rate(2)", "Rate", "Color"}, frmPKMMain.CurrentPKM.GlobalReferenceList.Cast(Of KMReference).Select(Function(r) r.name))
+        main.MMViewLocalVars.PerformClick()
+        Pick("Total")
+        g = frmPKMMain.frmLocal
+        Click(g, 1, 0)
+        main.MMCopy.PerformClick()
+        g.PastePKMReferences()
+        Assert.Equal({"p(2)", "p", "q"}, Attr("Total").LocalReferenceList.Cast(Of KMReference).Select(Function(r) r.name))
+    End Sub
+
     <Fact>
     Public Sub AddingAFileAlreadyReferencedAsksFirst()
         Dim g As pnlGrid = frmPKMMain.frmRefFile

@@ -97,9 +97,7 @@ Partial Public Class pnlGrid
                     ' that document is outside the project root, the path is prefixed with the
                     ' document's location and "::", so ".\x.csv" becomes base & "::\x.csv".
                     If newListBaseURL <> newListProjRoot Then
-                        ' PathName must not be empty here, because Substring(0, 1) throws on an
-                        ' empty string.
-                        If tempRef.PathName.Substring(0, 1) = "." Then
+                        If tempRef.PathName.StartsWith(".") Then
                             tPathName = tempRef.PathName.Substring(1)
                             tempRef.PathName = newListBaseURL & "::" & tPathName
                         End If
@@ -140,7 +138,7 @@ Partial Public Class pnlGrid
                     newListProjRoot = frmPKMMain.CurrentPKM.PropertyList(2).Value
 
                     If newListBaseURL <> newListProjRoot Then
-                        If tempRef.PathName.Substring(0, 1) = "." Then
+                        If tempRef.PathName.StartsWith(".") Then
                             pathFromGlobalPathName = tempRef.PathName.Substring(1)
                             tempRef.PathName = newListBaseURL & "::" & pathFromGlobalPathName
                         End If
