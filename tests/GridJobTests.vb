@@ -345,23 +345,26 @@ Public Class GridJobTests
         Assert.DoesNotContain(Dialogs, Function(d) d.Contains("could not be saved"))
     End Sub
 
-    ' A copied variable pasted into its list is numbered; the shop's variables name no source
-    ' model. The menu pastes through the panel only outside the data view, so the panel's paste
-    ' is run as the menu would.
+    ' A copied variable pasted into its list takes the next number that no variable has: beside
+    ' Rate and a Rate(3) left after Rate(2) went, the copy of Rate is Rate(4). The shop's
+    ' variables name no source model. The menu pastes through the panel only outside the data
+    ' view, so the panel's paste is run as the menu would.
     <Fact>
     Public Sub PastedVariableTakesTheNextFreeNumber()
         Dim g As pnlGrid = frmPKMMain.frmGlobal
+        Edit(g, 2, 1, "Rate(3)")
         Click(g, 1, 0)
         main.MMCopy.PerformClick()
         g.PastePKMReferences()
-        Assert.Equal({"Rate(2)", "Rate", "Color"}, frmPKMMain.CurrentPKM.GlobalReferenceList.Cast(Of KMReference).Select(Function(r) r.name))
+        Assert.Equal({"Rate(4)", "Rate", "Rate(3)"}, frmPKMMain.CurrentPKM.GlobalReferenceList.Cast(Of KMReference).Select(Function(r) r.name))
         main.MMViewLocalVars.PerformClick()
         Pick("Total")
         g = frmPKMMain.frmLocal
+        Edit(g, 2, 1, "p(3)")
         Click(g, 1, 0)
         main.MMCopy.PerformClick()
         g.PastePKMReferences()
-        Assert.Equal({"p(2)", "p", "q"}, Attr("Total").LocalReferenceList.Cast(Of KMReference).Select(Function(r) r.name))
+        Assert.Equal({"p(4)", "p", "p(3)"}, Attr("Total").LocalReferenceList.Cast(Of KMReference).Select(Function(r) r.name))
     End Sub
 
     <Fact>

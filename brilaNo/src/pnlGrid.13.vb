@@ -159,6 +159,8 @@ Partial Public Class pnlGrid
     ''' <summary>
     ''' Counts entries whose name equals the given name or is that name directly followed by "(" and
     ''' ending in ")". "Rate" and "Rate(2)" count toward "Rate", but "Rates" and "Rate (2)" do not.
+    ''' The count is then raised while "name(count + 1)" is in the list, so "Rate" and "Rate(3)"
+    ''' give 3, not 2.
     ''' </summary>
     Private Function CheckDupReferences(ByVal tReference As KMReference, ByVal tRefList As KMReferenceList) As Integer
         Dim tempReference As KMReference
@@ -179,6 +181,9 @@ Partial Public Class pnlGrid
                 End If
             End If
         Next
+        Do While tRefList.Cast(Of KMReference).Any(Function(r) r.name = tReference.name & "(" & CStr(count + 1) & ")")
+            count = count + 1
+        Loop
         CheckDupReferences = count
     End Function
 
