@@ -324,6 +324,15 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
+    Public Sub UpdateFileAddsAMessage()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "MsgUpgrade.txt"), String.Join(vbTab, {".AddMsg", "Plant.Checked", "Boiler checked", "", "", "True", "0", "0"}) & vbCrLf)
+        TextCust.UpdateTextCust(dir, "MsgUpgrade.txt")
+        Assert.Equal("Boiler checked", TextCust.GetMessageText("Plant.Checked"))
+    End Sub
+
+    <Fact>
     Public Sub VariableManagerDefinesGlobalAndLocalVariables()
         TypeRule("Temperature", "120")
         main.MMDefineGlobalVariable.PerformClick()

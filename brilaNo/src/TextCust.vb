@@ -93,6 +93,7 @@ Public Module TextCust
             'The message key is not in the dictionary so edit the message properties for a new message.
             Dim item As New ElbeVik.CheckedMsg
             With item
+                .Key = sKey
                 'If the message is suppressable, clear it's suppress property so it doesn't suppress the message dialog
                 .Suppress = False
                 .Suppressable = bSuppressable
