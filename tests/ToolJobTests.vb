@@ -333,6 +333,21 @@ Public Class ToolJobTests
     End Sub
 
     <Fact>
+    Public Sub NewVersionKeepsTheUsersTextWhenTheSharedListsAreMissing()
+        Dim caption As String = CustomizeText(Function(t) t.PG_ControlsFlexGrid, "My caption")
+        Dim message As String = CustomizeText(Function(t) t.MM_MessagesflexGrid, "My message")
+        frmPKMMain.formEditModuleText.ApplyButton.PerformClick()
+        ' A start of a newer version whose shared folder holds no text lists, then the next start.
+        Dim globalDir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(globalDir)
+        frmPKMMain.userProp.datVersion = "0.0"
+        TextCust.LoadTextCust(main.localAppDir, globalDir)
+        TextCust.LoadTextCust(main.localAppDir, globalDir)
+        Assert.Equal("My caption", TextCust.GetControlText(caption))
+        Assert.Equal("My message", TextCust.GetMessageText(message))
+    End Sub
+
+    <Fact>
     Public Sub VariableManagerDefinesGlobalAndLocalVariables()
         TypeRule("Temperature", "120")
         main.MMDefineGlobalVariable.PerformClick()

@@ -685,7 +685,8 @@ NextCtlI:
     ''' alternate text. Keys present in both take the local AltText, keys only in the shared file
     ''' keep their shared text, and keys only in the local file are dropped. Only the file changes;
     ''' the in-memory dictionary keeps what LoadTextCust read until the next load. The result is
-    ''' always True; failures outside the read step propagate to the caller.
+    ''' True, or False when the shared copy could not be read and the local file is left as it was;
+    ''' failures outside the read step propagate to the caller.
     ''' </summary>
     Private Function MergeDat(ByVal sPath As String, ByVal zPath As String, ByVal type As String)
         Dim CkMsgTemp As ElbeVik.MessageDictionary = New ElbeVik.MessageDictionary
@@ -728,6 +729,8 @@ NextCtlI:
                    & fileDat & vbCrLf _
                    & "Contact brilaNo Support if you continue to experience this issue. You can find contact information at www.product-help.example/Support.")
             Threading.Thread.Sleep(100)
+            If Not CoreStream Is Nothing Then CoreStream.Close()
+            Return False
         End Try
         If Not CoreStream Is Nothing Then CoreStream.Close()
 
