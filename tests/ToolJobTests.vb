@@ -595,6 +595,19 @@ Public Class ToolJobTests
         RemoveHandler Application.ThreadException, onThrow
         Assert.Empty(thrown)
         Assert.Equal("120 {Limit}", main.editCtrl.Text)
+        ' A double-click on the preselected first entry picks it too.
+        Answer = Function(f)
+                     Dim v As FindVars = TryCast(f, FindVars)
+                     If v Is Nothing Then Return DialogResult.Cancel
+                     raise(v.LBFindVars, "OnDoubleClick", EventArgs.Empty)
+                     Return v.DialogResult
+                 End Function
+        am.tbMessage.Text = "Under ?"
+        am.tbMessage.SelectionStart = 7
+        For Each c As Char In "?{"
+            am.GetType().GetMethod("tbMessage_CharacterEntered", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(am, {am.tbMessage, New KeyPressEventArgs(c)})
+        Next
+        Assert.Equal("Under {Limit}", am.tbMessage.Text)
     End Sub
 
     <Fact>

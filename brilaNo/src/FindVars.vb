@@ -492,6 +492,7 @@ Public Class FindVars
     End Sub
 
     Private Sub LBFindVars_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles LBFindVars.DoubleClick
+        selectedVar = LBFindVars.SelectedItem
         closeFlag = True
         Me.Close()
     End Sub
