@@ -87,6 +87,9 @@ Partial Public Class TreeViewWithControls
     '         while in the dataview. Different behavior must be
     '         applied depending on the type of kmObject the had focus
     Private Sub insertAttributeDataView()
+        'Correct the CurrentNode problem
+        If CurrentNode Is Nothing Then CurrentNode = SelectedNode
+        If CurrentNode Is Nothing Then Exit Sub
         'Need to check the type held by the node prior to insertion
         Dim ntg As nTag = CType(CurrentNode.Tag, nTag)
         Dim kmObjType As Type
