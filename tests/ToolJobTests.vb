@@ -262,13 +262,17 @@ Public Class ToolJobTests
         Assert.Equal("Pump", frmPKMMain.CurrentEntity.Name)
     End Sub
 
-    ' Unchecking one kind of note text under Select All is a change to the model.
+    ' Unchecking one kind of note text under Select All is a change to the model; unchecking the
+    ' entities under Select All leaves the attributes setting (21) as it was.
     <Fact>
     Public Sub UncheckingOneKindMarksTheModelModified()
         Dim s As frmSearch = OpenSearch("")
         Assert.True(s.cbxLTSelectAll.Checked)
         s.cbxLTComments.Checked = False
         Assert.Equal("Modified", frmPKMMain.CurrentPKM.PropertyList(3).Value)
+        s.cbxFTEntities.Checked = False
+        Assert.False(s.cbxFTSelectAll.Checked)
+        Assert.Equal({"False", "True", "False"}, {20, 21, 22}.Select(Function(i) CStr(frmPKMMain.CurrentPKM.PropertyList(i).Value)))
     End Sub
 
     <Fact>

@@ -28,11 +28,12 @@ Partial Public Class frmSearch
     Private Sub cbxFTSelectAll_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxFTSelectAll.CheckedChanged
         If flgNew Then Exit Sub
         If flgInitializing Then Exit Sub
+        If flgAllItemsOff Then Exit Sub
 
         If cbxFTSelectAll.CheckState = CheckState.Checked Then
             ' In the episTree and episTreeU apps, checking select-all leaves the attribute and
-            ' variable boxes and properties 21 and 24 unchanged. Unchecking always clears all of
-            ' them.
+            ' variable boxes and properties 21 and 24 unchanged. Unchecking it by hand clears all
+            ' of them.
             Select Case frmPKMMain.AppType
                 Case ApplicationType.brilaNo, ApplicationType.evmeTra
                 Case Else
