@@ -580,11 +580,15 @@ Public Class ToolJobTests
                      v.Button2.PerformClick()
                      Return v.DialogResult
                  End Function
-        am.tbMessage.Text = "Over ?"
-        am.tbMessage.SelectionStart = 6
-        For Each c As Char In "?{"
-            am.GetType().GetMethod("tbMessage_CharacterEntered", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(am, {am.tbMessage, New KeyPressEventArgs(c)})
-        Next
+        ' Types "?{" at the end of the alert message, which opens the picker.
+        Dim typeIntoMessage = Sub(text As String)
+                                  am.tbMessage.Text = text
+                                  am.tbMessage.SelectionStart = text.Length
+                                  For Each c As Char In "?{"
+                                      am.GetType().GetMethod("tbMessage_CharacterEntered", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(am, {am.tbMessage, New KeyPressEventArgs(c)})
+                                  Next
+                              End Sub
+        typeIntoMessage("Over ?")
         Assert.Equal("Temperature,Pressure,BoilerTemp", locals)
         Assert.Equal("Over {Limit}", am.tbMessage.Text)
         ' The same pick in the tree's value column inserts the global in single braces too.
@@ -606,11 +610,7 @@ Public Class ToolJobTests
                      raise(v.LBFindVars, "OnDoubleClick", EventArgs.Empty)
                      Return v.DialogResult
                  End Function
-        am.tbMessage.Text = "Under ?"
-        am.tbMessage.SelectionStart = 7
-        For Each c As Char In "?{"
-            am.GetType().GetMethod("tbMessage_CharacterEntered", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(am, {am.tbMessage, New KeyPressEventArgs(c)})
-        Next
+        typeIntoMessage("Under ?")
         Assert.Equal("Under {Limit}", am.tbMessage.Text)
     End Sub
 
